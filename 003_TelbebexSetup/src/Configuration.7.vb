@@ -63,7 +63,7 @@ Partial Public Class Configuration
                 dbApplication.ExecuteNonQuery("INSERT INTO `vatgroups` (Code, Name, VATValue) VALUES (?, ?, ?)", "3", "E", 0.0)
                 dbApplication.ExecuteNonQuery("UPDATE `currencies` SET [Currency] = ?, [Description] = ? WHERE ID = 1", "TZS", "Tanzanian shilling")
             ' No currency UPDATE here, so the template's currency row 1 stays as it is.
-            Case TCountry.SK
+            Case TCountry.Macedonia
                 dbApplication.ExecuteNonQuery("UPDATE `vatgroups` SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 18.0)
                 dbApplication.ExecuteNonQuery("INSERT INTO `vatgroups` (Code, Name, VATValue) VALUES (?, ?, ?)", "2", "B", 5.0)
             Case TCountry.ES
@@ -72,7 +72,7 @@ Partial Public Class Configuration
                 ' ExecuteNonQuery. Keep each case's call style when adding rows to it.
                 dbApplication.ExecuteNonQuerySpecial("UPDATE currencies SET [Currency] = ?, [Description] = ? WHERE ID = 1", "EUR", "Euro")
                 dbApplication.ExecuteNonQuerySpecial("UPDATE vatgroups SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 21)
-            Case TCountry.IE
+            Case TCountry.UnitedKingdom
                 dbApplication.ExecuteNonQuery("UPDATE `vatgroups` SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 20.0)
                 dbApplication.ExecuteNonQuery("INSERT INTO `vatgroups` (Code, Name, VATValue) VALUES (?, ?, ?)", "2", "B", 5.0)
                 dbApplication.ExecuteNonQuery("INSERT INTO `vatgroups` (Code, Name, VATValue) VALUES (?, ?, ?)", "3", "C", 0.0)
@@ -81,13 +81,13 @@ Partial Public Class Configuration
                 dbApplication.ExecuteNonQuery("UPDATE `vatgroups` SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 5.0)
                 dbApplication.ExecuteNonQuery("INSERT INTO `vatgroups` (Code, Name, VATValue) VALUES (?, ?, ?)", "2", "B", 0.0)
                 dbApplication.ExecuteNonQuery("UPDATE `currencies` SET [Currency] = ?, [Description] = ? WHERE ID = 1", "AED", "Arab Emirates Dirham")
-            Case TCountry.CZ
+            Case TCountry.Kazakhstan
                 dbApplication.ExecuteNonQuery("UPDATE `vatgroups` SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 12.0)
                 dbApplication.ExecuteNonQuery("UPDATE currencies SET [Currency] = ?, [Description] = ? WHERE ID = 1", "KZT", "Казахстанский тенге")
             ' Only the currency changes here. VAT group 1 keeps its template code, name and rate.
             Case TCountry.MD
                 dbApplication.ExecuteNonQuery("UPDATE currencies SET [Currency] = ?, [Description] = ? WHERE ID = 1", "MDL", "Молдавский лей")
-            Case TCountry.BG
+            Case TCountry.USA
                 dbApplication.ExecuteNonQuery("UPDATE currencies SET [Currency] = ?, [Description] = ? WHERE ID = 1", "USD", "US Dollar")
                 dbApplication.ExecuteNonQuery("UPDATE vatgroups SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 6.25)
                 ' These rename operation types by their fixed IDs in the template's operationtype
@@ -117,7 +117,7 @@ Partial Public Class Configuration
                 dbApplication.ExecuteNonQuerySpecial("UPDATE vatgroups SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 16)
                 dbApplication.ExecuteNonQuerySpecial("INSERT INTO vatgroups (Code, Name, VATValue) VALUES (?, ?, ?)", "2", "B", 11)
                 dbApplication.ExecuteNonQuerySpecial("INSERT INTO vatgroups (Code, Name, VATValue) VALUES (?, ?, ?)", "2", "C", 0)
-            Case TCountry.LT 'Lituania
+            Case TCountry.Germany
                 dbApplication.ExecuteNonQuerySpecial("UPDATE currencies SET [Currency] = ?, [Description] = ? WHERE ID = 1", "EUR", "Euro")
                 dbApplication.ExecuteNonQuerySpecial("UPDATE vatgroups SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 18)
                 dbApplication.ExecuteNonQuerySpecial("INSERT INTO vatgroups (Code, Name, VATValue) VALUES (?, ?, ?)", "2", "B", 8)
@@ -134,12 +134,12 @@ Partial Public Class Configuration
             Case TCountry.CU 'Cuba
                 dbApplication.ExecuteNonQuery("UPDATE `currencies` SET [Currency] = ?, [Description] = ? WHERE ID = 1", "CUC", "Cuban Convertible Peso")
                 dbApplication.ExecuteNonQuery("UPDATE `vatgroups` SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 0.0)
-            Case TCountry.DE 'Germany
+            Case TCountry.Finland
                 dbApplication.ExecuteNonQuerySpecial("UPDATE currencies SET [Currency] = ?, [Description] = ? WHERE ID = 1", "EUR", "Euro")
                 dbApplication.ExecuteNonQuery("UPDATE `vatgroups` SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 24.0)
                 dbApplication.ExecuteNonQuery("INSERT INTO `vatgroups` (Code, Name, VATValue) VALUES (?, ?, ?)", "2", "B", 14.0)
                 dbApplication.ExecuteNonQuery("INSERT INTO `vatgroups` (Code, Name, VATValue) VALUES (?, ?, ?)", "3", "C", 10.0)
-            Case TCountry.RU 'Russian Federation
+            Case TCountry.Kyrgyzstan
                 dbApplication.ExecuteNonQuery("UPDATE `vatgroups` SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "Основная группа НДС", 12.0)
                 dbApplication.ExecuteNonQuery("INSERT INTO `vatgroups` (Code, Name, VATValue) VALUES (?, ?, ?)", "2", "НСП налог с продаж", 1.0)
                 dbApplication.ExecuteNonQuery("INSERT INTO `vatgroups` (Code, Name, VATValue) VALUES (?, ?, ?)", "3", "НСП налог с услуга", 2.0)
@@ -166,7 +166,7 @@ Partial Public Class Configuration
                 dbApplication.ExecuteNonQuerySpecial("UPDATE currencies SET [Currency] = ?, [Description] = ? WHERE ID = 1", "TMT", "Turkmenistani Manat")
                 dbApplication.ExecuteNonQuery("UPDATE `vatgroups` SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 0.0)
                 dbApplication.ExecuteNonQuery("INSERT INTO `vatgroups` (Code, Name, VATValue) VALUES (?, ?, ?)", "2", "B", 15.0)
-            Case TCountry.PS 'Palestine
+            Case TCountry.Universal
                 dbApplication.ExecuteNonQuerySpecial("UPDATE currencies SET [Currency] = ?, [Description] = ? WHERE ID = 1", "USD", "US Dollar")
                 dbApplication.ExecuteNonQuery("UPDATE `vatgroups` SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 0.0)
             Case TCountry.KW

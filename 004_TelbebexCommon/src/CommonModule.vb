@@ -102,8 +102,11 @@ Public Module CommonModule
 
     Public Enum PrintAction As Byte
         NoPrint
+        None = NoPrint
         Print
+        PrintDirect = Print
         Preview
+        PrintInPreview = Preview
         Cancel
     End Enum
 
@@ -405,6 +408,11 @@ Public Module CommonModule
     Public Enum GoodType
         Standard
         Excise
+        Service
+        CutService
+        Liquid
+        Alcohol
+        PackageRecipe
     End Enum
 
     Public Enum LotMethod
@@ -464,23 +472,59 @@ Public Module CommonModule
 
     Public Enum GoodPriceGroup
         WholeSalePrice
+        SalePrice1 = WholeSalePrice
+        Price1 = WholeSalePrice
+        PriceOut1 = WholeSalePrice
+        First = WholeSalePrice
         RetailPrice
+        SalePrice2 = RetailPrice
+        Price2 = RetailPrice
+        PriceOut2 = RetailPrice
         PriceGroup1
+        SalePrice3 = PriceGroup1
+        Price3 = PriceGroup1
+        PriceOut3 = PriceGroup1
         PriceGroup2
+        SalePrice4 = PriceGroup2
+        Price4 = PriceGroup2
+        PriceOut4 = PriceGroup2
         PriceGroup3
+        SalePrice5 = PriceGroup3
+        Price5 = PriceGroup3
+        PriceOut5 = PriceGroup3
         PriceGroup4
+        SalePrice6 = PriceGroup4
+        Price6 = PriceGroup4
+        PriceOut6 = PriceGroup4
         PriceGroup5
+        SalePrice7 = PriceGroup5
+        Price7 = PriceGroup5
+        PriceOut7 = PriceGroup5
         PriceGroup6
+        SalePrice8 = PriceGroup6
+        Price8 = PriceGroup6
+        PriceOut8 = PriceGroup6
         PriceGroup7
+        SalePrice9 = PriceGroup7
+        Price9 = PriceGroup7
+        PriceOut9 = PriceGroup7
         PriceGroup8
+        SalePrice10 = PriceGroup8
+        Price10 = PriceGroup8
+        PriceOut10 = PriceGroup8
         NotSet
+        None = NotSet
         LastPrice
+        LastSalePrice = LastPrice
+        LastOfferPrice
     End Enum
 
     Public Enum UserLevel
         User
         Chief
+        Normal = Chief
         Admin
+        Administrator = Admin
         Owner
         Service
     End Enum
@@ -521,8 +565,12 @@ Public Module CommonModule
     Public Enum PrintAndSendEmail
         Print
         SendEmail
+        Email = SendEmail
         PrintAndSendEmail
+        PrintAndSend = PrintAndSendEmail
         None
+        DontPrintAndDontSendEmail = None
+        Preview
     End Enum
 
     Public Function GetCultureName(ByVal language As TLanguage, Optional ByVal shortName As Boolean = False) As String
@@ -864,22 +912,36 @@ Public Module CommonModule
     Public Enum TOperType As Byte               'Типове операции от Операции таблицата
         NonValid
         Delivery
+        ReceivedGoodVoucher = Delivery
         Sale
+        GoodVoucher = Sale
+        SELL = Sale
+        operSale = Sale
         Waste
         Revision
         ProduceIn
+        Production = ProduceIn
         ProduceOut
+        ProductionResult = ProduceOut
         TransferIn
+        ReceivedTransferGoodVoucher = TransferIn
         TransferOut
+        TransferGoodVoucher = TransferOut
+        GoodsTransfer = TransferOut
         TradeObject
         TouchScreen
         WriteOut
+        WriteOff = WriteOut
+        SPISANA = WriteOut
         Request
         Offer
         Proform
         ConsigGive
+        ConsigmentGiveProtocol = ConsigGive
         ConsigAccounting
+        ConsigmentSale = ConsigAccounting
         ConsigReturn
+        ConsigmentReturnProtocol = ConsigReturn
         ConsigTake
         Order
         RecipeIn
@@ -887,7 +949,9 @@ Public Module CommonModule
         ComplexRecipeIn
         ComplexRecipeOut
         ComplexProduceIn
+        ComplexProduction = ComplexProduceIn
         ComplexProduceOut
+        ComplexProductionResult = ComplexProduceOut
         DebitNote
         CreditNote
         Guarantee
@@ -896,16 +960,23 @@ Public Module CommonModule
         PackingGive
         PackingReturn
         RestaurantOrder
+        operOrder = RestaurantOrder
         Refund
         Reservation
         AdvancePayment
+        ReceivedAdvancePayment = AdvancePayment
         DebitNoteBySupplier
+        ReceivedDebitNote = DebitNoteBySupplier
         CreditNoteBySupplier
+        ReceivedCreditNote = CreditNoteBySupplier
         RefundToSupplier
         InputControl
         ConsigGiveBySupplier
+        ConsigmentGiveBySupplier = ConsigGiveBySupplier
         ConsigAccountingBySupplier
+        ConsigmentAcctBySupplier = ConsigAccountingBySupplier
         ConsigReturnBySupplier
+        ConsigmentReturnBySupplier = ConsigReturnBySupplier
 
         ''' <summary>
         ''' Тази стойност показва, че се извършва импорт на операции.
@@ -913,6 +984,24 @@ Public Module CommonModule
         ImportProcessing = 80
 
         Invoice = 101
+        OutgoingVatForm
+        ReceivedInvoice
+        RetailInvoice
+        INCOMERESTRICTED
+        CashierReport
+        RevisionProduce
+        CashierInput
+        CashierOutput
+        PartnerInput
+        PartnerOutput
+        Calculation
+        Load
+        CashierPayment
+        Receipt
+        AccountingOperation
+        VATStatusOperation
+        PartnerPresentation
+        Waybill
     End Enum
 
     Public Enum TDocumentType As Byte
@@ -1197,24 +1286,47 @@ Public Module CommonModule
 
     Public Enum TLanguage As Byte
         Bulgarian
+        bgBulgarian = Bulgarian
+        tlBulgarian = Bulgarian
         English
+        tlEnglish = English
         German
         Russian
+        Russia = Russian
+        rsRussian = Russian
+        tlRussian = Russian
         Turkish
         Albanian
         Serbian
         Romanian
+        RO = Romanian
+        RomanianRomania = Romanian
+        tlRomanian = Romanian
         Greek
+        tlGreek = Greek
         EnglishUS
         Armenian
         Georgian
         Spanish
         Ukrainian
+        UkrainianUkraine = Ukrainian
         Polish
+        Polski = Polish
         Latvian
         Finnish
         Arabic
         Turkmen
+        Macedonian
+        Croatia
+        Checz
+        Ceskyanglicky
+        Slovak
+        SerbianCyrillicSerbia
+        PortuguesePortugal
+        Portugal = PortuguesePortugal
+        Mongolian
+        Uzbek
+        Swedish
     End Enum
 
     Public Enum TLanguageShort As Byte
@@ -1327,45 +1439,90 @@ Public Module CommonModule
         Bulgaria
         Russia
         Kenya
+        KE = Kenya
         Romania
         Malta
         Greece
+        GR = Greece
         Cyprus
         Kazakhstan
+        Kazahstan = Kazakhstan
         Moldova
+        MD = Moldova
         Belarus
+        Belorus = Belarus
         USA
+        USASales = USA
         Canada
+        CA = Canada
+        KANADA = Canada
         Armenia
+        AM = Armenia
         Georgia
+        GE = Georgia
         Spain
+        ES = Spain
         Mexico
+        MX = Mexico
         Austria
         Ukraine
+        Ukraina = Ukraine
+        UA = Ukraine
         Tanzania
+        TZ = Tanzania
         SouthAfrica
+        South_Africa = SouthAfrica
+        ZA = SouthAfrica
         Rwanda
+        RW = Rwanda
         Germany
         Turkey
         Azerbaijan
         Poland
         Zambia
         UnitedKingdom
+        UK = UnitedKingdom
+        Britain = UnitedKingdom
+        Great_Britain = UnitedKingdom
         UAE
+        AED = UAE
         Latvia
         Oman
+        OM = Oman
         Cuba
+        CU = Cuba
         Finland
         Kyrgyzstan
         SaudiArabia
+        Saudi_Arabia = SaudiArabia
+        SA = SaudiArabia
         Turkmenistan
+        TM = Turkmenistan
         Universal
+        Other = Universal
+        Others = Universal
         Kuwait
+        KW = Kuwait
         Bahrain
+        bh = Bahrain
         Nigeria
+        NG = Nigeria
         Uzbekistan
+        UZ = Uzbekistan
         Uganda
+        UG = Uganda
         Malawi
+        MW = Malawi
+        Macedonia
+        Vietnam
+        Australia
+        Romania1990
+        Bahamas
+        SouthSudan
+        Aruba
+        Syria
+        EU
+        cCroatia
     End Enum
 
     Public Structure TGroup
@@ -1397,28 +1554,44 @@ Public Module CommonModule
     Public Enum TDocStyles As Byte
         Standart
         Style1
+        DocStyle01 = Style1
         Style2
+        DocStyle02 = Style2
         Style3
+        DocStyle03 = Style3
         Style4
+        DocStyle04 = Style4
         Style5
+        DocStyle05 = Style5
         Style6
+        DocStyle06 = Style6
         Style7
+        DocStyle07 = Style7
         Style8
+        Special = Style8
         Invisible = 100
+        LIGHT
     End Enum
 
     Public Enum TRevaluation As Byte
         Addition
+        IncreaseByValue = Addition
         Substraction
+        DecreaseByValue = Substraction
         Multiplication
+        MultByValue = Multiplication
         Division
+        DivByValue = Division
         PercentIncrease
+        IncreaseByPercent = PercentIncrease
         PercentDecrease
+        DecreaseByPercent = PercentDecrease
         RoundingUpTo
         RoundingDownTo
         MathematicalRoundingTo
         MarketingRounding
         EqualsTo
+        MultByPercent
     End Enum
 
     Public Enum TPaymentType As Byte
@@ -1427,6 +1600,8 @@ Public Module CommonModule
         Card
         Other
         ElectronicPoints
+        ptClaim = 2             'OperType values of sales in payments (2, 16), as in PartnerInfo
+        ptPOSCredit = 16
     End Enum
 
     Public Enum TGroupPayment

@@ -98,7 +98,7 @@ Public Class NumberToText
                 sumInWord = dig2word(value, Conv_Currency.UZS)
             Case TCountry.Syria
                 m_Language = Conv_Language.Arabic
-                Dim arabicConverter As New NumberToWordArabic(value, currencies(2))
+                Dim arabicConverter As New NumberToWordArabic(value, currencies(0))
                 sumInWord = arabicConverter.ConvertToArabic
             Case TCountry.Turkmenistan
                 m_Language = Conv_Language.Russian
@@ -147,7 +147,7 @@ Public Class NumberToText
     End Function
     Private Shared Sub ArabicLanguage()
         ' Runs once, because after the first fill the list holds five entries. Convert picks
-        ' entries by position (2 and 3), so the order of the Add calls must stay as it is.
+        ' entries by position (0 and 3), so the order of the Add calls must stay as it is.
         If currencies.Count >= 5 Then
             Exit Sub
         End If

@@ -1014,8 +1014,8 @@ exitFunction:
                         Case Else
                             Return New TLabeledItemType
                     End Select
-                    ' GoodType.None means a Tobacco label always gets "1520" here.
-                    .Prefix = GetPrefixByItemType(.LabelType, Global.Telbebex.Common.CommonModule.GoodType.None)
+                    ' GoodType.Standard means a Tobacco label always gets "1520" here.
+                    .Prefix = GetPrefixByItemType(.LabelType, Global.Telbebex.Common.CommonModule.GoodType.Standard)
                     ' A branch that set no quantity gets 1.
                     If .Quantity = 0 Then .Quantity = 1
                 End With

@@ -117,9 +117,9 @@ Partial Public Class GoodsEditForm
                 tbMinQtty.Text = gd.MinQtty.ToString
             End If
 
-            gd.Type = GoodType.UnknownType
+            gd.Type = GoodType.Standard
             Dim typeItem = CType(cbType.Items(cbType.SelectedIndex), ComboItem)
-            ' Only values defined in GoodType are accepted; anything else keeps UnknownType. With
+            ' Only values defined in GoodType are accepted; anything else keeps Standard. With
             ' no selection, the index is -1 and the lookup throws into the general Catch below.
             If [Enum].IsDefined(GetType(GoodType), CType(typeItem.Type, Integer)) Then
                 gd.Type = CType(CInt(typeItem.Type), GoodType)
@@ -161,10 +161,10 @@ Partial Public Class GoodsEditForm
             End If
 
             ' A package recipe needs a linked good in tbLinkedGood.Tag; without one the type falls
-            ' back to UnknownType and AfterSave creates no recipe.
+            ' back to Standard and AfterSave creates no recipe.
             If gd.Type = GoodType.PackageRecipe Then
                 If String.IsNullOrEmpty(tbLinkedGood.Tag) Then
-                    gd.Type = GoodType.UnknownType
+                    gd.Type = GoodType.Standard
                 Else
                     gd.IsRecipe = True
                 End If

@@ -1,0 +1,170 @@
+Imports System.Text
+
+''' <summary>
+''' Rewrites the SQL Server forms that the program's SQL uses and MySQL lacks: [name] quoting,
+''' N'text', SELECT TOP n, ISNULL(a, b), IIF, GETDATE(), LEN and WITH (NOLOCK). Text inside
+''' quotes is left as it is.
+''' </summary>
+Friend Class SqlDialect
+
+    Private Enum TokenKind
+        Text
+        Quoted
+        Word
+        Space
+        Symbol
+    End Enum
+
+    Private Class Token
+        Public Kind As TokenKind
+        Public Value As String
+
+        Public Sub New(ByVal kind As TokenKind, ByVal value As String)
+            Me.Kind = kind
+            Me.Value = value
+        End Sub
+    End Class
+
+    Public Shared Function ToMySql(ByVal sql As String) As String
+        Dim tokens As List(Of Token) = Tokenize(sql)
+        Dim output As New StringBuilder
+        Dim limits As New Stack(Of String)
+        limits.Push(Nothing)
+        Dim i As Integer = 0
+        While i < tokens.Count
+            Dim t As Token = tokens(i)
+            If t.Kind = TokenKind.Word Then
+                Dim word As String = t.Value.ToUpperInvariant()
+                Dim nextIndex As Integer = SkipSpace(tokens, i + 1)
+                Dim isCall As Boolean = nextIndex < tokens.Count AndAlso tokens(nextIndex).Value = "("
+                If word = "N" AndAlso i + 1 < tokens.Count AndAlso tokens(i + 1).Kind = TokenKind.Text Then
+                    i += 1
+                    Continue While
+                ElseIf word = "SELECT" Then
+                    Dim j As Integer = nextIndex
+                    If j < tokens.Count AndAlso tokens(j).Value.ToUpperInvariant() = "DISTINCT" Then j = SkipSpace(tokens, j + 1)
+                    If j < tokens.Count AndAlso tokens(j).Value.ToUpperInvariant() = "TOP" Then
+                        Dim k As Integer = SkipSpace(tokens, j + 1)
+                        Dim count As String = tokens(k).Value
+                        If count = "(" Then
+                            count = tokens(k + 1).Value
+                            k += 2
+                        End If
+                        limits.Pop()
+                        limits.Push(count)
+                        tokens.RemoveRange(j, SkipSpace(tokens, k + 1) - j)
+                    End If
+                    output.Append(t.Value)
+                ElseIf isCall AndAlso word = "ISNULL" AndAlso CountArguments(tokens, nextIndex) = 2 Then
+                    output.Append("IFNULL")
+                ElseIf isCall AndAlso word = "IIF" Then
+                    output.Append("IF")
+                ElseIf isCall AndAlso word = "GETDATE" Then
+                    output.Append("NOW")
+                ElseIf isCall AndAlso word = "LEN" Then
+                    output.Append("CHAR_LENGTH")
+                ElseIf word = "WITH" AndAlso isCall AndAlso nextIndex + 2 < tokens.Count AndAlso _
+                        tokens(nextIndex + 1).Value.ToUpperInvariant() = "NOLOCK" AndAlso tokens(nextIndex + 2).Value = ")" Then
+                    i = nextIndex + 3
+                    Continue While
+                Else
+                    output.Append(t.Value)
+                End If
+            ElseIf t.Kind = TokenKind.Symbol AndAlso t.Value = "(" Then
+                limits.Push(Nothing)
+                output.Append(t.Value)
+            ElseIf t.Kind = TokenKind.Symbol AndAlso t.Value = ")" AndAlso limits.Count > 1 Then
+                AppendLimit(output, limits.Pop())
+                output.Append(t.Value)
+            ElseIf t.Kind = TokenKind.Symbol AndAlso t.Value = ";" AndAlso limits.Count = 1 Then
+                AppendLimit(output, limits.Pop())
+                limits.Push(Nothing)
+                output.Append(t.Value)
+            Else
+                output.Append(t.Value)
+            End If
+            i += 1
+        End While
+        AppendLimit(output, limits.Pop())
+        Return output.ToString()
+    End Function
+
+    Private Shared Sub AppendLimit(ByVal output As StringBuilder, ByVal count As String)
+        If count Is Nothing Then Exit Sub
+        Dim text As String = output.ToString().TrimEnd()
+        output.Length = 0
+        output.Append(text).Append(" LIMIT ").Append(count)
+    End Sub
+
+    Private Shared Function SkipSpace(ByVal tokens As List(Of Token), ByVal index As Integer) As Integer
+        While index < tokens.Count AndAlso tokens(index).Kind = TokenKind.Space
+            index += 1
+        End While
+        Return index
+    End Function
+
+    ''' <summary>
+    ''' The number of arguments of the call whose "(" stands at openIndex.
+    ''' </summary>
+    Private Shared Function CountArguments(ByVal tokens As List(Of Token), ByVal openIndex As Integer) As Integer
+        Dim depth As Integer = 0
+        Dim count As Integer = 1
+        For i As Integer = openIndex To tokens.Count - 1
+            Select Case tokens(i).Value
+                Case "("
+                    depth += 1
+                Case ")"
+                    depth -= 1
+                    If depth = 0 Then Return count
+                Case ","
+                    If depth = 1 Then count += 1
+            End Select
+        Next
+        Return count
+    End Function
+
+    Private Shared Function Tokenize(ByVal sql As String) As List(Of Token)
+        Dim tokens As New List(Of Token)
+        Dim i As Integer = 0
+        While i < sql.Length
+            Dim c As Char = sql(i)
+            Dim start As Integer = i
+            If c = "'"c OrElse c = """"c OrElse c = "`"c Then
+                i += 1
+                While i < sql.Length
+                    If sql(i) = c Then
+                        If i + 1 < sql.Length AndAlso sql(i + 1) = c Then
+                            i += 2
+                            Continue While
+                        End If
+                        Exit While
+                    End If
+                    If sql(i) = "\"c AndAlso c <> "`"c Then i += 1
+                    i += 1
+                End While
+                i += 1
+                tokens.Add(New Token(If(c = "`"c, TokenKind.Quoted, TokenKind.Text), sql.Substring(start, Math.Min(i, sql.Length) - start)))
+            ElseIf c = "["c Then
+                Dim close As Integer = sql.IndexOf("]"c, i)
+                If close < 0 Then close = sql.Length - 1
+                tokens.Add(New Token(TokenKind.Quoted, "`" & sql.Substring(i + 1, close - i - 1) & "`"))
+                i = close + 1
+            ElseIf Char.IsWhiteSpace(c) Then
+                While i < sql.Length AndAlso Char.IsWhiteSpace(sql(i))
+                    i += 1
+                End While
+                tokens.Add(New Token(TokenKind.Space, sql.Substring(start, i - start)))
+            ElseIf Char.IsLetterOrDigit(c) OrElse c = "_"c OrElse c = "@"c OrElse c = "$"c Then
+                While i < sql.Length AndAlso (Char.IsLetterOrDigit(sql(i)) OrElse sql(i) = "_"c OrElse sql(i) = "@"c OrElse sql(i) = "$"c)
+                    i += 1
+                End While
+                tokens.Add(New Token(TokenKind.Word, sql.Substring(start, i - start)))
+            Else
+                tokens.Add(New Token(TokenKind.Symbol, c.ToString()))
+                i += 1
+            End If
+        End While
+        Return tokens
+    End Function
+
+End Class
