@@ -2071,7 +2071,7 @@ Public Module CommonModule
         Dim msg As String = ""
         Dim Location As String
 
-        Location = Text.RegularExpressions.Regex.Replace(m_objApp.CodeBase, "file:///", "")
+        Location = New Uri(m_objApp.CodeBase).LocalPath
 
 
         Dim m_assmName2 As Reflection.AssemblyName = Reflection.AssemblyName.GetAssemblyName(Location)
