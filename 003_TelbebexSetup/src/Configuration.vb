@@ -25,7 +25,7 @@ Partial Public Class Configuration
     Private configHash As Hashtable
 
     ' Resource manager
-    Private RM As New Resources.ResourceManager("Setup", GetType(SetupForm).Assembly)
+    Private RM As New System.Resources.ResourceManager("Setup", GetType(SetupForm).Assembly)
 
     Private m_ScannerPort As String
     Private m_EmailSetup As EmailSettings

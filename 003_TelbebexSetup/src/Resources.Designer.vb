@@ -2,6 +2,8 @@ Option Strict On
 Option Explicit On
 
 
+Namespace Global
+
 '''<summary>
 '''  A strongly-typed resource class, for looking up localized strings, etc.
 '''</summary>
@@ -51,3 +53,5 @@ Friend Class Resources
         End Get
     End Property
 End Class
+
+End Namespace

@@ -63,7 +63,14 @@ Partial Public Class SetupForm
 
         ' Deleted users are left out, and the most used users come first, then the rest by name.
         ' The dataset is released in Dispose.
-        dsUsers = dbReplication.ExecuteDataset("SELECT * FROM users WHERE Deleted=0 ORDER BY IsVeryUsed DESC, Name", "users")
+        Try
+            dsUsers = dbReplication.ExecuteDataset("SELECT * FROM users WHERE Deleted=0 ORDER BY IsVeryUsed DESC, Name", "users")
+        Catch ex As DatabaseConnectionException
+            ' With no database yet, only the program's and the database's settings are listed, so
+            ' that a database can be chosen or made.
+            dsUsers = New DataSet()
+            dsUsers.Tables.Add("users")
+        End Try
         FillOptionsTreeView()
 
         ' Only direct children of top-level MIGroupBox controls are hooked; controls nested

@@ -14,7 +14,7 @@ Partial Public Class SetupForm
     Private currentGlobalSettings As TGlobalSettings
     Private m_restrictedMode As Boolean
     ' current user's (widh fields "Use limited setup" checked) system theme.
-    Private m_themes As ArrayList
+    Private m_themes As New ArrayList
 
     Private m_dbperm As TDBAccessType
     ''' <summary>

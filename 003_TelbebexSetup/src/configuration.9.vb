@@ -41,9 +41,13 @@ Partial Public Class Configuration
     Public Enum TNumericPrecision As Byte
         Standard
         NoDigits ''Без цифри след десетичната запетая.
+        One = NoDigits
         OneDigit ''Една цифра след десетичната запетая.
+        Two = OneDigit
         TwoDigits ''два цифра след десетичната запетая.
+        Tree = TwoDigits
         ThreeDigits ''три следи след десетичната запетая.
+        Four = ThreeDigits
         FourDigits ''4-дубоко пресмятане
         FiveDigits ''5-дубоко пресмятане
         SixDigits ''6-дубоко пресмятане
@@ -107,6 +111,7 @@ Partial Public Class Configuration
     Public Enum TStandartPrint As Byte
         Always
         Confirmation
+        Ask = Confirmation
         Never
     End Enum
 #End Region
@@ -201,6 +206,7 @@ Partial Public Class Configuration
         NoLotsAveragePrice
         NoLotsLastPrice
         LotsFIFO
+        Dividable_Lot = LotsFIFO
         LotsLIFO
         LotsChoise
         LotsFEFO
@@ -351,14 +357,20 @@ Partial Public Class Configuration
     Public Enum EnumLockModes
         Disabled
         Today
+        CurrentDay = Today
         Yesterday
+        Day = Yesterday
         ThreeDays
         FiveDays
         SevenDays
         FifteenDays
+        TwoWeeks = FifteenDays
         ThisWeek
+        CurrentWeek = ThisWeek
         ThisMonth
+        Month = ThisMonth
         ThisYear
+        Year = ThisYear
     End Enum
 
     ''' <summary>
@@ -377,6 +389,7 @@ Partial Public Class Configuration
     Public Enum TConfigurationLevel As Byte
         Program
         Database
+        Local = Database
         User
     End Enum
 

@@ -1,4 +1,7 @@
+Imports Telbebex.Common
+Imports Telbebex.Data
 Imports Telbebex.Resources
+Imports Telbebex.Setup
 
 ''' <summary>
 ''' The main MDI window: the menu that opens each screen, and the status bar with the progress
@@ -7,11 +10,16 @@ Imports Telbebex.Resources
 Public Class MainForm
     Inherits Form
 
-    Friend mnuMain As New MenuStrip
+    Friend mnuMain As New MainMenu
+    Friend WithEvents mnuEdit As New MenuItem With {.Name = "mnuEdit"}
+    Friend WithEvents mnuTools As New MenuItem With {.Name = "mnuTools"}
+    Friend WithEvents mnuToolsSetup As New MenuItem With {.Name = "mnuToolsSetup"}
     Friend stsMain As New StatusStrip
     Friend lblStatus As New ToolStripStatusLabel
     Friend lblTempStatus As New ToolStripStatusLabel
     Friend pbPercent As New ToolStripProgressBar
+    Private m_databaseStatus As String = String.Empty
+    Private m_scanner As IO.Ports.SerialPort
 
     Public Sub New()
         Name = "MainForm"
@@ -25,11 +33,78 @@ Public Class MainForm
         pbPercent.Name = "pbPercent"
         pbPercent.Visible = False
         stsMain.Items.AddRange(New ToolStripItem() {lblStatus, lblTempStatus, pbPercent})
-        mnuMain.Name = "mnuMain"
+        mnuTools.MenuItems.Add(mnuToolsSetup)
+        mnuMain.MenuItems.AddRange(New MenuItem() {mnuEdit, mnuTools})
+        Menu = mnuMain
         Controls.Add(stsMain)
-        Controls.Add(mnuMain)
-        MainMenuStrip = mnuMain
         Dictionary.ApplyResources(Me)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the application and replication databases the settings name and loads the settings
+    ''' stored in them. When they can't be reached the status bar says so and the window stays
+    ''' open, so that Settings can point at another database or make a new one.
+    ''' </summary>
+    Friend Sub OpenDatabases()
+        Dim cfg As Configuration = Program.Config
+        Try
+            If cfg.DatabaseType = TDBAccessType.Access Then
+                DbApplication = New Database(cfg.DatabasePath)
+                DbReplication = DbApplication
+            Else
+                Dim kind As Database.DatabaseTypes = If(cfg.DatabaseType = TDBAccessType.MySQL, Database.DatabaseTypes.MySQL, Database.DatabaseTypes.MSSQL)
+                DbApplication = New Database(cfg.ServerName, cfg.UserName, cfg.UserPassword, cfg.DatabaseName, kind)
+                DbReplication = New Database(If(cfg.ReplicationServerName = String.Empty, cfg.ServerName, cfg.ReplicationServerName), _
+                                             cfg.UserName, cfg.UserPassword, cfg.DatabaseName, kind)
+            End If
+            DbApplication.ExecuteScalar("SELECT COUNT(*) FROM users")
+            DbReplication.ExecuteScalar("SELECT COUNT(*) FROM users")
+            cfg.Load(DbApplication)
+            m_databaseStatus = String.Format(Dictionary.GetResource("strDatabaseOpened"), If(cfg.DatabaseType = TDBAccessType.Access, cfg.DatabasePath, cfg.DatabaseName))
+            SetStatus(m_databaseStatus)
+            SetTempStatus(String.Empty)
+        Catch ex As Exception
+            m_databaseStatus = String.Empty
+            SetStatus(m_databaseStatus)
+            SetTempStatusWithColor(String.Format(Dictionary.GetResource("strDatabaseNotOpened"), ex.Message), Color.Red)
+        End Try
+    End Sub
+
+    Private Sub mnuToolsSetup_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToolsSetup.Click
+        Dim level As Integer = UserLevel.Owner
+        Try
+            level = CInt(DbApplication.ExecuteScalar("SELECT UserLevel FROM users WHERE ID = ?", Program.Config.ActiveUserID))
+        Catch ex As Exception
+        End Try
+        Using frm As New SetupForm(Program.Config, DbApplication, DbReplication, If(level >= UserLevel.Admin, "0005", "0001"), level)
+            frm.ShowDialog(Me)
+            SetStatus(m_databaseStatus)
+            If frm.FormResult = SaveDialogResult.DatabaseChanged Then
+                OpenDatabases()
+            ElseIf frm.FormResult = SaveDialogResult.Saved Then
+                Program.ApplyConfig()
+            End If
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Opens the barcode scanner's serial port; what it reads is typed into the focused control,
+    ''' as a keyboard scanner's would be.
+    ''' </summary>
+    Public Sub OpenComPort(ByVal name As String)
+        If m_scanner IsNot Nothing Then m_scanner.Close()
+        m_scanner = Nothing
+        If Not IO.Ports.SerialPort.GetPortNames().Contains(name) Then Exit Sub
+        Try
+            m_scanner = New IO.Ports.SerialPort(name)
+            AddHandler m_scanner.DataReceived, Sub(sender As Object, e As IO.Ports.SerialDataReceivedEventArgs)
+                                                   Dim data As String = CType(sender, IO.Ports.SerialPort).ReadExisting()
+                                                   OnWindowThread(Sub() SendKeys.Send(data))
+                                               End Sub
+            m_scanner.Open()
+        Catch ex As Exception
+            SetTempStatusWithColor(ex.Message, Color.Red)
+        End Try
     End Sub
 
     ''' <summary>
