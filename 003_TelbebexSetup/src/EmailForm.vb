@@ -56,6 +56,12 @@ Public Class EmailForm
         tbSMTPServerHost.DataBindings.Add("Enabled", m_BindingSource, "IsEmailValid", False, DataSourceUpdateMode.OnPropertyChanged, True)
         tbSMTPServerPort.DataBindings.Add("Enabled", m_BindingSource, "IsEmailValid", False, DataSourceUpdateMode.OnPropertyChanged, True)
         chbSSL.DataBindings.Add("Enabled", m_BindingSource, "IsEmailValid", False, DataSourceUpdateMode.OnPropertyChanged, True)
+        ' Mono's BindingSource raises no ListChanged when a control writes a property of the bound
+        ' object, so the OK state is checked again after each of these writes.
+        For Each ctrl As Control In New Control() {tbEmailPassword, tbSMTPServerHost, tbSMTPServerPort}
+            AddHandler ctrl.TextChanged, Sub() emailBindingSource_ListChanged(ctrl, Nothing)
+        Next
+        AddHandler chbSSL.CheckedChanged, Sub() emailBindingSource_ListChanged(chbSSL, Nothing)
 
         EmailErrorProvider.SetIconAlignment(tbEmail, ErrorIconAlignment.MiddleRight)
         EmailErrorProvider.SetIconPadding(tbEmail, 2)
