@@ -332,18 +332,26 @@ Partial Public Class SetupForm
     End Sub
 
     ''' <summary>
-    ''' Makes a database of the name in the name box on the server of the Database page, with the
-    ''' country's VAT groups and currency, and points the settings at it.
+    ''' Makes a database of the name in the name box on the server of the Database page (or the
+    ''' database file of the path box), with the country's VAT groups and currency, and points the
+    ''' settings at it.
     ''' </summary>
     Private Sub btnNewBase_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnNewBase.Click
         Dim newName As String = tbDBName.Text.Trim()
         Try
             Busy(True)
             config.Country = currentGlobalSettings.Country
-            Using dbServer As Database = OpenDatabase(String.Empty)
-                config.CreateServerDatabase(dbServer, currentGlobalSettings.DatabaseType, newName, currentGlobalSettings.UserPassword)
-            End Using
-            currentGlobalSettings.DatabaseName = newName
+            If currentGlobalSettings.DatabaseType = TDBAccessType.Access Then
+                Dim db As Database = config.CreateNewDatabase(New DatabaseInfo With {.DatabaseType = Database.DatabaseTypes.Access, _
+                                                                                     .DatabaseName = currentGlobalSettings.DatabasePath})
+                If db Is Nothing Then Exit Sub
+                config.SetVATGroupsByCountry_MSAccess(db)
+            Else
+                Using dbServer As Database = OpenDatabase(String.Empty)
+                    config.CreateServerDatabase(dbServer, currentGlobalSettings.DatabaseType, newName, currentGlobalSettings.UserPassword)
+                End Using
+                currentGlobalSettings.DatabaseName = newName
+            End If
             SaveSettings()
             m_result = SaveDialogResult.DatabaseChanged
             btnApplySelected.Enabled = False
