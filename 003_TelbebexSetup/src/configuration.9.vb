@@ -17,8 +17,19 @@ Partial Public Class Configuration
     ''' </summary>
     Public Enum CheckMatching As Byte
         Confirmation
+        Show = Confirmation
+        Ask = Confirmation
+        CheckMatchingOn = Confirmation
         Always
+        AutoCheck = Always
+        Prevent = Always
+        Disabled = Always
+        CheckMatchingSave = Always
         Never
+        Allow = Never
+        DontCheck = Never
+        Enabled = Never
+        CheckMatchingOff = Never
     End Enum
 
     ''' <summary>
@@ -113,6 +124,7 @@ Partial Public Class Configuration
         Confirmation
         Ask = Confirmation
         Never
+        OldVersion
     End Enum
 #End Region
 
@@ -384,6 +396,8 @@ Partial Public Class Configuration
         Barcode = 16
         Catalog = 32
         [Note] = 64
+        Country = 2
+        Weight = 4
     End Enum
 
     Public Enum TConfigurationLevel As Byte

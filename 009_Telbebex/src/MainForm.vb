@@ -12,6 +12,7 @@ Public Class MainForm
 
     Friend mnuMain As New MainMenu
     Friend WithEvents mnuEdit As New MenuItem With {.Name = "mnuEdit"}
+    Friend WithEvents mnuEditGoods As New MenuItem With {.Name = "mnuEditGoods"}
     Friend WithEvents mnuTools As New MenuItem With {.Name = "mnuTools"}
     Friend WithEvents mnuToolsSetup As New MenuItem With {.Name = "mnuToolsSetup"}
     Friend stsMain As New StatusStrip
@@ -33,6 +34,7 @@ Public Class MainForm
         pbPercent.Name = "pbPercent"
         pbPercent.Visible = False
         stsMain.Items.AddRange(New ToolStripItem() {lblStatus, lblTempStatus, pbPercent})
+        mnuEdit.MenuItems.Add(mnuEditGoods)
         mnuTools.MenuItems.Add(mnuToolsSetup)
         mnuMain.MenuItems.AddRange(New MenuItem() {mnuEdit, mnuTools})
         Menu = mnuMain
@@ -67,6 +69,19 @@ Public Class MainForm
             m_databaseStatus = String.Empty
             SetStatus(m_databaseStatus)
             SetTempStatusWithColor(String.Format(Dictionary.GetResource("strDatabaseNotOpened"), ex.Message), Color.Red)
+        End Try
+    End Sub
+
+    Private Sub mnuEditGoods_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuEditGoods.Click
+        Try
+            Using goods As New Nomenclatures.Goods(DbApplication, DbReplication, Program.Config)
+                goods.Load()
+                Using frm As New Nomenclatures.GoodsForm(goods, True, False)
+                    frm.ShowDialog(Me)
+                End Using
+            End Using
+        Catch ex As Exception
+            ErrorReport.ShowError(ex, "MainForm.mnuEditGoods_Click")
         End Try
     End Sub
 

@@ -108,6 +108,8 @@ Public Class Database
             csb.CharacterSet = "utf8mb4"
             csb.AllowUserVariables = True
             csb.ConvertZeroDateTime = True
+            ' The flags are read back as numbers, as the program writes and compares them (0, 1, -1).
+            csb.TreatTinyAsBoolean = False
             csb.Pooling = False
             m_connection = New MySqlConnection(csb.ConnectionString)
         End If

@@ -2,10 +2,16 @@ Imports System.Text
 
 ''' <summary>
 ''' Rewrites the SQL Server forms that the program's SQL uses and MySQL lacks: [name] quoting,
-''' N'text', SELECT TOP n, ISNULL(a, b), IIF, GETDATE(), LEN and WITH (NOLOCK). Text inside
-''' quotes is left as it is.
+''' N'text', SELECT TOP n, ISNULL(a, b), IIF, GETDATE(), LEN, IsNumeric(x), CAST(x AS float) (a
+''' double there) and WITH (NOLOCK). Text inside quotes is left as it is.
 ''' </summary>
 Friend Class SqlDialect
+
+    ''' <summary>
+    ''' Marks the parenthesis of an IsNumeric call, which closes as a REGEXP test of a number.
+    ''' </summary>
+    Private Const IsNumericMark As String = "IsNumeric"
+    Private Const NumberPattern As String = "'^[[:space:]]*[-+]?([0-9]+[.]?[0-9]*|[.][0-9]+)([eE][-+]?[0-9]+)?[[:space:]]*$'"
 
     Private Enum TokenKind
         Text
@@ -30,6 +36,7 @@ Friend Class SqlDialect
         Dim output As New StringBuilder
         Dim limits As New Stack(Of String)
         limits.Push(Nothing)
+        Dim isNumericCall As Boolean = False
         Dim i As Integer = 0
         While i < tokens.Count
             Dim t As Token = tokens(i)
@@ -63,6 +70,11 @@ Friend Class SqlDialect
                     output.Append("NOW")
                 ElseIf isCall AndAlso word = "LEN" Then
                     output.Append("CHAR_LENGTH")
+                ElseIf isCall AndAlso word = "ISNUMERIC" Then
+                    output.Append("(")
+                    isNumericCall = True
+                ElseIf word = "FLOAT" AndAlso output.ToString().TrimEnd().ToUpperInvariant().EndsWith(" AS") Then
+                    output.Append("DOUBLE")
                 ElseIf word = "WITH" AndAlso isCall AndAlso nextIndex + 2 < tokens.Count AndAlso _
                         tokens(nextIndex + 1).Value.ToUpperInvariant() = "NOLOCK" AndAlso tokens(nextIndex + 2).Value = ")" Then
                     i = nextIndex + 3
@@ -71,11 +83,17 @@ Friend Class SqlDialect
                     output.Append(t.Value)
                 End If
             ElseIf t.Kind = TokenKind.Symbol AndAlso t.Value = "(" Then
-                limits.Push(Nothing)
+                limits.Push(If(isNumericCall, IsNumericMark, Nothing))
+                isNumericCall = False
                 output.Append(t.Value)
             ElseIf t.Kind = TokenKind.Symbol AndAlso t.Value = ")" AndAlso limits.Count > 1 Then
-                AppendLimit(output, limits.Pop())
-                output.Append(t.Value)
+                Dim limit As String = limits.Pop()
+                If limit Is IsNumericMark Then
+                    output.Append(") REGEXP ").Append(NumberPattern).Append(")")
+                Else
+                    AppendLimit(output, limit)
+                    output.Append(t.Value)
+                End If
             ElseIf t.Kind = TokenKind.Symbol AndAlso t.Value = ";" AndAlso limits.Count = 1 Then
                 AppendLimit(output, limits.Pop())
                 limits.Push(Nothing)

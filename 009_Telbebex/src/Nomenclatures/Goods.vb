@@ -2172,7 +2172,7 @@ Public Class Goods
                 End Select
 
             ElseIf Config.GoodDuplicateBarcode = Setup.Configuration.CheckMatching.AutoCheck Then
-                Delegates.SetMDITempStatusWithColor.Invoke(Resources.Dictionary.GetResource("strErrDuplicateBarcode"), Color.Red)
+                SetMDITempStatusWithColor.Invoke(Resources.Dictionary.GetResource("strErrDuplicateBarcode"), Color.Red)
 
                 If tabNomenclatures IsNot Nothing Then
                     tabNomenclatures.SelectedIndex = 0
@@ -2227,7 +2227,7 @@ Public Class Goods
                 End Select
 
             ElseIf Config.GoodDuplicateBarcode = Setup.Configuration.CheckMatching.AutoCheck Then
-                Delegates.SetMDITempStatusWithColor.Invoke(Resources.Dictionary.GetResource("strErrDuplicateBarcode"), Color.Red)
+                SetMDITempStatusWithColor.Invoke(Resources.Dictionary.GetResource("strErrDuplicateBarcode"), Color.Red)
 
                 If tabNomenclatures IsNot Nothing Then
                     tabNomenclatures.SelectedIndex = 0
@@ -2277,7 +2277,7 @@ Public Class Goods
                 End Select
 
             ElseIf Config.GoodDuplicateBarcode = Setup.Configuration.CheckMatching.AutoCheck Then
-                Delegates.SetMDITempStatusWithColor.Invoke(Resources.Dictionary.GetResource("strErrDuplicateBarcode"), Color.Red)
+                SetMDITempStatusWithColor.Invoke(Resources.Dictionary.GetResource("strErrDuplicateBarcode"), Color.Red)
 
                 If tabNomenclatures IsNot Nothing Then
                     tabNomenclatures.SelectedIndex = 0

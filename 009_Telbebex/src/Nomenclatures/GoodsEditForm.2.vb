@@ -329,7 +329,7 @@ Partial Public Class GoodsEditForm
                             Return False
                     End Select
                 ElseIf m_Good.Config.GoodDuplicateCode = Setup.Configuration.CheckMatching.CheckMatchingSave Then
-                    Delegates.SetMDITempStatusWithColor(GetResource("strErrDuplicateCodeItem"), Drawing.Color.Red)
+                    SetMDITempStatusWithColor(GetResource("strErrDuplicateCodeItem"), Drawing.Color.Red)
                     Me.tabNomenclatures.SelectedIndex = 0
                     Me.tbCode.SelectAll()
                     Me.tbCode.Focus()
@@ -386,7 +386,7 @@ Partial Public Class GoodsEditForm
                 End Select
 
             ElseIf m_Good.Config.GoodDuplicateName = Setup.Configuration.CheckMatching.CheckMatchingSave Then
-                Delegates.SetMDITempStatusWithColor(GetResource("strErrDuplicateNameItem"), Drawing.Color.Red)
+                SetMDITempStatusWithColor(GetResource("strErrDuplicateNameItem"), Drawing.Color.Red)
                 Me.tabNomenclatures.SelectedIndex = 0
                 Me.tbName.SelectAll()
                 Me.tbName.Focus()

@@ -37,7 +37,7 @@ Partial Public Class GoodsEditForm
         gd.Measure1 = cbMeasure1.Text.TrimEnd()
         gd.Measure2 = cbMeasure2.Text.TrimEnd()
         ' New goods always start with a purchase price of zero; edits keep the stored one.
-        If Action = FormAction.NewForm Then
+        If Action = ActionType.Add Then
             gd.PriceIn = 0
         End If
         ' Empty price boxes become "0" so that each price is stored as zero rather than converted
@@ -150,7 +150,7 @@ Partial Public Class GoodsEditForm
             If (tabNomenclatures.Contains(GetGroupsTabPage())) Then
                 gd.GroupID = m_Groups.GetGroupID(trvGroups.SelectedNode.Tag.ToString)
             Else
-                If Action = FormAction.NewForm Then
+                If Action = ActionType.Add Then
                     gd.GroupID = -1 'no group
                     gd.IsRecipe = False
                 End If

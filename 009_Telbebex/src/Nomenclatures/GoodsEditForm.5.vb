@@ -94,7 +94,7 @@ Partial Public Class GoodsEditForm
                     Return False
                 End If
             ElseIf m_Good.Config.GoodDuplicateCatalog = Configuration.CheckMatching.Disabled Then
-                Delegates.SetMDITempStatusWithColor(Dictionary.GetResource("strErrDuplicateCatalog"), Color.Red)
+                SetMDITempStatusWithColor(Dictionary.GetResource("strErrDuplicateCatalog"), Color.Red)
                 tabNomenclatures.SelectedIndex = 0
                 tbCatalog1.SelectAll()
                 tbCatalog1.Focus()
@@ -124,7 +124,7 @@ Partial Public Class GoodsEditForm
                     Return False
                 End If
             ElseIf m_Good.Config.GoodDuplicateCatalog = Configuration.CheckMatching.Disabled Then
-                Delegates.SetMDITempStatusWithColor(Dictionary.GetResource("strErrDuplicateCatalog"), Color.Red)
+                SetMDITempStatusWithColor(Dictionary.GetResource("strErrDuplicateCatalog"), Color.Red)
                 tabNomenclatures.SelectedIndex = 0
                 tbCatalog2.SelectAll()
                 tbCatalog2.Focus()
@@ -153,7 +153,7 @@ Partial Public Class GoodsEditForm
                     Return False
                 End If
             ElseIf m_Good.Config.GoodDuplicateCatalog = Configuration.CheckMatching.Disabled Then
-                Delegates.SetMDITempStatusWithColor(Dictionary.GetResource("strErrDuplicateCatalog"), Color.Red)
+                SetMDITempStatusWithColor(Dictionary.GetResource("strErrDuplicateCatalog"), Color.Red)
                 tabNomenclatures.SelectedIndex = 0
                 tbCatalog3.Focus()
                 tbCatalog3.Select(tbCatalog3.Text.IndexOf(strMatching), strMatching.Length)
@@ -171,7 +171,7 @@ Partial Public Class GoodsEditForm
             Dim chbQuickPrint As New MICheckBox
             chbQuickPrint.AutoSize = True
 
-            If Action = TAction.saEdit Then
+            If Action = ActionType.Edit Then
 
                 Using bar As New Barcodes(m_Good, tbCode.Text)
                     bar.GenerateEANBarcode(tbBarcode1, False)
@@ -180,7 +180,7 @@ Partial Public Class GoodsEditForm
                 tbBarcode1.Text = tbBarcode1.Text.TrimEnd
                 ' In this mode Catalog1 is overwritten with the scale quantity taken from the sale
                 ' price each time an item is edited.
-                tbCatalog1.Text = Delegates.GetScaleQtty(m_Good.Good.PriceOut)
+                tbCatalog1.Text = GetScaleQtty(m_Good.Good.PriceOut)
 
             End If
 
@@ -251,7 +251,7 @@ Partial Public Class GoodsEditForm
         Handles tabNomenclatures.Selected
         ' isLoaded ignores tab selections raised while the form is still loading. The tooltip job
         ' never runs when the command line contains "mirkas".
-        If isLoaded AndAlso Action = TAction.saEdit AndAlso m_Good.ShowGroups AndAlso e.TabPage.Name = "tbpBasic" _
+        If isLoaded AndAlso Action = ActionType.Edit AndAlso m_Good.ShowGroups AndAlso e.TabPage.Name = "tbpBasic" _
             AndAlso Not Command.ToLowerInvariant.Contains("mirkas") Then
             SetCodeToolTipDelegate.BeginInvoke(Nothing, Nothing)
         End If
@@ -297,7 +297,7 @@ Partial Public Class GoodsEditForm
 
     Private Sub chbAutoGenerate_CheckedChanged(sender As Object, e As EventArgs) _
         Handles chbAutoGenerate.CheckedChanged
-        If Action = TAction.saEdit Then
+        If Action = ActionType.Edit Then
             If chbAutoGenerate.Checked Then
 
                 ' The new code is the current maximum plus one, so 1045 gives 1046. Unchecking
@@ -423,7 +423,7 @@ Partial Public Class GoodsEditForm
         ' Ctrl+F in any catalog box replaces its text with the scale quantity from the sale price,
         ' and only for Croatia.
         If e.Control AndAlso e.KeyCode = Keys.F AndAlso m_Good.Config.Country = Common.CommonModule.TCountry.cCroatia Then
-            CType(sender, MITextBox).Text = Delegates.GetScaleQtty(m_Good.Good.PriceOut)
+            CType(sender, MITextBox).Text = GetScaleQtty(m_Good.Good.PriceOut)
         End If
     End Sub
 

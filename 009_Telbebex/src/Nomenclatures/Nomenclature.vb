@@ -333,7 +333,7 @@ Namespace Nomenclatures
             Return True
         End Function
 
-        Private Sub INomenclature_DeleteInternal() Implements INomenclature.DeleteInternal
+        Protected Sub DeleteInternal() Implements INomenclature.DeleteInternal
             ' Rows.Find needs a primary key on the table's ID column. The row is located by
             ' NomenclatureID.
             Dim row As DataRow = dsNomenclature.Tables(TableName).Rows.Find(NomenclatureID)

@@ -834,7 +834,7 @@ Public Class NomenclaturesForm
       ' as an ANSI character (Chr), elsewhere as UTF-16 (ChrW).
       If m.Msg = &H102 Then
          Dim tmpOSver As OSVersion = GetOSVersion()
-         If tmpOSver = OSVersion.Windows98 OrElse tmpOSver = OSVersion.WindowsME OrElse tmpOSver = OSVersion.NT4 Then
+         If tmpOSver = OSVersion.Windows98 OrElse tmpOSver = OSVersion.WindowsME OrElse tmpOSver = OSVersion.WindowsNT4 Then
             m_Char = Chr(CInt(m.WParam))
          Else
             m_Char = ChrW(CInt(m.WParam))
