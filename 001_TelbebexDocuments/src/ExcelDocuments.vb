@@ -25,12 +25,13 @@ Public Sub New(ByVal filePath As String, Optional ByVal printAndSendEmail As Pri
             currentCulture = Thread.CurrentThread.CurrentCulture
             Thread.CurrentThread.CurrentCulture = CultureInfo.CreateSpecificCulture("en-US")
             Try
-                ' GetActiveObject throws COMException when no Excel is running, and a new
+                ' GetActiveObject throws COMException when no Excel is running (Mono, which
+                ' keeps no running objects, throws NotImplementedException), and a new
                 ' instance is started instead. The instance found here may be one the user
                 ' opened, and Dispose quits it either way.
                 m_xlsApp = CType(System.Runtime.InteropServices.Marshal.GetActiveObject("Excel.Application"), _
                     Microsoft.Office.Interop.Excel.Application)
-            Catch ex As System.Runtime.InteropServices.COMException
+            Catch ex As Exception When TypeOf ex Is System.Runtime.InteropServices.COMException OrElse TypeOf ex Is NotImplementedException
                 m_xlsApp = New Microsoft.Office.Interop.Excel.Application
             End Try
             ' Preview keeps Excel hidden, Print leaves visibility as it is, and every other

@@ -17,15 +17,18 @@ Partial Public Class Configuration
     ''' </summary>
     Public Enum CheckMatching As Byte
         Confirmation
+        No = Confirmation
         Show = Confirmation
         Ask = Confirmation
         CheckMatchingOn = Confirmation
         Always
+        Bar = Always
         AutoCheck = Always
         Prevent = Always
         Disabled = Always
         CheckMatchingSave = Always
         Never
+        Yes = Never
         Allow = Never
         DontCheck = Never
         Enabled = Never
@@ -110,6 +113,7 @@ Partial Public Class Configuration
         ''' ByInPrices is 0 and ByOutPrices is 1.
         ''' </summary>
         ByInPrices
+        DeliveryPrice = ByInPrices
         ByOutPrices
     End Enum
 
@@ -246,7 +250,9 @@ Partial Public Class Configuration
 
     Public Enum TDiscountMethod As Byte
         Standart
+        Standard = Standart
         Alternative
+        ForReceipt = Alternative
     End Enum
 End Class
 

@@ -569,8 +569,8 @@ Public Module CommonModule
         PrintAndSendEmail
         PrintAndSend = PrintAndSendEmail
         None
-        DontPrintAndDontSendEmail = None
         Preview
+        DontPrintAndDontSendEmail
     End Enum
 
     Public Function GetCultureName(ByVal language As TLanguage, Optional ByVal shortName As Boolean = False) As String
@@ -1168,7 +1168,9 @@ Public Module CommonModule
 
     Public Enum ReportResultViewType
         GridView
+        DataAndChart = GridView
         CrystalView
+        Preview = CrystalView
     End Enum
 
     Public Enum ReportType

@@ -13,6 +13,9 @@ Public Class MainForm
     Friend mnuMain As New MainMenu
     Friend WithEvents mnuEdit As New MenuItem With {.Name = "mnuEdit"}
     Friend WithEvents mnuEditGoods As New MenuItem With {.Name = "mnuEditGoods"}
+    Friend WithEvents mnuEditUsers As New MenuItem With {.Name = "mnuEditUsers"}
+    Friend WithEvents mnuEditCurrencies As New MenuItem With {.Name = "mnuEditCurrencies"}
+    Friend WithEvents mnuEditVATGroups As New MenuItem With {.Name = "mnuEditVATGroups"}
     Friend WithEvents mnuTools As New MenuItem With {.Name = "mnuTools"}
     Friend WithEvents mnuToolsSetup As New MenuItem With {.Name = "mnuToolsSetup"}
     Friend stsMain As New StatusStrip
@@ -34,7 +37,7 @@ Public Class MainForm
         pbPercent.Name = "pbPercent"
         pbPercent.Visible = False
         stsMain.Items.AddRange(New ToolStripItem() {lblStatus, lblTempStatus, pbPercent})
-        mnuEdit.MenuItems.Add(mnuEditGoods)
+        mnuEdit.MenuItems.AddRange(New MenuItem() {mnuEditGoods, mnuEditUsers, mnuEditCurrencies, mnuEditVATGroups})
         mnuTools.MenuItems.Add(mnuToolsSetup)
         mnuMain.MenuItems.AddRange(New MenuItem() {mnuEdit, mnuTools})
         Menu = mnuMain
@@ -82,6 +85,37 @@ Public Class MainForm
             End Using
         Catch ex As Exception
             ErrorReport.ShowError(ex, "MainForm.mnuEditGoods_Click")
+        End Try
+    End Sub
+
+    Private Sub mnuEditUsers_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuEditUsers.Click
+        Dim users As New Nomenclatures.Users(DbApplication, DbReplication, Program.Config)
+        ShowNomenclature(users, Function() New Nomenclatures.UsersForm(users, True, False), "mnuEditUsers")
+    End Sub
+
+    Private Sub mnuEditCurrencies_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuEditCurrencies.Click
+        Dim currencies As New Nomenclatures.Currency(DbApplication, DbReplication, Program.Config)
+        ShowNomenclature(currencies, Function() New Nomenclatures.CurrencyForm(currencies, True, False), "mnuEditCurrencies")
+    End Sub
+
+    Private Sub mnuEditVATGroups_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuEditVATGroups.Click
+        Dim vatGroups As New Nomenclatures.VATGroup(DbApplication, DbReplication, Program.Config)
+        ShowNomenclature(vatGroups, Function() New Nomenclatures.VATGroupForm(vatGroups, True, False), "mnuEditVATGroups")
+    End Sub
+
+    ''' <summary>
+    ''' Loads the nomenclature and shows its list screen, made by newForm, as a dialog.
+    ''' </summary>
+    Private Sub ShowNomenclature(ByVal nomenclature As Nomenclatures.Nomenclature, ByVal newForm As Func(Of Form), ByVal menuName As String)
+        Try
+            Using nomenclature
+                nomenclature.Load()
+                Using frm As Form = newForm()
+                    frm.ShowDialog(Me)
+                End Using
+            End Using
+        Catch ex As Exception
+            ErrorReport.ShowError(ex, "MainForm." & menuName & "_Click")
         End Try
     End Sub
 

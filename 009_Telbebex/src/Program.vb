@@ -19,6 +19,7 @@ Public Module Program
     Public Sub Main()
         Application.EnableVisualStyles()
         Config = New Configuration()
+        statusBarTag = Date.Today
         ApplyLanguage()
 
         MainWindow = New MainForm()

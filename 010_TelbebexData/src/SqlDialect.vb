@@ -3,7 +3,7 @@ Imports System.Text
 ''' <summary>
 ''' Rewrites the SQL Server forms that the program's SQL uses and MySQL lacks: [name] quoting,
 ''' N'text', SELECT TOP n, ISNULL(a, b), IIF, GETDATE(), LEN, IsNumeric(x), CAST(x AS float) (a
-''' double there) and WITH (NOLOCK). Text inside quotes is left as it is.
+''' double there), WITH (NOLOCK) and 'dd.MM.yyyy' dates. Other text inside quotes is left as it is.
 ''' </summary>
 Friend Class SqlDialect
 
@@ -12,6 +12,11 @@ Friend Class SqlDialect
     ''' </summary>
     Private Const IsNumericMark As String = "IsNumeric"
     Private Const NumberPattern As String = "'^[[:space:]]*[-+]?([0-9]+[.]?[0-9]*|[.][0-9]+)([eE][-+]?[0-9]+)?[[:space:]]*$'"
+    ''' <summary>
+    ''' A 'dd.MM.yyyy' date literal, which SQL Server (dateformat dmy) takes for a date and MySQL
+    ''' refuses; it is written 'yyyy-MM-dd'.
+    ''' </summary>
+    Private Shared ReadOnly DayMonthYear As New RegularExpressions.Regex("^'(\d{2})\.(\d{2})\.(\d{4})'$")
 
     Private Enum TokenKind
         Text
@@ -68,6 +73,9 @@ Friend Class SqlDialect
                     output.Append("IF")
                 ElseIf isCall AndAlso word = "GETDATE" Then
                     output.Append("NOW")
+                ElseIf isCall AndAlso word = "CONVERT" AndAlso CountArguments(tokens, nextIndex) = 3 Then
+                    ConvertToDateFormat(tokens, nextIndex)
+                    output.Append("DATE_FORMAT")
                 ElseIf isCall AndAlso word = "LEN" Then
                     output.Append("CHAR_LENGTH")
                 ElseIf isCall AndAlso word = "ISNUMERIC" Then
@@ -82,6 +90,8 @@ Friend Class SqlDialect
                 Else
                     output.Append(t.Value)
                 End If
+            ElseIf t.Kind = TokenKind.Text AndAlso DayMonthYear.IsMatch(t.Value) Then
+                output.Append(DayMonthYear.Replace(t.Value, "'$3-$2-$1'"))
             ElseIf t.Kind = TokenKind.Symbol AndAlso t.Value = "(" Then
                 limits.Push(If(isNumericCall, IsNumericMark, Nothing))
                 isNumericCall = False
@@ -106,6 +116,26 @@ Friend Class SqlDialect
         AppendLimit(output, limits.Pop())
         Return output.ToString()
     End Function
+
+    ''' <summary>
+    ''' CONVERT(char, date, 104) and its style 101 become DATE_FORMAT(date, '%d.%m.%Y') and
+    ''' DATE_FORMAT(date, '%m/%d/%Y'): the type and its comma go, the style becomes the format.
+    ''' </summary>
+    Private Shared Sub ConvertToDateFormat(ByVal tokens As List(Of Token), ByVal openIndex As Integer)
+        Dim depth As Integer = 0
+        Dim commas As New List(Of Integer)
+        Dim close As Integer
+        For close = openIndex To tokens.Count - 1
+            If tokens(close).Value = "(" Then depth += 1
+            If tokens(close).Value = ")" Then depth -= 1
+            If depth = 1 AndAlso tokens(close).Value = "," Then commas.Add(close)
+            If depth = 0 Then Exit For
+        Next
+        Dim style As String = tokens(SkipSpace(tokens, commas(1) + 1)).Value
+        tokens.RemoveRange(commas(1) + 1, close - commas(1) - 1)
+        tokens.Insert(commas(1) + 1, New Token(TokenKind.Text, If(style = "101", " '%m/%d/%Y'", " '%d.%m.%Y'")))
+        tokens.RemoveRange(openIndex + 1, commas(0) - openIndex)
+    End Sub
 
     Private Shared Sub AppendLimit(ByVal output As StringBuilder, ByVal count As String)
         If count Is Nothing Then Exit Sub

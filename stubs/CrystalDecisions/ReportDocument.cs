@@ -1,6 +1,8 @@
 // Stand-in for the Crystal Reports runtime, which is a report renderer that can't be had here.
 // It keeps the report path, the data source and the parameters it is given, and prints or
 // exports them as plain text, so the program's print code runs and its data can be read back.
+using System;
+using System.Collections;
 using System.Collections.Generic;
 using System.Data;
 using System.IO;
@@ -12,20 +14,79 @@ namespace CrystalDecisions.Shared
     public enum ExportFormatType { NoFormat, CrystalReport, RichText, WordForWindows, Excel, PortableDocFormat, HTML32, HTML40, ExcelRecord, Text }
 
     public enum RoundingFormat { NoRounding, RoundToMillion, RoundToHundredThousand, RoundToTenThousand, RoundToThousand, RoundToHundred, RoundToTen, RoundToUnit, RoundToTenth, RoundToHundredth, RoundToThousandth, RoundToTenThousandth, RoundToHundredThousandth, RoundToMillionth }
+
+    public class ParameterFields : List<ParameterField> { }
+
+    public class ParameterField
+    {
+        public string Name { get; set; }
+    }
 }
 
 namespace CrystalDecisions.CrystalReports.Engine
 {
-    public class ReportDocument
+    public class ReportObject
+    {
+        public string Name { get; set; }
+    }
+
+    public class TextObject : ReportObject
+    {
+        public string Text { get; set; }
+    }
+
+    public class ReportObjects : List<ReportObject> { }
+
+    public class Section
+    {
+        public string Name { get; set; }
+        public ReportObjects ReportObjects { get; } = new ReportObjects();
+    }
+
+    public class Sections : List<Section> { }
+
+    public class ReportDefinition
+    {
+        public ReportObjects ReportObjects { get; } = new ReportObjects();
+        public Sections Sections { get; } = new Sections();
+    }
+
+    public class PrintOptions
+    {
+        public string PrinterName { get; set; } = string.Empty;
+    }
+
+    public class SummaryInfo
+    {
+        public string ReportTitle { get; set; } = string.Empty;
+        public string ReportSubject { get; set; } = string.Empty;
+        public string ReportComments { get; set; } = string.Empty;
+        public string ReportAuthor { get; set; } = string.Empty;
+        public string KeywordsInReport { get; set; } = string.Empty;
+    }
+
+    /// <summary>One printed copy: the printer it went to and the report's text.</summary>
+    public class PrintJob
+    {
+        public string PrinterName;
+        public string Text;
+    }
+
+    public class ReportDocument : IDisposable
     {
         public string FileName { get; private set; }
         public object DataSource { get; private set; }
+        public ParameterFields ParameterFields { get; } = new ParameterFields();
+        public ReportDefinition ReportDefinition { get; } = new ReportDefinition();
+        public PrintOptions PrintOptions { get; } = new PrintOptions();
+        public SummaryInfo SummaryInfo { get; } = new SummaryInfo();
 
-        /// <summary>What was printed, one text per copy: for the callers' checks.</summary>
-        public static List<string> PrintedTexts { get; } = new List<string>();
+        /// <summary>What was printed, one job per copy: for the callers' checks.</summary>
+        public static List<PrintJob> Printed { get; } = new List<PrintJob>();
 
         public void Load(string filename)
         {
+            if (!File.Exists(filename)) throw new FileNotFoundException("Load report failed.", filename);
             FileName = filename;
         }
 
@@ -37,8 +98,9 @@ namespace CrystalDecisions.CrystalReports.Engine
         public void PrintToPrinter(int nCopies, bool collated, int startPageN, int endPageN)
         {
             string text = ToText();
-            for (int i = 0; i < nCopies; i++)
-                PrintedTexts.Add(text);
+            lock (Printed)
+                for (int i = 0; i < nCopies; i++)
+                    Printed.Add(new PrintJob { PrinterName = PrintOptions.PrinterName, Text = text });
         }
 
         public Stream ExportToStream(ExportFormatType formatType)
@@ -46,11 +108,17 @@ namespace CrystalDecisions.CrystalReports.Engine
             return new MemoryStream(Encoding.UTF8.GetBytes(ToText()));
         }
 
-        /// <summary>The report file's name, then each table of the data with its rows.</summary>
+        public void Close() { }
+
+        public void Dispose() { }
+
+        /// <summary>The report file's name, its text objects, then each table of the data with its rows.</summary>
         public string ToText()
         {
             StringBuilder sb = new StringBuilder();
             sb.AppendLine(Path.GetFileName(FileName ?? string.Empty));
+            foreach (ReportObject o in ReportDefinition.ReportObjects)
+                if (o is TextObject) sb.AppendLine(((TextObject)o).Text);
             DataSet ds = DataSource as DataSet;
             List<DataTable> tables = new List<DataTable>();
             if (ds != null) foreach (DataTable t in ds.Tables) tables.Add(t);
@@ -62,6 +130,33 @@ namespace CrystalDecisions.CrystalReports.Engine
                     sb.AppendLine(string.Join("\t", row.ItemArray));
             }
             return sb.ToString();
+        }
+    }
+}
+
+namespace CrystalDecisions.Windows.Forms
+{
+    /// <summary>Shows the report's text in place of the rendered pages.</summary>
+    public class CrystalReportViewer : System.Windows.Forms.TextBox
+    {
+        private object m_reportSource;
+
+        public CrystalReportViewer()
+        {
+            Multiline = true;
+            ReadOnly = true;
+            ScrollBars = System.Windows.Forms.ScrollBars.Both;
+        }
+
+        public object ReportSource
+        {
+            get { return m_reportSource; }
+            set
+            {
+                m_reportSource = value;
+                CrystalReports.Engine.ReportDocument doc = value as CrystalReports.Engine.ReportDocument;
+                Text = doc == null ? string.Empty : doc.ToText().Replace("\n", "\r\n");
+            }
         }
     }
 }

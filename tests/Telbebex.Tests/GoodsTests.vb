@@ -37,25 +37,6 @@ Public Class GoodsTests
         Return goods.Good.ID
     End Function
 
-    Private Shared Function Find(Of T As Control)(ByVal frm As Form, ByVal name As String) As T
-        Return CType(frm.Controls.Find(name, True)(0), T)
-    End Function
-
-    ''' <summary>
-    ''' Runs stepAction on the shown form of type T on each timer tick until it answers True; a
-    ''' modal dialog keeps the message loop, and so the timer, going.
-    ''' </summary>
-    Private Shared Sub OnForm(Of T As Form)(ByVal stepAction As Func(Of T, Boolean))
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   Dim frm As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
-                                   If frm Is Nothing Then Exit Sub
-                                   timer.Stop()
-                                   If Not stepAction(frm) Then timer.Start()
-                               End Sub
-        timer.Start()
-    End Sub
-
     Private Shared Sub SelectRow(ByVal grid As DataGridView, ByVal name As String)
         Dim row As DataGridViewRow = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("Name").Value) = name)
         grid.CurrentCell = row.Cells("Name")

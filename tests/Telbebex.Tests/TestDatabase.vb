@@ -64,4 +64,46 @@ Friend Module TestDatabase
         timer.Start()
     End Sub
 
+    Public Function Find(Of T As Control)(ByVal frm As Form, ByVal name As String) As T
+        Return CType(frm.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>
+    ''' Runs stepAction on the shown form of type T on each timer tick until it answers True; a
+    ''' modal dialog keeps the message loop, and so the timer, going.
+    ''' </summary>
+    Public Sub OnForm(Of T As Form)(ByVal stepAction As Func(Of T, Boolean))
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   Dim frm As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                   If frm Is Nothing Then Exit Sub
+                                   timer.Stop()
+                                   If Not stepAction(frm) Then timer.Start()
+                               End Sub
+        timer.Start()
+    End Sub
+
+    ''' <summary>
+    ''' A new database joined to the program as the start joins it.
+    ''' </summary>
+    Public Function StartProgram(ByVal name As String, ByVal country As TCountry, ByRef config As Configuration) As Database
+        config = Create(name, country)
+        Dim db As Database = Open(config)
+        config.Load(db)
+        Program.Config = config
+        Program.DbApplication = db
+        Program.DbReplication = db
+        Serialization.IsSerializationEnabled = False
+        SetMDITempStatusWithColor = Sub(message As String, color As Color)
+                                    End Sub
+        Return db
+    End Function
+
+    ''' <summary>
+    ''' Makes current the grid's row whose bound field holds value.
+    ''' </summary>
+    Public Sub SelectRow(ByVal grid As DataGridView, ByVal field As String, ByVal value As Object)
+        grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CType(r.DataBoundItem, DataRowView)(field).Equals(value)).Cells(0)
+    End Sub
+
 End Module

@@ -93,7 +93,7 @@ Namespace Nomenclatures
                                   MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
             Else
                 'Check if this currency is used in documents.
-                If m_currency.IsUsed <> TDatabase.ReturnValue.OK Then
+                If m_currency.IsUsed <> TDatabase.tdOK Then
                     MIMessageBox.Show(CommonModule.GetResStringWithParams(IsUsedAllert(), _
                                       New String() {dgView.CurrentRow.Cells(m_currency.NameIndex).Value.ToString()}), _
                                       Dictionary.GetResource("strWarning"), _
@@ -582,7 +582,7 @@ Namespace Nomenclatures
             End If
         End Sub
 
-        Private Sub dgView_CurrentCellChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub dgView_CurrentCellChanged(ByVal sender As Object, ByVal e As EventArgs) Handles dgView.CurrentCellChanged
             ' Refreshes the flag each time the current cell moves.
             LoadFlag()
         End Sub

@@ -156,7 +156,7 @@ Namespace Nomenclatures
                 tabNomenclatures.TabPages.Add(tbpGroups)
             End If
             ' The page that was selected may just have been taken off; selecting again shows the first.
-            tabNomenclatures.SelectedIndex = tabNomenclatures.TabCount - 1
+            tabNomenclatures.SelectedIndex = If(tabNomenclatures.TabCount > 1, tabNomenclatures.TabCount - 1, -1)
             tabNomenclatures.SelectedIndex = 0
 
             ' Defaults first, then the remembered state, then the edited record over both.

@@ -1002,6 +1002,15 @@ Public Class NomenclaturesForm
                         Case TNomenclatureContextMenu.ChangeObjectState
                             mnuMain.Text = Dictionary.GetResource("strChangeState")
                             mnuMain.Enabled = UserSecurity.Security.GetControlSetting("mnuEditObjectsbtnEdit") = PermisionType.Access
+                        Case TNomenclatureContextMenu.BindUserToObjects
+                            mnuMain.Text = Dictionary.GetResource("strBindToObject")
+                            mnuMain.Enabled = UserSecurity.Security.GetControlSetting("mnuEditUsersbtnEdit") = PermisionType.Access
+                        Case TNomenclatureContextMenu.BindUserToRegistationObject
+                            mnuMain.Text = Dictionary.GetResource("strChangeRegistrationObject")
+                            mnuMain.Enabled = UserSecurity.Security.GetControlSetting("mnuEditUsersbtnEdit") = PermisionType.Access
+                        Case TNomenclatureContextMenu.ChangeUserStatus
+                            mnuMain.Text = Dictionary.GetResource("strChangeState")
+                            mnuMain.Enabled = UserSecurity.Security.GetControlSetting("mnuEditUsersbtnEdit") = PermisionType.Access
                     End Select
 
                     For Each mnu As ComboItem In root.Value

@@ -83,7 +83,7 @@ Public Class PriceListForm
         End Try
     End Sub
 
-    Private Sub PriceListForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub PriceListForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Serialization.Save("PriceListForm.dat", Me)
     End Sub
 

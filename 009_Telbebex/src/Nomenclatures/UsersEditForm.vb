@@ -128,7 +128,7 @@ Public Class UsersEditForm
         End If
 
         ' Проверка за user level (OWNER, ADMIN)
-        Dim datRows As DataRow() = m_User.NomenclatureDataSet.Tables("users").Select(String.Format("ID = {0}", m_User.ActiveUserID))
+        Dim datRows As DataRow() = m_User.NomenclatureDataSet.Tables("users").Select(String.Format("ID = {0}", m_User.Config.ActiveUserID))
         If datRows.Length > 0 Then
             Dim activeUserLevel As Common.CommonModule.UserLevel = CommonModule.UserLevel.Normal
             activeUserLevel = CType(datRows(0)("UserLevel"), Integer)
@@ -137,7 +137,7 @@ Public Class UsersEditForm
             ' fields locked, but can still edit his own record.
             If activeUserLevel < Common.CommonModule.UserLevel.Owner Then
                 If activeUserLevel <= m_User.User.UserLevel _
-                AndAlso m_User.ActiveUserID <> m_User.User.ID Then
+                AndAlso m_User.Config.ActiveUserID <> m_User.User.ID Then
                     Me.tbPassword.Enabled = False
                     Me.tbConfirmPassword.Enabled = False
                     Me.cbUserLevel.Enabled = False
@@ -267,11 +267,11 @@ Public Class UsersEditForm
                                     MIMessageBox.MIMessageBoxIcon.Exclamation, Dictionary.GetResource("strDontAskMeAgain"), False)
                             If result = MIMessageBox.DialogResult.Yes AndAlso MIMessageBox.CheckBoxChecked Then
                                 m_User.Config.UserDuplicateCode = Configuration.CheckMatching.Yes
-                                m_User.Config.SaveChanges(m_User.dbApp)
+                                m_User.Config.SaveChanges(m_User.DatabaseApplication)
                             ElseIf result = MIMessageBox.DialogResult.No Then
                                 If MIMessageBox.CheckBoxChecked Then
                                     m_User.Config.UserDuplicateCode = Configuration.CheckMatching.Bar
-                                    m_User.Config.SaveChanges(m_User.dbApp)
+                                    m_User.Config.SaveChanges(m_User.DatabaseApplication)
                                 End If
                                 Me.tabNomenclatures.SelectedIndex = 0 ' Tab
                                 Me.tbCode.SelectAll()
@@ -300,11 +300,11 @@ Public Class UsersEditForm
                                                     MIMessageBox.MIMessageBoxIcon.Exclamation, Dictionary.GetResource("strDontAskMeAgain"), False)
                     If result = MIMessageBox.DialogResult.Yes AndAlso MIMessageBox.CheckBoxChecked Then
                         m_User.Config.UserDuplicateName = Configuration.CheckMatching.Yes
-                        m_User.Config.SaveChanges(m_User.dbApp)
+                        m_User.Config.SaveChanges(m_User.DatabaseApplication)
                     ElseIf result = MIMessageBox.DialogResult.No Then
                         If MIMessageBox.CheckBoxChecked Then
                             m_User.Config.UserDuplicateName = Configuration.CheckMatching.Bar
-                            m_User.Config.SaveChanges(m_User.dbApp)
+                            m_User.Config.SaveChanges(m_User.DatabaseApplication)
                         End If
                         Me.tabNomenclatures.SelectedIndex = 0 ' Tab
                         Me.tbName.SelectAll()

@@ -261,7 +261,29 @@ Public Class UsersForm : Inherits NomenclaturesForm
 
 
     Protected Overrides Function GetContextMenu() As System.Collections.Generic.Dictionary(Of TNomenclatureContextMenu, System.Collections.Generic.List(Of Telbebex.Common.ComboItem))
-        Return MyBase.GetContextMenu()
+        Dim menu As Dictionary(Of TNomenclatureContextMenu, List(Of ComboItem)) = MyBase.GetContextMenu()
+        menu.Add(TNomenclatureContextMenu.BindUserToObjects, GetMenuItems("SELECT ID, Name FROM objects ORDER BY IsVeryUsed, Name", "strAll", TNomenclatureContextMenu.BindUserToObjects))
+        menu.Add(TNomenclatureContextMenu.BindUserToRegistationObject, GetMenuItems("SELECT ID, Company FROM registration ORDER BY IsDefault, Company", "strDefault", TNomenclatureContextMenu.BindUserToRegistationObject))
+        Dim states As New List(Of ComboItem)
+        states.Add(New ComboItem(0, Dictionary.GetResource("strStateEnabledUser"), TNomenclatureContextMenu.ChangeUserStatus.ToString()))
+        states.Add(New ComboItem(1, Dictionary.GetResource("strStateFrequentlyUsedUser"), TNomenclatureContextMenu.ChangeUserStatus.ToString()))
+        menu.Add(TNomenclatureContextMenu.ChangeUserStatus, states)
+        Return menu
+    End Function
+
+    ''' <summary>
+    ''' The rows of the query (ID, name) after a first item of ID 0, as the edit form's combos list
+    ''' them.
+    ''' </summary>
+    Private Function GetMenuItems(ByVal sql As String, ByVal firstKey As String, ByVal action As TNomenclatureContextMenu) As List(Of ComboItem)
+        Dim items As New List(Of ComboItem)
+        items.Add(New ComboItem(0, Dictionary.GetResource(firstKey), action.ToString()))
+        Using reader As IDataReader = m_user.DatabaseReplication.ExecuteReader(sql)
+            While reader.Read()
+                items.Add(New ComboItem(CInt(reader(0)), reader(1).ToString(), action.ToString()))
+            End While
+        End Using
+        Return items
     End Function
 
 #End Region
