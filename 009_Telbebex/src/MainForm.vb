@@ -192,4 +192,20 @@ Public Class MainForm
                        End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Prints a report file with the data given (CommonModule.PrintCrystal): in preview when the
+    ''' settings ask for print preview, else straight to the printer.
+    ''' </summary>
+    Public Sub PrintCrystalReport(ByVal filePath As String, ByVal ds As DataSet)
+        Dim report As New CrystalDecisions.CrystalReports.Engine.ReportClass
+        report.Load(filePath)
+        Dim manager As New Nomenclatures.PrintListManager(Program.Config)
+        manager.LoadDocument(report, ds)
+        If Program.Config.PrintPreview Then
+            manager.PreviewDocument(IO.Path.GetFileName(filePath))
+        Else
+            manager.PrintDocument()
+        End If
+    End Sub
+
 End Class

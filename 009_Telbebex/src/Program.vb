@@ -31,6 +31,7 @@ Public Module Program
         GetLanguage = Function() CInt(Config.Language).ToString()
         ApplyConfiguration = AddressOf ApplyConfig
         ComPortOpen = AddressOf MainWindow.OpenComPort
+        PrintCrystal = AddressOf MainWindow.PrintCrystalReport
 
         MainWindow.OpenDatabases()
         MainWindow.OpenComPort(Config.ScannerPort)

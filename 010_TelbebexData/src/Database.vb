@@ -233,10 +233,31 @@ Public Class Database
                         adapter.Fill(ds, tableNames(0))
                     End Using
                 End Using
+                For Each table As DataTable In ds.Tables
+                    BitsAsBooleans(table)
+                Next
             Catch ex As MySqlException
                 Throw Translate(ex)
             End Try
         End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' SQL Server's bit columns are BIT in MySQL, which comes back as a number: they are read as
+    ''' Booleans, as SQL Server gives them.
+    ''' </summary>
+    Private Shared Sub BitsAsBooleans(ByVal table As DataTable)
+        For Each bit As DataColumn In table.Columns.Cast(Of DataColumn)().Where(Function(c) c.DataType Is GetType(ULong)).ToArray()
+            Dim flag As New DataColumn(bit.ColumnName, GetType(Boolean))
+            bit.ColumnName &= "~"
+            table.Columns.Add(flag)
+            For Each row As DataRow In table.Rows
+                row(flag) = If(row.IsNull(bit), CObj(DBNull.Value), CULng(row(bit)) <> 0)
+            Next
+            flag.SetOrdinal(bit.Ordinal)
+            table.Columns.Remove(bit)
+            table.AcceptChanges()
+        Next
     End Sub
 
     ''' <summary>

@@ -3,7 +3,8 @@ Imports System.Text
 ''' <summary>
 ''' Rewrites the SQL Server forms that the program's SQL uses and MySQL lacks: [name] quoting,
 ''' N'text', SELECT TOP n, ISNULL(a, b), IIF, GETDATE(), LEN, IsNumeric(x), CAST(x AS float) (a
-''' double there), WITH (NOLOCK) and 'dd.MM.yyyy' dates. Other text inside quotes is left as it is.
+''' double there), WITH (NOLOCK), 'dd.MM.yyyy' dates (and times), SET DATEFORMAT and ALTER COLUMN with
+''' a type. Other text inside quotes is left as it is.
 ''' </summary>
 Friend Class SqlDialect
 
@@ -13,10 +14,10 @@ Friend Class SqlDialect
     Private Const IsNumericMark As String = "IsNumeric"
     Private Const NumberPattern As String = "'^[[:space:]]*[-+]?([0-9]+[.]?[0-9]*|[.][0-9]+)([eE][-+]?[0-9]+)?[[:space:]]*$'"
     ''' <summary>
-    ''' A 'dd.MM.yyyy' date literal, which SQL Server (dateformat dmy) takes for a date and MySQL
-    ''' refuses; it is written 'yyyy-MM-dd'.
+    ''' A 'dd.MM.yyyy' date literal, with or without its 'HH:mm:ss' time, which SQL Server
+    ''' (dateformat dmy) takes for a date and MySQL refuses; it is written 'yyyy-MM-dd'.
     ''' </summary>
-    Private Shared ReadOnly DayMonthYear As New RegularExpressions.Regex("^'(\d{2})\.(\d{2})\.(\d{4})'$")
+    Private Shared ReadOnly DayMonthYear As New RegularExpressions.Regex("^'(\d{2})\.(\d{2})\.(\d{4})( \d{2}:\d{2}(:\d{2})?)?'$")
 
     Private Enum TokenKind
         Text
@@ -67,6 +68,14 @@ Friend Class SqlDialect
                         tokens.RemoveRange(j, SkipSpace(tokens, k + 1) - j)
                     End If
                     output.Append(t.Value)
+                ElseIf word = "SET" AndAlso nextIndex < tokens.Count AndAlso tokens(nextIndex).Value.ToUpperInvariant() = "DATEFORMAT" Then
+                    ' How SQL Server reads dates; the 'dd.MM.yyyy' dates are rewritten for MySQL instead.
+                    i = SkipSpace(tokens, SkipSpace(tokens, nextIndex + 1) + 1)
+                    Continue While
+                ElseIf word = "ALTER" AndAlso nextIndex < tokens.Count AndAlso tokens(nextIndex).Value.ToUpperInvariant() = "COLUMN" AndAlso _
+                        Not {"SET", "DROP"}.Contains(tokens(SkipSpace(tokens, SkipSpace(tokens, nextIndex + 1) + 1)).Value.ToUpperInvariant()) Then
+                    ' SQL Server changes a column's type with ALTER COLUMN, MySQL with MODIFY COLUMN.
+                    output.Append("MODIFY")
                 ElseIf isCall AndAlso word = "ISNULL" AndAlso CountArguments(tokens, nextIndex) = 2 Then
                     output.Append("IFNULL")
                 ElseIf isCall AndAlso word = "IIF" Then
@@ -91,7 +100,7 @@ Friend Class SqlDialect
                     output.Append(t.Value)
                 End If
             ElseIf t.Kind = TokenKind.Text AndAlso DayMonthYear.IsMatch(t.Value) Then
-                output.Append(DayMonthYear.Replace(t.Value, "'$3-$2-$1'"))
+                output.Append(DayMonthYear.Replace(t.Value, "'$3-$2-$1$4'"))
             ElseIf t.Kind = TokenKind.Symbol AndAlso t.Value = "(" Then
                 limits.Push(If(isNumericCall, IsNumericMark, Nothing))
                 isNumericCall = False

@@ -35,6 +35,29 @@ namespace CrystalDecisions.CrystalReports.Engine
         public string Text { get; set; }
     }
 
+    public class CommonFieldFormat
+    {
+        public bool EnableUseSystemDefaults { get; set; } = true;
+    }
+
+    public class NumericFieldFormat
+    {
+        public int DecimalPlaces { get; set; } = 2;
+        public RoundingFormat RoundingFormat { get; set; } = RoundingFormat.RoundToHundredth;
+    }
+
+    public class FieldFormat
+    {
+        public CommonFieldFormat CommonFormat { get; } = new CommonFieldFormat();
+        public NumericFieldFormat NumericFormat { get; } = new NumericFieldFormat();
+    }
+
+    /// <summary>A field of the report, with the format its numbers are shown in.</summary>
+    public class FieldObject : ReportObject
+    {
+        public FieldFormat FieldFormat { get; } = new FieldFormat();
+    }
+
     public class ReportObjects : List<ReportObject> { }
 
     public class Section
@@ -119,6 +142,9 @@ namespace CrystalDecisions.CrystalReports.Engine
             sb.AppendLine(Path.GetFileName(FileName ?? string.Empty));
             foreach (ReportObject o in ReportDefinition.ReportObjects)
                 if (o is TextObject) sb.AppendLine(((TextObject)o).Text);
+            foreach (Section section in ReportDefinition.Sections)
+                foreach (ReportObject o in section.ReportObjects)
+                    if (o is TextObject) sb.AppendLine(((TextObject)o).Text);
             DataSet ds = DataSource as DataSet;
             List<DataTable> tables = new List<DataTable>();
             if (ds != null) foreach (DataTable t in ds.Tables) tables.Add(t);
@@ -132,6 +158,9 @@ namespace CrystalDecisions.CrystalReports.Engine
             return sb.ToString();
         }
     }
+
+    /// <summary>A report class of its own (a strongly typed report); it is used as any report document.</summary>
+    public class ReportClass : ReportDocument { }
 }
 
 namespace CrystalDecisions.Windows.Forms

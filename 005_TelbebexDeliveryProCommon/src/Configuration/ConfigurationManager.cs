@@ -279,7 +279,7 @@ namespace Telbebex.DeliveryPro.Common.Configuration
         {
             // The value is written exactly as given. Callers must encrypt it first with
             // CryptConfiguration so the file matches what GetConfiguration decrypts.
-            string xml = Serializer.Serialize(value);
+            string xml = Serializer.Serialize<Configuration>(value);
             // WriteAllText does not create missing folders, so the directory is created first.
             if (!Directory.Exists(configDirectory))
             {
@@ -292,7 +292,7 @@ namespace Telbebex.DeliveryPro.Common.Configuration
         public void SaveKitchenAssistantConfiguration(KitchenAssistantConfiguration value)
         {
             // Callers must pass a value already encrypted with CryptKitchenAssistantConfiguration.
-            string xml = Serializer.Serialize(value);
+            string xml = Serializer.Serialize<KitchenAssistantConfiguration>(value);
             if (!Directory.Exists(configDirectory))
             {
                 Directory.CreateDirectory(configDirectory);

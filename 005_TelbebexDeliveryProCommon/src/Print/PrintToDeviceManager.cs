@@ -157,7 +157,7 @@ namespace Telbebex.DeliveryPro.Common.Print
         /// <summary>
         /// Creates a Receipt from an order.
         /// </summary>
-        private Receipt InitKitchenReceipt(Order currentOrder, User user, Models.Object currentObject)
+        private Receipt InitKitchenReceipt(Order currentOrder, User user, Common.Models.Object currentObject)
         {
             Receipt receipt = new Receipt();
 
@@ -221,7 +221,7 @@ namespace Telbebex.DeliveryPro.Common.Print
         /// <summary>
         /// Creates a Receipt from an order.
         /// </summary>
-        private Receipt InitFiscalReceipt(Order currentOrder, User user, Models.Object currentObject)
+        private Receipt InitFiscalReceipt(Order currentOrder, User user, Common.Models.Object currentObject)
         {
             Receipt receipt = new Receipt();
 
@@ -257,7 +257,7 @@ namespace Telbebex.DeliveryPro.Common.Print
         /// <summary>
         /// Prints kitchen bon using ECR.
         /// </summary>
-        public bool PrintKitchenReceipt(Order newOrder, User currentUser, Models.Object activeDeliveryObject)
+        public bool PrintKitchenReceipt(Order newOrder, User currentUser, Common.Models.Object activeDeliveryObject)
         {
             try
             {
@@ -304,7 +304,7 @@ namespace Telbebex.DeliveryPro.Common.Print
         /// <summary>
         /// Prints fiscal bon using ECR.
         /// </summary>
-        public ECRData PrintFiscalBon(Order newOrder, User currentUser, Models.Object activeDeliveryObject, string uniqueSaleNumber)
+        public ECRData PrintFiscalBon(Order newOrder, User currentUser, Common.Models.Object activeDeliveryObject, string uniqueSaleNumber)
         {
             ECRData ecrData = new ECRData();
 

@@ -90,6 +90,7 @@ namespace Telbebex.DeliveryPro.Common.Print
             rec.Acct = currentOrder.Acct;
             rec.OperType = 33;
             rec.TotalSum = currentOrder.TotalPrice;
+            this.ReceiptData = rec;
             return rec;
         }
 

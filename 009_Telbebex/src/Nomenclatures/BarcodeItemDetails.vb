@@ -21,7 +21,9 @@ Namespace Nomenclatures
     End Enum
 
     ''' <summary>
-    ''' The kinds of marking code CheckGS1Datamatrix tells apart; notExists for any other text.
+    ''' The kinds of marking code CheckGS1Datamatrix tells apart; notExists for any other text. The
+    ''' vr names are the ones FindByDataMatrix reads them by: each stands for the kind whose serial
+    ''' it takes (the same length and place ShowDatamatrixForm takes for that kind).
     ''' </summary>
     Public Enum eGS1ValidationResult
         notExists
@@ -49,26 +51,26 @@ Namespace Nomenclatures
         AlcoExcisePattern
         vrUnknownBarcode = notExists
         vrTobacoMark = TabacoPattern
-        vrShoesOld
-        vrPharmaGS1
-        vrPharmaGS1Err
-        vrPharmaGS1Err2
-        vrTabaco10
-        vrTabaco11
-        vrTabaco12
-        vrTabaco21
-        vrTabaco22
-        vrTabaco23
-        vrTabaco400
-        vrTabaco40
-        vrTabaco16
-        vrTabaco17
-        vrTabaco18
-        vrTabaco19
-        vrTabaco20
-        vrInvalidFormat
-        vrShoes
-        vrLicenceType
+        vrShoesOld = FootWearQR_Code
+        vrPharmaGS1 = FootWear_21_91_92_88
+        vrPharmaGS1Err = FootWear_21_91_92_44
+        vrPharmaGS1Err2 = FootWear_21_20_91_92_44
+        vrTabaco10 = FootWear_21_6_93
+        vrTabaco11 = FootWearWeight
+        vrTabaco12 = FootWear_13char
+        vrTabaco21 = TabacoBy_7Char
+        vrTabaco22 = TabacoByWithWeight
+        vrTabaco23 = FootWearSerial
+        vrTabaco400 = MilkPattern
+        vrTabaco40 = FootWear_4char
+        vrTabaco16 = FootWear_5char
+        vrTabaco17 = FootWear_6char
+        vrTabaco18 = FootWear_7char
+        vrTabaco19 = FootWear_8char
+        vrTabaco20 = FootWear_9char
+        vrInvalidFormat = CertificatePatern
+        vrShoes = PostOffice_Patern
+        vrLicenceType = AlcoExcisePattern
     End Enum
 
     ''' <summary>

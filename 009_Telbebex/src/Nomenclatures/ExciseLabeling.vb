@@ -716,7 +716,7 @@ exitFunction:
         Dim SQL As String
         Dim tbExcise As DataTable
         If tExcise.ItemId > 0 Then
-            SQL = "SELECT GoodID, [Status], Excise FROM egaisexcise WHERE GoodID = {0} "
+            SQL = "SELECT GoodID, [Status], Excise FROM egaisexcise WHERE GoodID = ? "
             Try
                 tbExcise = dbApplication.ExecuteDataset(SQL, CInt(tExcise.ItemId)).Tables(0).Copy()
                 If tbExcise.Rows.Count > 0 Then

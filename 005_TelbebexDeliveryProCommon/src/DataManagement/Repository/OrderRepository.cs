@@ -600,7 +600,7 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
                 var db = new Database(Database.ServerName, Database.UserName,
                     Database.UserPassword, Database.DatabaseName, Database.DatabaseTypes.SQLServer);
 
-                var config = new Configuration();
+                var config = new Telbebex.Setup.Configuration();
 
                 var sale = new Sale(db, db, config, CommonModule.TOperType.operSale);
 
@@ -1008,6 +1008,26 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
             {
                 return new List<Order>();
             }
+        }
+
+        public override Order GetById(int id)
+        {
+            throw new NotSupportedException();
+        }
+
+        public override Order Get(Order entity)
+        {
+            throw new NotSupportedException();
+        }
+
+        public override void Update(Order entity)
+        {
+            throw new NotSupportedException();
+        }
+
+        public override void Delete(Order entity)
+        {
+            throw new NotSupportedException();
         }
     }
 }

@@ -114,12 +114,4 @@ Namespace WarehousePro.Entities
 
     End Class
 
-    ''' <summary>
-    ''' How far the saving of a catalogue's goods has come.
-    ''' </summary>
-    Public Class ProgressChangedEventArgs
-        Inherits EventArgs
-        Public ProgressPercentage As Integer
-    End Class
-
 End Namespace

@@ -1,0 +1,9 @@
+namespace Telbebex.DeliveryPro.Common.Enums
+{
+    public enum PrinterTypesEnum
+    {
+        KitchenPrinter,
+        LabelPrinter,
+        FiscalPrinter
+    }
+}

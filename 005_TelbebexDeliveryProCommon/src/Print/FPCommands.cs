@@ -1,0 +1,9 @@
+namespace Telbebex.DeliveryPro.Common.Print
+{
+    /// <summary>
+    /// The fiscal printer command a CashReceipt is meant for.
+    /// </summary>
+    public enum FPCommands
+    {
+    }
+}
