@@ -1,10 +1,13 @@
 // Stand-in for the Crystal Reports runtime, which is a report renderer that can't be had here.
-// It keeps the report path, the data source and the parameters it is given, and prints or
-// exports them as plain text, so the program's print code runs and its data can be read back.
+// It keeps the report path, the data source and the parameters it is given, and prints (on the
+// printer, as lines of text) or exports them as plain text, so the program's print code runs and
+// its data can be read back.
 using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.Data;
+using System.Drawing;
+using System.Drawing.Printing;
 using System.IO;
 using System.Text;
 using CrystalDecisions.Shared;
@@ -118,12 +121,29 @@ namespace CrystalDecisions.CrystalReports.Engine
             DataSource = dataSource;
         }
 
+        /// <summary>Prints the report's text on the printer of PrintOptions (the default one when it names none).</summary>
         public void PrintToPrinter(int nCopies, bool collated, int startPageN, int endPageN)
         {
             string text = ToText();
             lock (Printed)
                 for (int i = 0; i < nCopies; i++)
                     Printed.Add(new PrintJob { PrinterName = PrintOptions.PrinterName, Text = text });
+            using (PrintDocument document = new PrintDocument())
+            using (Font font = new Font(FontFamily.GenericMonospace, 9))
+            {
+                if (!string.IsNullOrEmpty(PrintOptions.PrinterName)) document.PrinterSettings.PrinterName = PrintOptions.PrinterName;
+                document.PrinterSettings.Copies = (short)nCopies;
+                document.PrinterSettings.Collate = collated;
+                string[] lines = text.Split('\n');
+                int next = 0;
+                document.PrintPage += (sender, e) =>
+                {
+                    for (float y = e.MarginBounds.Top; next < lines.Length && y + font.Height <= e.MarginBounds.Bottom; y += font.Height)
+                        e.Graphics.DrawString(lines[next++].TrimEnd('\r'), font, Brushes.Black, e.MarginBounds.Left, y);
+                    e.HasMorePages = next < lines.Length;
+                };
+                document.Print();
+            }
         }
 
         public Stream ExportToStream(ExportFormatType formatType)

@@ -138,34 +138,66 @@ Public Class ScanAndServicesTests
     End Sub
 
     <Fact>
-    Public Sub ScannedBarcodeFillsTheGoodFromTheCatalogueItWasGiven()
+    Public Sub ScannedBarcodeFillsTheGoodFromTheLookUpAndAnUnknownOneLeavesIt()
         Dim db As Database = Nothing
         Dim goods As Goods = NewGoods("telbebex_test_pmss", TCountry.Bulgaria, db)
         Using db
-            Dim base As String = "2" & (DateTime.Now.Ticks Mod 100000000000L).ToString("00000000000")
-            Dim barcode As String = base & Barcodes.ComputeEAN13Checksum(base)
             goods.Good = New TGood With {.GroupID = -1}
             Using frm As New GoodsEditForm(goods, goods.Nomenclature_Groups, False)
                 frm.Show()
-                ' Mono's SOAP client reads the program's settings as a web application's, so the
-                ' form (and its look-up client) comes first.
-                Dim service As New PMSService.ProductMetadataSharingService()
-                service.AddItem(New PMSService.ItemMetaData With {.Barcode = barcode, .Name = "Mineral water 0.5 l", .Measure = "pcs."}, "EN", 1, True, "1", "db")
-                Assert.Equal("Mineral water 0.5 l", service.GetSingleItem(barcode, "EN", False, True).Name)
-
-                ' The edit form's client asks the look-up as a scan in the name box does (the test host
-                ' has no entry assembly to take the version from), and answers on the window's thread.
+                ' The edit form's client asks the look-up (stubs/pms) as a scan in the name box does
+                ' (the test host has no entry assembly to take the version from), and answers on the
+                ' window's thread.
                 Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-                Assert.True(PMSS.CheckBarcode(barcode))
                 Dim client As ClubTelbebexClient = CType(GetType(GoodsEditForm).GetField("client", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), ClubTelbebexClient)
-                client.RequestType = ClubTelbebexClient.TEndPoints.ReadItemEP
-                client.SendAsync(ClubTelbebexEncrypt.Encrypt(New String() {"1", "4.00.000", barcode, PMSS.GetLanguage(goods.Config).ToUpper}))
-                Dim until As DateTime = DateTime.Now.AddSeconds(10)
-                While Find(Of TextBox)(frm, "tbPrintName").Text <> "Mineral water 0.5 l" AndAlso DateTime.Now < until
-                    Application.DoEvents()
-                End While
+                Dim answers As Integer = 0
+                AddHandler client.ClubRequestCompleted, Sub(sender, e) answers += 1
+                Dim ask = Sub(barcode As String)
+                              Assert.True(PMSS.CheckBarcode(barcode))
+                              client.RequestType = ClubTelbebexClient.TEndPoints.ReadItemEP
+                              client.SendAsync(ClubTelbebexEncrypt.Encrypt(New String() {"1", "4.00.000", barcode, PMSS.GetLanguage(goods.Config).ToUpper}))
+                              Dim asked As Integer = answers
+                              Dim until As DateTime = DateTime.Now.AddSeconds(10)
+                              While answers = asked AndAlso DateTime.Now < until
+                                  Application.DoEvents()
+                              End While
+                          End Sub
+                Find(Of TextBox)(frm, "tbName").Text = "Water"
+                ask("2000000000015")
+                Assert.Equal("Water", Find(Of TextBox)(frm, "tbPrintName").Text)
+                ask("3800000001017")
                 Assert.Equal("Mineral water 0.5 l", Find(Of TextBox)(frm, "tbPrintName").Text)
+                Assert.Equal("Mineral water 0.5 l", Find(Of TextBox)(frm, "tbName").Text)
+                Assert.False(PMSS.CheckBarcode("3800000001018"))
             End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CatalogueIsImportedIntoGroupsAndGoods()
+        Dim config As Configuration = Nothing
+        Using db As Database = TestDatabase.StartProgram("telbebex_test_catalogue", TCountry.Bulgaria, config)
+            Dim items As New ItemsService(db, db, config)
+            Assert.Equal({"Drinks", "Juices", "Water", "Dairy"}, items.GetGroupsTableFromCategory("Catalogue.xml").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Name"))))
+            Assert.Equal(0, items.GetGroupsTableFromCategory("Missing.xml").Rows.Count)
+            Dim catalogue As ItemsDataSet.ItemDataTable = items.GetItemsTable("Catalogue.xml")
+            For Each row As DataRow In catalogue.Rows
+                row("Checked") = CStr(row("Code")) <> "202"
+            Next
+            Dim progress As New List(Of Integer)
+            AddHandler items.SaveProgressChanged, Sub(e) progress.Add(e.ProgressPercentage)
+            items.SaveItemsFromCustomTable(catalogue)
+            Assert.Equal({25, 50, 75}, progress)
+            Assert.Equal("Juices", db.ExecuteScalar("SELECT goodsgroups.Name FROM goods, goodsgroups WHERE goodsgroups.ID = goods.GroupID AND goods.Name = 'Apple juice 1 l'"))
+            Assert.Equal(1, CInt(db.ExecuteScalar("SELECT COUNT(*) FROM goodsgroups WHERE Name = 'Drinks'")))
+            Assert.Equal("3800000001017", db.ExecuteScalar("SELECT BarCode1 FROM goods WHERE Name = 'Mineral water 0.5 l'"))
+            Assert.Equal(0, CInt(db.ExecuteScalar("SELECT COUNT(*) FROM goods WHERE Code = '202'")))
+
+            For Each row As DataRow In catalogue.Rows
+                row("Checked") = CStr(row("Code")) = "202"
+            Next
+            items.SaveItemsFromCustomTable(catalogue, True)
+            Assert.Equal(-1, CInt(db.ExecuteScalar("SELECT IsVeryUsed FROM goods WHERE Code = '202'")))
         End Using
     End Sub
 
@@ -179,14 +211,6 @@ Public Class ScanAndServicesTests
             Assert.True(users.HasOwner())
             Assert.Contains("Ann", users.GetAllUsers().Select(Function(u) u.Name))
             Assert.Equal("secret", Crypto.DecryptText(CStr(db.ExecuteScalar("SELECT Password FROM users WHERE Name = 'Ann'"))))
-
-            Dim catalogue As New ItemsDataSet.ItemDataTable()
-            catalogue.Rows.Add(True, "Drinks|Juices", "501", "apple juice", "l", "3800000000011", "", "")
-            catalogue.Rows.Add(False, "Drinks|Juices", "502", "pear juice", "l", "", "", "")
-            Dim items As New ItemsService(db, db, config)
-            items.SaveItemsFromCustomTable(catalogue)
-            Assert.Equal("Juices", db.ExecuteScalar("SELECT goodsgroups.Name FROM goods, goodsgroups WHERE goodsgroups.ID = goods.GroupID AND goods.Name = 'Apple juice'"))
-            Assert.Equal(0, CInt(db.ExecuteScalar("SELECT COUNT(*) FROM goods WHERE Code = '502'")))
 
             Call New MyCompanyService(db, db, config).SaveDefaultCompany(New MyCompany With {.CompanyName = "Shop Ltd"})
             Assert.Equal("Shop Ltd", db.ExecuteScalar("SELECT Company FROM registration WHERE IsDefault <> 0"))
