@@ -210,7 +210,10 @@ Public Class ScanAndServicesTests
             users.SaveUser(New User With {.Code = "7", .Name = "Ann", .Password = "secret", .UserLevel = UserLevel.Owner})
             Assert.True(users.HasOwner())
             Assert.Contains("Ann", users.GetAllUsers().Select(Function(u) u.Name))
-            Assert.Equal("secret", Crypto.DecryptText(CStr(db.ExecuteScalar("SELECT Password FROM users WHERE Name = 'Ann'"))))
+            Dim saved As New Users(db, db, config)
+            saved.LoadSingleRow(users.GetAllUsers().Single(Function(u) u.Name = "Ann").UserID)
+            Assert.Equal("secret", saved.User.Password)
+            Assert.Throws(Of ApplicationException)(Sub() users.SavePOSUser(New User With {.Code = "8", .Name = "Bob", .Password = " "}))
 
             Call New MyCompanyService(db, db, config).SaveDefaultCompany(New MyCompany With {.CompanyName = "Shop Ltd"})
             Assert.Equal("Shop Ltd", db.ExecuteScalar("SELECT Company FROM registration WHERE IsDefault <> 0"))
