@@ -3,8 +3,9 @@ Imports System.Text
 ''' <summary>
 ''' Rewrites the SQL Server forms that the program's SQL uses and MySQL lacks: [name] quoting,
 ''' N'text', SELECT TOP n, ISNULL(a, b), IIF, GETDATE(), LEN, IsNumeric(x), CAST(x AS float) (a
-''' double there), WITH (NOLOCK), 'dd.MM.yyyy' dates (and times), SET DATEFORMAT and ALTER COLUMN with
-''' a type. Other text inside quotes is left as it is.
+''' double there), WITH (NOLOCK), 'dd.MM.yyyy' dates (and times), SET DATEFORMAT, ALTER COLUMN with
+''' a type and the server's list of databases (master.dbo.sysdatabases). Other text inside quotes is
+''' left as it is.
 ''' </summary>
 Friend Class SqlDialect
 
@@ -76,6 +77,11 @@ Friend Class SqlDialect
                         Not {"SET", "DROP"}.Contains(tokens(SkipSpace(tokens, SkipSpace(tokens, nextIndex + 1) + 1)).Value.ToUpperInvariant()) Then
                     ' SQL Server changes a column's type with ALTER COLUMN, MySQL with MODIFY COLUMN.
                     output.Append("MODIFY")
+                ElseIf word = "MASTER" AndAlso String.Concat(tokens.Skip(i).Take(5).Select(Function(x) x.Value)).ToUpperInvariant() = "MASTER.DBO.SYSDATABASES" Then
+                    ' MySQL lists its databases in information_schema, beside its own system ones.
+                    output.Append("(SELECT SCHEMA_NAME AS name FROM information_schema.SCHEMATA WHERE SCHEMA_NAME NOT IN ('mysql', 'information_schema', 'performance_schema', 'sys')) AS sysdatabases")
+                    i += 5
+                    Continue While
                 ElseIf isCall AndAlso word = "ISNULL" AndAlso CountArguments(tokens, nextIndex) = 2 Then
                     output.Append("IFNULL")
                 ElseIf isCall AndAlso word = "IIF" Then

@@ -1,9 +1,11 @@
 using System;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Net.Http;
 using System.Security.Cryptography.X509Certificates;
 using System.Web.Http.Controllers;
+using Org.BouncyCastle.X509;
 using Telbebex.DeliveryPro.WebService.Certificate;
 
 namespace Telbebex.Delivery.Tests
@@ -11,23 +13,32 @@ namespace Telbebex.Delivery.Tests
     public class CertificateTests
     {
         /// <summary>
-        /// netsh and certutil are the stand-ins in stubs/.
+        /// The certificate is made and kept as a PFX and in the user's store; importing it with
+        /// certutil and binding it with netsh are Windows programs, missing here.
         /// </summary>
         [Fact]
-        public void TheServiceGetsACertificateOfThisMachineBoundToItsHttpsPort()
+        public void TheServiceGetsACertificateNamingThisMachine()
         {
-            string stubs = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs"));
-            Environment.SetEnvironmentVariable("PATH", Path.Combine(stubs, "netsh") + ":" + Path.Combine(stubs, "certutil") + ":" + Environment.GetEnvironmentVariable("PATH"));
             CertificateSettings settings = CertificateConfiguration.Instance.Settings;
             Directory.CreateDirectory(Path.GetDirectoryName(settings.OutputCertFileName));
+            File.Delete(settings.OutputCertFileName);
 
             new CertificateServices().GnerateCert();
 
             var certificate = new X509Certificate2(settings.OutputCertFileName, settings.CertPFXPassword);
             Assert.Equal("CN=" + Environment.MachineName, certificate.Subject);
             Assert.True(certificate.HasPrivateKey);
-            Assert.Equal(certificate.Thumbprint, settings.Thumbprint);
-            Assert.Contains("sslcert ipport=0.0.0.0:443 certhash=" + certificate.Thumbprint, File.ReadAllText("/tmp/telbebex-netsh"));
+            var names = new X509CertificateParser().ReadCertificate(certificate.RawData).GetSubjectAlternativeNames()
+                .Cast<System.Collections.IList>().Select(n => n[0] + " " + n[1]).ToArray();
+            Assert.Contains("2 " + Environment.MachineName, names);
+            Assert.Contains("2 localhost", names);
+            // This machine's address, as an IP address (its bytes in hex) and as a DNS name.
+            Assert.Contains(Dns.GetHostEntry(Dns.GetHostName()).AddressList, a =>
+                names.Contains("7 #" + string.Concat(a.GetAddressBytes().Select(b => b.ToString("x2")))) && names.Contains("2 " + a));
+            var store = new X509Store(StoreName.My, StoreLocation.CurrentUser);
+            store.Open(OpenFlags.ReadOnly);
+            Assert.Single(store.Certificates.Find(X509FindType.FindByThumbprint, certificate.Thumbprint, false));
+            store.Close();
         }
 
         [Fact]

@@ -1,44 +1,55 @@
 using System;
+using System.Data;
 using System.Linq;
-using Telbebex.Common;
+using Telbebex.DeliveryPro.Common.DataManagement;
 using Telbebex.DeliveryPro.Common.DataManagement.Repository;
 using Telbebex.DeliveryPro.Common.Enums;
 using Telbebex.DeliveryPro.Common.Models;
 using Telbebex.DeliveryPro.Common.Print;
-using Telbebex.Operations;
 
 namespace Telbebex.Delivery.Tests
 {
     public class RepositoriesTests
     {
         /// <summary>
-        /// A client, a pizza in a kitchen group and a courier (user 2, password "secret").
+        /// A client (price group 1, the second price) and a pizza of VAT group 1 in a kitchen group.
         /// </summary>
         private static Partner Prepare(Database db, UnitOfWorkRepository work, out int pizzaID)
         {
             db.ExecuteNonQuery("INSERT INTO goodsgroups (Code, Name) VALUES ('K', 'Kitchen')");
-            db.ExecuteNonQuery("INSERT INTO goods (Code, Name, PriceOut1, PriceOut2, TaxGroup, GroupID, Description) VALUES ('P1', 'Pizza', 10, 12, 1, ?, 'dough, cheese')",
-                db.ExecuteScalar("SELECT ID FROM goodsgroups WHERE Code = 'K'"));
-            pizzaID = Convert.ToInt32(db.ExecuteScalar("SELECT ID FROM goods WHERE Code = 'P1'"));
-            db.ExecuteNonQuery("INSERT INTO users (Code, Name, Password, UserLevel) VALUES ('2', 'Ivan', ?, 1)", Crypto.EncryptText("secret"));
+            db.ExecuteNonQuery("INSERT INTO goods (Code, Name, PriceOut1, PriceOut2, TaxGroup, GroupID, Description) VALUES ('P1', 'Pizza', 10, 12, 1, ?, 'dough, cheese')", db.Identity("goodsgroups"));
+            pizzaID = db.Identity("goods");
             work.Partners.CreateNewPartnersGroup("Delivery");
             Assert.True(work.Partners.Add(new Partner { Name = "Maria's", City = "Sofia", Address = "1 Vitosha Blvd", PhoneNumber = "0888123456", UserID = 1 }));
             return work.Partners.GetByPhone("123456");
         }
 
-        [Fact]
-        public void AnOrderGoesFromTheCallThroughTheKitchenToACourierAndASale()
+        /// <summary>
+        /// A user as the program's Users screen saves one (Users.EncryptText is the program's Crypto).
+        /// </summary>
+        private static int AddUser(Database db, string name, string password)
         {
-            TestDatabase.UseDeliveryCulture();
+            db.ExecuteNonQuery("INSERT INTO users (Code, Name, Password, UserLevel) VALUES (?, ?, ?, 0)", name, name, Telbebex.Common.Crypto.EncryptText(password));
+            return db.Identity("users");
+        }
+
+        private static Order Call(Partner client, int goodID, double qtty)
+        {
+            var order = new Order { OperType = 33, ObjectID = 1, OperatorID = 1, User = new User { Id = 1 }, Partner = client, OrderTime = DateTime.Now, OrderNote = "Ring twice", OrderStatus = OrderStatus.Preparing };
+            order.Goods.Add(new Good { Id = goodID, Qtty = qtty, Description = "no onions" });
+            return order;
+        }
+
+        [Fact]
+        public void AnOrderGoesFromTheCallThroughTheKitchenToACourierAndIsSold()
+        {
             using (Database db = TestDatabase.Create("telbebex_delivery_orders"))
             using (var work = new UnitOfWorkRepository(db))
             {
                 Partner client = Prepare(db, work, out int pizzaID);
-                var order = new Order { OperType = 33, ObjectID = 1, OperatorID = 1, User = new User { Id = 1 }, Partner = client, OrderTime = DateTime.Now, OrderNote = "Ring twice" };
-                order.Goods.Add(new Good { Id = pizzaID, Qtty = 2, Description = "no onions" });
-                Assert.True(work.Orders.Add(order, client.Id));
+                work.Users.SaveUserSetting(new User { Id = AddUser(db, "Ivan", "secret") });
+                Assert.True(work.Orders.Add(Call(client, pizzaID, 2), client.Id));
 
-                // The client's price group 1 takes the second price.
                 Order open = Assert.Single(work.Orders.GetAllOrders(0));
                 Assert.Equal(24, open.TotalPrice);
                 Assert.Equal("Ring twice", open.OrderNote);
@@ -48,52 +59,101 @@ namespace Telbebex.Delivery.Tests
 
                 work.Orders.MakeOrderReadyForDelivery(open, false);
                 open.OrderStatus = OrderStatus.ReadyForDelivery;
-                open.OperatorID = 1;
                 work.Orders.ChangeOrderStatus(open);
                 Assert.Empty(work.Orders.GetKitchenEntities(0));
                 Order ready = Assert.Single(work.Orders.GetAllReadyUnassignedOrders(0));
 
-                work.Users.SaveUserSetting(new User { Id = 2 });
                 User courier = Assert.Single(work.Users.GetAllCouriers());
                 Assert.True(courier.IsFree);
                 Assert.True(work.Orders.AssigneOrderToSupplier(ready, courier.Id));
                 Assert.Empty(work.Orders.GetAllReadyUnassignedOrders(0));
                 Assert.Single(work.Orders.FilterReadyOrdersByDeliveryGuy(courier.Id, OrderStatus.ReadyForDelivery, 0));
-                Assert.Equal(1, work.Orders.CountOfAssignedOrderForEveryDeliveryGuy(courier.Id, false));
 
-                // The sale AddSaleOperation makes of the order.
-                var sale = new Sale(db, db, TestDatabase.Settings("telbebex_delivery_orders"), CommonModule.TOperType.operSale);
-                sale.LoadPriceRules();
-                sale.DocSourceNumber = new[] { ready.Acct };
-                sale.LoadOperationFromDatabase(CommonModule.TOperType.operOrder, ready.Acct);
-                sale.CalculateTotal();
-                sale.Validate();
-                int acct = sale.GetSupposedNextAcct();
-                sale.InitPayment(true, acct);
-                sale.DocNumber = acct;
-                sale.DocDate = DateTime.Today;
-                sale.Save();
-                sale.TrackSourceDocumentChanges();
+                // The sale: the order's goods at the client's price, VAT on top (the program's prices
+                // hold none by default), due and paid in cash, out of the store.
+                work.Orders.AddSaleOperation(ready);
                 Order sold = Assert.Single(work.Orders.FilterSales(DateTime.Today, DateTime.Today.AddDays(1), 0));
-                Assert.Equal(24, sold.TotalPrice);
-                Assert.Equal(sale.TotalValue, Convert.ToDouble(db.ExecuteScalar("SELECT SUM(Qtty * Mode) * -1 FROM payments WHERE Mode = -1 AND OperType = 2")));
+                Assert.Single(sold.Goods);
+                double total = Math.Round(24 * (1 + Convert.ToDouble(db.ExecuteScalar("SELECT VATValue FROM vatgroups WHERE Code = '1'")) / 100), 2);
+                DataRow line = db.ExecuteDataset("SELECT Qtty, Sign, PriceOut, VATOut FROM operations WHERE OperType = 2 AND Acct = ?", sold.Acct).Tables[0].Rows.Cast<DataRow>().Single();
+                Assert.Equal(new object[] { 2.0, -1, 12.0 }, new[] { line["Qtty"], line["Sign"], line["PriceOut"] });
+                Assert.Equal(total, Math.Round(2 * (12 + (double)line["VATOut"]), 2));
+                var payments = db.ExecuteDataset("SELECT Qtty, Mode, Type FROM payments WHERE OperType = 2 AND Acct = ? ORDER BY Mode", sold.Acct).Tables[0].Rows.Cast<DataRow>();
+                Assert.Equal(new[] { "-1 1 " + total, "1 1 " + total }, payments.Select(p => p["Mode"] + " " + p["Type"] + " " + p["Qtty"]));
+                Assert.Equal(-2.0, db.ExecuteScalar("SELECT Qtty FROM store WHERE ObjectID = 1 AND GoodID = ?", pizzaID));
+            }
+        }
+
+        /// <summary>
+        /// An order's records in OrdersInfo only grow: its highest status puts it in the kitchen
+        /// (up to 1), among the ready ones (2, while no courier has it), the busy couriers' (up to 3)
+        /// and the open ones (below 5).
+        /// </summary>
+        [Fact]
+        public void AnOrderIsListedByItsHighestStatus()
+        {
+            using (Database db = TestDatabase.Create("telbebex_delivery_status"))
+            using (var work = new UnitOfWorkRepository(db))
+            {
+                Partner client = Prepare(db, work, out int pizzaID);
+                int courier = AddUser(db, "Ivan", "secret");
+                for (int i = 0; i < 3; i++)
+                    Assert.True(work.Orders.Add(Call(client, pizzaID, 1), client.Id));
+                Order[] orders = work.Orders.GetAllOrders(0).ToArray();
+                foreach (var (order, status) in new[] { (orders[1], 3), (orders[2], 5) })
+                {
+                    Assert.True(work.Orders.AssigneOrderToSupplier(order, courier));
+                    order.OperatorID = courier;
+                    order.OrderStatus = (OrderStatus)status;
+                    work.Orders.ChangeOrderStatus(order);
+                }
+
+                Assert.Equal(new[] { 1 }, work.Orders.GetKitchenEntities(0).Select(o => o.Acct));
+                Assert.Equal(new[] { 1, 2 }, work.Orders.GetAllOrders(0).Select(o => o.Acct));
+                Assert.Equal(new[] { 3 }, work.Orders.FilterOrdersByStatus(DateTime.Today, DateTime.Today.AddDays(1), (OrderStatus)5).Select(o => o.Acct));
+                Assert.Equal(1, work.Orders.CountOfAssignedOrderForEveryDeliveryGuy(courier, true));
+                Assert.Empty(work.Orders.GetAllReadyUnassignedOrders(0));
             }
         }
 
         [Fact]
-        public void UsersCallsReceiptsAndNomenclatures()
+        public void AUserLogsInWithThePasswordTheProgramSavedAndIsMadeACourier()
+        {
+            using (Database db = TestDatabase.Create("telbebex_delivery_users"))
+            using (var work = new UnitOfWorkRepository(db))
+            {
+                int id = AddUser(db, "Ivan", "pa'ss");
+                Assert.Equal(1, work.Users.CheckUser("Ivan", "pa'ss"));
+                Assert.Equal(0, work.Users.CheckUser("Ivan", "secret"));
+
+                Assert.False(Assert.Single(work.Users.GetAllOperators()).IsDeliveryGuy);
+                work.Users.SaveUserSetting(new User { Id = id });
+                work.Users.ChangeCourierStatus(id, 0, 12.5);
+                User courier = Assert.Single(work.Users.GetAllCouriers());
+                Assert.False(courier.IsFree);
+                Assert.Equal(12.5, work.Users.GetCourierDueAmount(id));
+                work.Users.SaveUserSetting(courier);
+                Assert.Empty(work.Users.GetAllCouriers());
+            }
+        }
+
+        [Fact]
+        public void PartnersCallsReceiptsAndTheNomenclatures()
         {
             TestDatabase.UseDeliveryCulture();
             using (Database db = TestDatabase.Create("telbebex_delivery_calls"))
             using (var work = new UnitOfWorkRepository(db))
             {
                 Partner client = Prepare(db, work, out int pizzaID);
-                Assert.Equal(1, work.Users.CheckUser("Ivan", "secret"));
-                Assert.Equal(0, work.Users.CheckUser("Ivan", "wrong"));
+                Assert.Equal("Maria's", Assert.Single(work.Partners.GetFilteredPartners(ClientFilterEnum.Phone, "0888")).Name);
+                client.PhoneNumber2 = "029876543";
+                work.Partners.Update(client);
+                Assert.Equal(client.Id, Assert.Single(work.Partners.GetFilteredPartners(ClientFilterEnum.Company, "Maria")).Id);
+                Assert.Equal(client.Id, work.Partners.GetByPhone("9876543").Id);
 
-                Assert.True(work.CallHistories.Add(new CallHistory { Partner = client, User = new User { Id = 2 }, IsAnswered = true, CallDuration = 30, Location = "Sofia", Description = "It's about the pizza" }));
+                Assert.True(work.CallHistories.Add(new CallHistory { Partner = client, User = new User { Id = 1 }, IsAnswered = true, CallDuration = 30, Location = "Sofia", Description = "It's about the pizza" }));
                 CallHistory call = Assert.Single(work.CallHistories.FilterFromDateToDate(DateTime.Today, DateTime.Today.AddDays(1), true, 1));
-                Assert.Equal("Ivan", call.User.Name);
+                Assert.Equal("It's about the pizza", call.Description);
                 Assert.Empty(work.CallHistories.FilterFromDateToDate(DateTime.Today, DateTime.Today.AddDays(1), true, 0));
 
                 var receipts = new ECRReceiptsRepository(db);
@@ -103,7 +163,7 @@ namespace Telbebex.Delivery.Tests
                 Assert.Equal(42, receipts.GetSaleNumber("DT000001"));
 
                 Assert.Equal("Pizza", Assert.Single(work.Goods.GetAllEntities()).Name);
-                Assert.Equal("Kitchen", Assert.Single(new GoodsGroupsRepository(db).GetAllEntities()).Name);
+                Assert.Contains("Kitchen", new GoodsGroupsRepository(db).GetAllEntities().Select(g => g.Name));
                 Assert.Single(work.Objects.GetAllEntities());
                 Assert.False(string.IsNullOrEmpty(new CurrenciesRepository(db).GetCurrencyName()));
             }

@@ -1,6 +1,7 @@
+using System;
 using System.ComponentModel;
 using System.IO;
-using System.Reflection;
+using System.Linq;
 using Telbebex.DeliveryPro.Common.Configuration;
 using Telbebex.DeliveryPro.Common.DataManagement;
 using Telbebex.DeliveryPro.Common.Helpers;
@@ -12,9 +13,10 @@ namespace Telbebex.Delivery.Tests
     {
         public enum Kind
         {
-            [Description("strRevision")]
-            Revision,
-            Unnamed
+            [Description("warningDialogTitle")]
+            Warning,
+            [Description("noSuchKey")]
+            Unknown
         }
 
         [Fact]
@@ -25,7 +27,7 @@ namespace Telbebex.Delivery.Tests
             manager.SaveConfiguration(manager.CryptConfiguration(saved));
 
             Assert.True(manager.HasConfigurationFile());
-            string file = File.ReadAllText(Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData), @"Telbebex\DeliveryPro", "DeliveryPro.config"));
+            string file = File.ReadAllText(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Telbebex", "DeliveryPro", "DeliveryPro.config"));
             Assert.DoesNotContain("pa'ss", file);
             Assert.Contains("BaseDark", file);
             Configuration loaded = manager.Configuration;
@@ -35,21 +37,34 @@ namespace Telbebex.Delivery.Tests
         }
 
         [Fact]
-        public void WithoutAServerThereAreNoDatabases()
+        public void TheServerListsTheNewBaseAndTheTableScriptsMakeTheDeliveryTables()
         {
-            Assert.Empty(DatabaseManager.GetDatabases(new Configuration { Server = string.Empty }));
+            using (Database db = TestDatabase.Create("telbebex_delivery_tables"))
+            {
+                Configuration delivery = TestDatabase.Delivery("telbebex_delivery_tables");
+                Assert.Contains("telbebex_delivery_tables", DatabaseManager.GetDatabases(delivery));
+                Assert.DoesNotContain("mysql", DatabaseManager.GetDatabases(delivery));
+                // The scripts run again on a database that has the tables.
+                DatabaseManager.CreateTable(delivery, "OrdersInfo", typeof(DatabaseManager).Assembly.FullName);
+                Assert.Equal(TestDatabase.DeliveryTables.Select(t => t.ToLowerInvariant()).OrderBy(t => t),
+                    db.ExecuteDataset("SELECT TABLE_NAME FROM information_schema.TABLES WHERE TABLE_SCHEMA = 'telbebex_delivery_tables' AND TABLE_NAME IN ('ordersinfo', 'callhistory', 'deliveryprosuppliers', 'ecrreceipts') ORDER BY TABLE_NAME")
+                        .Tables[0].Rows.Cast<System.Data.DataRow>().Select(r => r[0].ToString()));
+            }
         }
 
+        /// <summary>
+        /// The texts come from the Dictionary.xml beside the program, in the delivery's culture; a
+        /// key it lacks reads empty, and an enum value then shows its own name.
+        /// </summary>
         [Fact]
-        public void AnEnumValueShowsAsTheTranslationOfItsDescription()
+        public void TextsAreTranslatedAndAMissingKeyFallsBack()
         {
-            // The test host's base directory lacks the separator a program's ends with.
-            typeof(Translator).GetField("Dictionary", BindingFlags.NonPublic | BindingFlags.Static)
-                .SetValue(null, Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "Resources", "Dictionary.xml"));
-            Translator.Culture = "en";
+            Translator.Culture = "EN";
+            Assert.Equal("Warning", Translator.GetString("warningDialogTitle"));
+            Assert.Equal(string.Empty, Translator.GetString("noSuchKey"));
             var converter = new EnumDescriptionTypeConverter(typeof(Kind));
-            Assert.Equal("Stock-taking", converter.ConvertToString(Kind.Revision));
-            Assert.Equal("Unnamed", converter.ConvertToString(Kind.Unnamed));
+            Assert.Equal("Warning", converter.ConvertToString(Kind.Warning));
+            Assert.Equal("Unknown", converter.ConvertToString(Kind.Unknown));
         }
     }
 }

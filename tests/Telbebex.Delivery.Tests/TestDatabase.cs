@@ -2,38 +2,53 @@ using System.Globalization;
 using System.IO;
 using System.Threading;
 using Telbebex.Common;
-using Telbebex.Setup;
+using Telbebex.DeliveryPro.Common.DataManagement;
+using DeliveryConfiguration = Telbebex.DeliveryPro.Common.Configuration.Configuration;
+using ProgramConfiguration = Telbebex.Setup.Configuration;
 
 namespace Telbebex.Delivery.Tests
 {
     /// <summary>
-    /// Databases made the way Settings' New base makes them, each with a settings file of its own.
+    /// Databases made the way the program's Settings (New base) makes them, with the delivery
+    /// tables made by the add-on's table scripts.
     /// </summary>
     internal static class TestDatabase
     {
         public const string ServerName = "127.0.0.1";
+        public static readonly string[] DeliveryTables = { "OrdersInfo", "CallHistory", "DeliveryProSuppliers", "ECRReceipts" };
 
         public static Database Create(string name)
         {
             CommonModule.SetMDIPercent = percent => { };
             Thread.CurrentThread.CurrentUICulture = new CultureInfo("en-US");
             Resources.Dictionary.Culture = Thread.CurrentThread.CurrentUICulture;
-            using (var server = new Database(ServerName, "root", string.Empty, string.Empty, Database.DatabaseTypes.MySQL))
+            DeliveryConfiguration delivery = Delivery(name);
+            using (var server = new Database(ServerName, "root", string.Empty, string.Empty, DatabaseType.MSSqlServer))
             {
                 server.ExecuteNonQuery("DROP DATABASE IF EXISTS `" + name + "`");
                 Settings(name, true).CreateServerDatabase(server, TDBAccessType.MySQL, name, string.Empty);
             }
-            return new Database(ServerName, "root", string.Empty, name, Database.DatabaseTypes.MySQL);
+            foreach (string table in DeliveryTables)
+                DatabaseManager.CreateTable(delivery, table, typeof(DatabaseManager).Assembly.FullName);
+            return new Database(ServerName, "root", string.Empty, name, DatabaseType.MSSqlServer);
         }
 
         /// <summary>
-        /// The settings of the named database; fresh starts them anew.
+        /// The delivery add-on's settings for the named database.
         /// </summary>
-        public static Configuration Settings(string name, bool fresh = false)
+        public static DeliveryConfiguration Delivery(string name)
+        {
+            return new DeliveryConfiguration { Server = ServerName, Username = "root", Password = string.Empty, DatabaseName = name };
+        }
+
+        /// <summary>
+        /// The program's settings of the named database; fresh starts them anew.
+        /// </summary>
+        public static ProgramConfiguration Settings(string name, bool fresh = false)
         {
             string file = Path.Combine(Path.GetTempPath(), name + ".config");
             if (fresh && File.Exists(file)) File.Delete(file);
-            var config = new Configuration(file);
+            var config = new ProgramConfiguration(file);
             if (fresh)
             {
                 config.DatabaseType = TDBAccessType.MySQL;

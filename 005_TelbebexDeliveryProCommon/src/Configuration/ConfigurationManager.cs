@@ -15,7 +15,7 @@ namespace Telbebex.DeliveryPro.Common.Configuration
         /// Config Directory
         /// </summary>
         /// <remarks> C:/ProgramData/Telbebex/DeliveryPro</remarks>
-        private static string configDirectory = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData), @"Telbebex\DeliveryPro");
+        private static string configDirectory = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData), "Telbebex", "DeliveryPro");
   
         /// <summary>
         /// Config File

@@ -2,13 +2,15 @@ using Telbebex.DeliveryPro.Common.Configuration;
 using Telbebex.DeliveryPro.Common.Helpers;
 using System;
 using System.Collections.Generic;
+using System.Data;
 using System.Data.SqlClient;
 
 namespace Telbebex.DeliveryPro.Common.DataManagement
 {
     /// <summary>
     /// Holds one shared connection-string builder for the whole process; every call below
-    /// overwrites its user, password and server before opening a connection.
+    /// overwrites its user, password and server before opening a connection with them, through
+    /// the delivery parts' Database.
     /// </summary>
     public static class DatabaseManager
     {
@@ -55,13 +57,11 @@ namespace Telbebex.DeliveryPro.Common.DataManagement
                 // returned.
                 if (!string.IsNullOrEmpty(SqlConnection.DataSource))
                 {
-                    using (SqlConnection connection = new SqlConnection(SqlConnection.ConnectionString))
+                    using (Database connection = new Database(SqlConnection.DataSource, SqlConnection.UserID, SqlConnection.Password, string.Empty, DatabaseType.MSSqlServer))
                     {
-                        connection.Open();
                         // Lists user databases only; the four system databases are excluded by
                         // name.
-                        SqlCommand command = new SqlCommand("SELECT name FROM master.dbo.sysdatabases WHERE name NOT IN('master', 'tempdb', 'model', 'msdb')", connection);
-                        SqlDataReader result = command.ExecuteReader();
+                        IDataReader result = connection.ExecuteReader("SELECT name FROM master.dbo.sysdatabases WHERE name NOT IN('master', 'tempdb', 'model', 'msdb')");
 
                         while (result.Read())
                         {
@@ -101,11 +101,9 @@ namespace Telbebex.DeliveryPro.Common.DataManagement
                 SqlConnection.DataSource = config.Server;
                 if (!string.IsNullOrEmpty(SqlConnection.DataSource))
                 {
-                    using (SqlConnection connection = new SqlConnection(SqlConnection.ConnectionString))
+                    using (Database connection = new Database(SqlConnection.DataSource, SqlConnection.UserID, SqlConnection.Password, string.Empty, DatabaseType.MSSqlServer))
                     {
-                        connection.Open();
-                        SqlCommand command = new SqlCommand("SELECT name FROM master.dbo.sysdatabases WHERE name NOT IN('master', 'tempdb', 'model', 'msdb')", connection);
-                        SqlDataReader result = command.ExecuteReader();
+                        IDataReader result = connection.ExecuteReader("SELECT name FROM master.dbo.sysdatabases WHERE name NOT IN('master', 'tempdb', 'model', 'msdb')");
 
                         while (result.Read())
                         {
@@ -136,24 +134,15 @@ namespace Telbebex.DeliveryPro.Common.DataManagement
             SqlConnection.UserID = config.Username;
             SqlConnection.Password = config.Password;
             SqlConnection.DataSource = config.Server;
-            using (SqlConnection connection = new SqlConnection(SqlConnection.ConnectionString))
+            using (Database connection = new Database(SqlConnection.DataSource, SqlConnection.UserID, SqlConnection.Password, config.DatabaseName, DatabaseType.MSSqlServer))
             {
-                connection.Open();
-
-                // The connection string carries no database name, so the target database is
-                // switched after opening.
-                connection.ChangeDatabase(config.DatabaseName);
-
                 // The resource name is built from the assembly's simple name (the text before the
                 // first comma). For example, "App, Version=..." with table "Users" gives
                 // "App.Resources.UsersTableScript.sql".
                 string resourceName = targetAssembly.Split(',')[0] + ".Resources." + tableName + "TableScript" + ".sql";
                 string scriptText = Utilities.GetEmbeddedResource(targetAssembly, resourceName);
 
-                using (SqlCommand command = new SqlCommand(scriptText, connection))
-                {
-                    command.ExecuteNonQuery();
-                }
+                connection.ExecuteNonQuery(scriptText);
             }
         }
 

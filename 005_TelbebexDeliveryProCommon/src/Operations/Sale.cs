@@ -74,7 +74,7 @@ namespace Telbebex.Operations
 
         /// <summary>
         /// Takes the goods of document acct of the given type, each priced by the partner's price
-        /// group (0 is PriceOut1, 1 is PriceOut2, ...) with the VAT percent of its tax group.
+        /// group (0 is PriceOut1, 1 is PriceOut2, ...), with the VAT of its tax group's percent.
         /// </summary>
         public void LoadOperationFromDatabase(CommonModule.TOperType sourceType, int acct)
         {
@@ -97,22 +97,18 @@ namespace Telbebex.Operations
             {
                 double price = Convert.ToDouble(row["PriceOut" + (priceGroup + 1)]);
                 double percent = Convert.ToDouble(row["VATPercent"]);
-                if (config.VATPrice)
-                {
-                    row["VAT"] = price - price / (1 + percent / 100);
-                    row["Price"] = price - (double)row["VAT"];
-                }
-                else
-                {
-                    row["Price"] = price;
-                    row["VAT"] = price * percent / 100;
-                }
+                row["Price"] = price;
+                row["VAT"] = config.VATPrice ? price - price / (1 + percent / 100) : price * percent / 100;
             }
         }
 
+        /// <summary>
+        /// With VATPrice the prices hold their VAT, else it is added to them, as the documents read
+        /// the operations rows.
+        /// </summary>
         public void CalculateTotal()
         {
-            TotalValue = Math.Round(details.Rows.Cast<DataRow>().Sum(r => Convert.ToDouble(r["Qtty"]) * ((double)r["Price"] + (double)r["VAT"])), 2);
+            TotalValue = Math.Round(details.Rows.Cast<DataRow>().Sum(r => Convert.ToDouble(r["Qtty"]) * ((double)r["Price"] + (config.VATPrice ? 0 : (double)r["VAT"]))), 2);
         }
 
         public void Validate()
@@ -172,7 +168,7 @@ namespace Telbebex.Operations
         public void TrackSourceDocumentChanges()
         {
             foreach (int acct in DocSourceNumber ?? new int[0])
-                dbApplication.ApplicationLog(string.Format("{0} {1} -> {2} {3}", sourceOperType, acct, operType, DocNumber), userID);
+                dbApplication.ApplicationLog(string.Format("Operation {0} document {1} -> operation {2} document {3}", (int)sourceOperType, acct, (int)operType, DocNumber), userID);
         }
     }
 }

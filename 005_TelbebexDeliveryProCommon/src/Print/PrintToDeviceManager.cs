@@ -10,6 +10,7 @@ using Telbebex.Framework.Translation.Resources;
 using System.IO;
 using System.Reflection;
 using System.Windows;
+using Receipt = Telbebex.WarehousePro.Receipt;
 
 namespace Telbebex.DeliveryPro.Common.Print
 {
@@ -187,7 +188,7 @@ namespace Telbebex.DeliveryPro.Common.Print
             receipt.Payment = new ReceiptPayment();
             receipt.Location = receiptLocation;
             receipt.Owner = receiptOwner;
-            receipt.ReceiptType = ReceiptTypes.KitchenReceipt;
+            receipt.ReceiptType = (int)ReceiptTypes.KitchenReceipt;
             return receipt;
         }
 
@@ -213,7 +214,7 @@ namespace Telbebex.DeliveryPro.Common.Print
             receipt.Items.Add(receiptItem);
             receipt.Partner = receiptPartner;
             receipt.Payment = new ReceiptPayment();
-            receipt.ReceiptType = ReceiptTypes.Label;
+            receipt.ReceiptType = (int)ReceiptTypes.Label;
 
             return receipt;
         }
@@ -249,7 +250,7 @@ namespace Telbebex.DeliveryPro.Common.Print
             receipt.Payment = new ReceiptPayment();
             receipt.Location = receiptLocation;
             receipt.Owner = receiptOwner;
-            receipt.ReceiptType = ReceiptTypes.FiscalReceipt;
+            receipt.ReceiptType = (int)ReceiptTypes.FiscalReceipt;
             receipt.TotalSum = currentOrder.TotalPrice;
             return receipt;
         }

@@ -21,7 +21,7 @@ namespace Telbebex.Framework.Translation.Resources
 
         private static IDictionary<String, String> dict;
         private static String Dictionary =
-            AppDomain.CurrentDomain.BaseDirectory + "Resources\\Dictionary.xml";
+            Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Resources", "Dictionary.xml");
 
         private static String culture;
 

@@ -10,7 +10,7 @@ namespace Telbebex.DeliveryPro.WebService.Certificate
     {
         // Application Data folder path 
         private static string configDirectory = Path.Combine(
-            Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), @"Telbebex\DeliveryPro");
+            Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Telbebex", "DeliveryPro");
 
         private static string configFile = Path.Combine(configDirectory, "DeliveryProCertificate.config");
 

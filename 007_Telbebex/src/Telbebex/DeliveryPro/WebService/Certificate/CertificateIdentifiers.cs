@@ -1,3 +1,5 @@
+using System.IO;
+
 namespace Telbebex.DeliveryPro.WebService.Certificate
 {
     /// <summary>
@@ -9,7 +11,7 @@ namespace Telbebex.DeliveryPro.WebService.Certificate
         public const string Localhost = "localhost";
         public const int DefaultServiceHostIPPortHttps = 443;
         public const int DefaultKeyStrength = 2048;
-        public const string DefaultOutputCertFileDir = @"Telbebex\DeliveryPro";
+        public static readonly string DefaultOutputCertFileDir = Path.Combine("Telbebex", "DeliveryPro");
         public const string DefaultOutputCertFileName = "DeliveryProCertificate.pfx";
         public const string DefaultSignatureAlgorithm = "SHA256WithRSA";
         public const int DefaultCertValidYears = 20;

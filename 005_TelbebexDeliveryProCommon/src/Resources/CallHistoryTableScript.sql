@@ -1,0 +1,11 @@
+CREATE TABLE IF NOT EXISTS CallHistory (
+  ID INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
+  PartnerID INT DEFAULT 0,
+  DateTime DATETIME NULL,
+  IsAnsweredState INT DEFAULT 0,
+  CallDuration INT DEFAULT 0,
+  Location VARCHAR(255) DEFAULT '',
+  IsBlocked INT DEFAULT 0,
+  Description TEXT,
+  UserID INT DEFAULT 0
+)

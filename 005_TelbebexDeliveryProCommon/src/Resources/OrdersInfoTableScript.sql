@@ -1,0 +1,13 @@
+CREATE TABLE IF NOT EXISTS OrdersInfo (
+  ID INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
+  Acct INT DEFAULT 0,
+  OrderDateTime DATETIME NULL,
+  Note TEXT,
+  RefuseNote TEXT,
+  OrderStatus INT DEFAULT 0,
+  UserRealTime DATETIME NULL,
+  OperatorID INT DEFAULT 0,
+  UserID INT DEFAULT 0,
+  PartnerID INT DEFAULT 0,
+  INDEX IX_OrdersInfo_Acct (Acct)
+)
