@@ -20,7 +20,7 @@ namespace Telbebex.Delivery.Tests
         }
 
         [Fact]
-        public void TheSettingsAreSavedWithTheConnectionEncryptedAndLoadedBack()
+        public void BothSettingsFilesAreSavedWithTheConnectionEncryptedAndLoadedBack()
         {
             ConfigurationManager manager = ConfigurationManager.Instance;
             var saved = new Configuration { Server = "127.0.0.1", Username = "root", Password = "pa'ss", DatabaseName = "shop", Theme = "BaseDark", Accent = "Red" };
@@ -34,6 +34,12 @@ namespace Telbebex.Delivery.Tests
             Assert.Equal("pa'ss", loaded.Password);
             Assert.Equal("shop", loaded.DatabaseName);
             Assert.True(manager.IsDarkTheme);
+
+            manager.SaveKitchenAssistantConfiguration(manager.CryptKitchenAssistantConfiguration(
+                new KitchenAssistantConfiguration { Server = "127.0.0.1", Username = "cook", Password = "x", DatabaseName = "shop", Theme = "BaseLight", ActiveGoodGroup = "K" }));
+            Assert.True(manager.HasKitchenAssistantConfigurationFile());
+            Assert.Equal("cook", manager.KitchenAssistantConfiguration.Username);
+            Assert.False(manager.IsDarkKitchen);
         }
 
         [Fact]
