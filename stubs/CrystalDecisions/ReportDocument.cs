@@ -1,10 +1,13 @@
 // Stand-in for the Crystal Reports runtime, which is a report renderer that can't be had here.
-// It keeps the report path, the data source and the parameters it is given, and prints or
-// exports them as plain text, so the program's print code runs and its data can be read back.
+// It keeps the report path, the data source and the parameters it is given, and prints (on the
+// printer it is given) or exports them as plain text, so the program's print code runs and its
+// data can be read back.
 using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.Data;
+using System.Drawing;
+using System.Drawing.Printing;
 using System.IO;
 using System.Text;
 using CrystalDecisions.Shared;
@@ -124,6 +127,36 @@ namespace CrystalDecisions.CrystalReports.Engine
             lock (Printed)
                 for (int i = 0; i < nCopies; i++)
                     Printed.Add(new PrintJob { PrinterName = PrintOptions.PrinterName, Text = text });
+            PrintText(text, nCopies);
+        }
+
+        /// <summary>Prints the text on the printer of PrintOptions (the default one when empty), long lines wrapped.</summary>
+        private void PrintText(string text, int nCopies)
+        {
+            string[] lines = text.Replace("\r", string.Empty).Split('\n');
+            int next = 0;
+            using (PrintDocument document = new PrintDocument())
+            using (Font font = new Font(FontFamily.GenericMonospace, 8))
+            using (StringFormat format = new StringFormat())
+            {
+                format.SetTabStops(0, new float[] { 60 });
+                if (PrintOptions.PrinterName != string.Empty) document.PrinterSettings.PrinterName = PrintOptions.PrinterName;
+                document.PrinterSettings.Copies = (short)nCopies;
+                document.DocumentName = Path.GetFileName(FileName ?? string.Empty);
+                document.PrintPage += (sender, e) =>
+                {
+                    RectangleF area = e.MarginBounds;
+                    while (next < lines.Length)
+                    {
+                        float height = e.Graphics.MeasureString(lines[next], font, (int)area.Width, format).Height;
+                        if (height > area.Height && area.Top > e.MarginBounds.Top) break;
+                        e.Graphics.DrawString(lines[next++], font, Brushes.Black, area, format);
+                        area = new RectangleF(area.Left, area.Top + height, area.Width, area.Height - height);
+                    }
+                    e.HasMorePages = next < lines.Length;
+                };
+                document.Print();
+            }
         }
 
         public Stream ExportToStream(ExportFormatType formatType)

@@ -31,13 +31,15 @@ Public Class DocumentsTests
     End Function
 
     ''' <summary>
-    ''' Saves a Print Center configuration holding the given documents of the sale entry, each with
-    ''' its action and one printer.
+    ''' Saves a Print Center configuration holding only the given documents of the sale entry (not the
+    ''' country's default ones), each with its action and one printer.
     ''' </summary>
     Private Sub Configure(ByVal db As Database, ByVal config As Configuration, ByVal ParamArray documents()() As Object)
         Using pc As New PrintCenter(db, config)
             IO.File.Delete(pc.ConfigFileName)
             pc.Load()
+            pc.ConfigurationDataSet.Tables("Printer").Clear()
+            pc.ConfigurationDataSet.Tables("Document").Clear()
             For Each document As Object() In documents
                 pc.AddDocument(New DocumentDetails With {.Path = CStr(document(0)), .DocumentType = CType(document(1), TExternalElementType)}, 2)
                 Dim tables As DataTableCollection = pc.ConfigurationDataSet.Tables
