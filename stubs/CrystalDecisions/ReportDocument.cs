@@ -1,7 +1,7 @@
 // Stand-in for the Crystal Reports runtime, which is a report renderer that can't be had here.
 // It keeps the report path, the data source and the parameters it is given, and prints (on the
-// printer it is given) or exports them as plain text, so the program's print code runs and its
-// data can be read back.
+// printer, as lines of text) or exports them as plain text, so the program's print code runs and
+// its data can be read back.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -121,37 +121,32 @@ namespace CrystalDecisions.CrystalReports.Engine
             DataSource = dataSource;
         }
 
+        /// <summary>Prints the report's text on the printer of PrintOptions (the default one when it names none).</summary>
         public void PrintToPrinter(int nCopies, bool collated, int startPageN, int endPageN)
         {
             string text = ToText();
             lock (Printed)
                 for (int i = 0; i < nCopies; i++)
                     Printed.Add(new PrintJob { PrinterName = PrintOptions.PrinterName, Text = text });
-            PrintText(text, nCopies);
-        }
-
-        /// <summary>Prints the text on the printer of PrintOptions (the default one when empty), long lines wrapped.</summary>
-        private void PrintText(string text, int nCopies)
-        {
-            string[] lines = text.Replace("\r", string.Empty).Split('\n');
-            int next = 0;
             using (PrintDocument document = new PrintDocument())
-            using (Font font = new Font(FontFamily.GenericMonospace, 8))
-            using (StringFormat format = new StringFormat())
+            using (Font font = new Font(FontFamily.GenericMonospace, 9))
             {
-                format.SetTabStops(0, new float[] { 60 });
-                if (PrintOptions.PrinterName != string.Empty) document.PrinterSettings.PrinterName = PrintOptions.PrinterName;
+                if (!string.IsNullOrEmpty(PrintOptions.PrinterName)) document.PrinterSettings.PrinterName = PrintOptions.PrinterName;
                 document.PrinterSettings.Copies = (short)nCopies;
-                document.DocumentName = Path.GetFileName(FileName ?? string.Empty);
+                document.PrinterSettings.Collate = collated;
+                string[] lines = text.Split('\n');
+                int next = 0;
                 document.PrintPage += (sender, e) =>
                 {
-                    RectangleF area = e.MarginBounds;
-                    while (next < lines.Length)
+                    // A line wider than the page goes on over the next lines, so no field is cut off; in
+                    // points, as Mono lays out and draws the wrapped text alike only in that unit.
+                    e.Graphics.PageUnit = GraphicsUnit.Point;
+                    RectangleF page = new RectangleF(e.MarginBounds.Left * 0.72f, e.MarginBounds.Top * 0.72f, e.MarginBounds.Width * 0.72f, e.MarginBounds.Height * 0.72f);
+                    for (float y = page.Top, height; next < lines.Length; y += height, next++)
                     {
-                        float height = e.Graphics.MeasureString(lines[next], font, (int)area.Width, format).Height;
-                        if (height > area.Height && area.Top > e.MarginBounds.Top) break;
-                        e.Graphics.DrawString(lines[next++], font, Brushes.Black, area, format);
-                        area = new RectangleF(area.Left, area.Top + height, area.Width, area.Height - height);
+                        height = e.Graphics.MeasureString(lines[next].TrimEnd('\r'), font, (int)page.Width).Height;
+                        if (y + height > page.Bottom && y > page.Top) break;
+                        e.Graphics.DrawString(lines[next].TrimEnd('\r'), font, Brushes.Black, new RectangleF(page.Left, y, page.Width, page.Bottom - y));
                     }
                     e.HasMorePages = next < lines.Length;
                 };
