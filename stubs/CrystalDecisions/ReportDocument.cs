@@ -138,8 +138,16 @@ namespace CrystalDecisions.CrystalReports.Engine
                 int next = 0;
                 document.PrintPage += (sender, e) =>
                 {
-                    for (float y = e.MarginBounds.Top; next < lines.Length && y + font.Height <= e.MarginBounds.Bottom; y += font.Height)
-                        e.Graphics.DrawString(lines[next++].TrimEnd('\r'), font, Brushes.Black, e.MarginBounds.Left, y);
+                    // A line wider than the page goes on over the next lines, so no field is cut off; in
+                    // points, as Mono lays out and draws the wrapped text alike only in that unit.
+                    e.Graphics.PageUnit = GraphicsUnit.Point;
+                    RectangleF page = new RectangleF(e.MarginBounds.Left * 0.72f, e.MarginBounds.Top * 0.72f, e.MarginBounds.Width * 0.72f, e.MarginBounds.Height * 0.72f);
+                    for (float y = page.Top, height; next < lines.Length; y += height, next++)
+                    {
+                        height = e.Graphics.MeasureString(lines[next].TrimEnd('\r'), font, (int)page.Width).Height;
+                        if (y + height > page.Bottom && y > page.Top) break;
+                        e.Graphics.DrawString(lines[next].TrimEnd('\r'), font, Brushes.Black, new RectangleF(page.Left, y, page.Width, page.Bottom - y));
+                    }
                     e.HasMorePages = next < lines.Length;
                 };
                 document.Print();
