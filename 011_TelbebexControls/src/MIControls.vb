@@ -21,6 +21,20 @@ End Class
 
 Public Class MIComboBox
     Inherits ComboBox
+
+    ''' <summary>
+    ''' As on Windows, a list that the system draws keeps its font's item height: under Mono the
+    ''' designers' smaller ItemHeight leaves the drop-down list's items without their text.
+    ''' </summary>
+    Public Shadows Property ItemHeight() As Integer
+        Get
+            Return MyBase.ItemHeight
+        End Get
+        Set(ByVal value As Integer)
+            If DrawMode <> DrawMode.Normal Then MyBase.ItemHeight = value
+        End Set
+    End Property
+
 End Class
 
 Public Class MICheckBox
