@@ -4,9 +4,23 @@
 Public Class MIForm
     Inherits MILocalizableForm
 
+    Private m_Modal As Boolean
+
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         SkinManager.SkinForm(Me)
+        m_Modal = Modal
         MyBase.OnLoad(e)
+    End Sub
+
+    ''' <summary>
+    ''' Mono learns a dialog's owner from the window manager, and without one (Xvfb) gives the focus
+    ''' back to no window when the dialog closes, so the keys go nowhere. The form below it gets the
+    ''' focus back on its active control, as on Windows.
+    ''' </summary>
+    Protected Overrides Sub OnHandleDestroyed(ByVal e As EventArgs)
+        MyBase.OnHandleDestroyed(e)
+        Dim below As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f IsNot Me)
+        If m_Modal AndAlso Owner Is Nothing AndAlso below IsNot Nothing AndAlso below.ActiveControl IsNot Nothing Then below.ActiveControl.Focus()
     End Sub
 
 End Class
