@@ -52,6 +52,23 @@ Public Class MIDataGridView
         End If
     End Sub
 
+    ''' <summary>
+    ''' Set while the grid still holds a row that its list has deleted: Mono's grid moves the current
+    ''' cell before it takes the row away, onto rows the list no longer holds, so the move is told
+    ''' once the row is gone.
+    ''' </summary>
+    Private m_Deleting As Boolean
+
+    Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
+        m_Deleting = m_List IsNot Nothing AndAlso MyBase.Rows.Count > m_List.Count
+        If Not m_Deleting Then MyBase.OnCurrentCellChanged(e)
+    End Sub
+
+    Protected Overrides Sub OnRowsRemoved(ByVal e As DataGridViewRowsRemovedEventArgs)
+        MyBase.OnRowsRemoved(e)
+        If m_Deleting Then OnCurrentCellChanged(EventArgs.Empty)
+    End Sub
+
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing AndAlso m_List IsNot Nothing Then RemoveHandler m_List.ListChanged, AddressOf List_ListChanged
         MyBase.Dispose(disposing)
