@@ -147,7 +147,7 @@ Public Class GoodsTests
         Dim goods As Goods = NewGoods("telbebex_test_goods_duplicates", db)
         Using db
             Dim config As Configuration = goods.Config
-            AddGood(goods, "201", "Butter", -1, "4006381333931")
+            Dim butterID As Integer = AddGood(goods, "201", "Butter", -1, "4006381333931")
             Dim g As TGood = goods.Good
             g.ID = 0
             g.Code = "202"
@@ -171,10 +171,12 @@ Public Class GoodsTests
             Assert.True(goods.IsCatalogDuplicated("X-9", 0))
             Assert.False(goods.IsCatalogDuplicated("X-9", goods.Good.ID))
 
-            ' The code of another good is refused while the setting says so, and taken when not.
+            ' The code of another good, here the selected one, is refused while the setting says so,
+            ' and taken when not.
             config.GoodDuplicateCode = Configuration.CheckMatching.Always
-            goods.Good = New TGood With {.GroupID = -1}
+            goods.Find(butterID)
             Dim frm As New GoodsEditForm(goods, goods.Nomenclature_Groups, False)
+            Assert.Equal(0, goods.Good.ID)
             frm.Show()
             Find(Of TextBox)(frm, "tbCode").Text = "201"
             Find(Of TextBox)(frm, "tbName").Text = "Cream"

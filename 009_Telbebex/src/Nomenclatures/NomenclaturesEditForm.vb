@@ -54,13 +54,15 @@ Namespace Nomenclatures
         End Sub
 
         ''' <summary>
-        ''' The record being edited and its groups; the descendant's constructor sets them.
+        ''' The record being edited and its groups; the descendant's constructor sets them. A new
+        ''' record starts from the current one without its ID, which the duplicate checks leave out.
         ''' </summary>
         Protected Sub New(ByVal nomenclatureClass As Nomenclature, ByVal groupsClass As Groups, ByVal edit As Boolean)
             Me.New()
             m_Nomenclature = nomenclatureClass
             m_GroupsClass = groupsClass
             m_Action = If(edit, ActionType.Edit, ActionType.Add)
+            If Not edit Then m_Nomenclature.NomenclatureID = 0
         End Sub
 
 #Region "Properties"
