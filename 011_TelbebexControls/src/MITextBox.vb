@@ -28,8 +28,15 @@ Public Class MITextBox
     ''' </summary>
     Public Property NumbersOnly() As Boolean
 
+    ''' <summary>
+    ''' Enter in a multi-line box breaks the line with CR LF, as on Windows; Mono's box would put a
+    ''' plain LF, which the callers' vbCrLf never finds.
+    ''' </summary>
     Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
         If NumbersOnly AndAlso Not (Char.IsDigit(e.KeyChar) OrElse Char.IsControl(e.KeyChar) OrElse ".,-".IndexOf(e.KeyChar) >= 0) Then
+            e.Handled = True
+        ElseIf Multiline AndAlso Not [ReadOnly] AndAlso e.KeyChar = ControlChars.Cr Then
+            SelectedText = vbCrLf
             e.Handled = True
         End If
         MyBase.OnKeyPress(e)

@@ -231,7 +231,12 @@ Public Class GoodsTests
 
                 dialog.Show()
                 Find(Of ComboBox)(dialog, "cmbBarcode1").Text = "2800007ww.wwwc"
-                Find(Of TextBox)(dialog, "tbBarcode3").Text = "111" & vbCrLf & "222"
+                ' Two extra barcodes typed with Enter between them.
+                Dim extra As TextBox = Find(Of TextBox)(dialog, "tbBarcode3")
+                extra.Text = "111"
+                extra.Select(3, 0)
+                GetType(TextBox).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(extra, New Object() {Message.Create(extra.Handle, &H102, New IntPtr(13), IntPtr.Zero)})
+                extra.AppendText("222")
                 Find(Of Button)(dialog, "btnOK").PerformClick()
                 Assert.Equal(DialogResult.OK, dialog.DialogResult)
                 Assert.Equal("111,222", dialog.Barcode3)
