@@ -72,6 +72,7 @@ Public Class UsersTests
             Dim olga As Integer = AddUser(users, "Olga", UserLevel.Owner)
             Dim anna As Integer = AddUser(users, "Anna", UserLevel.Admin)
             Dim bob As Integer = AddUser(users, "Bob", UserLevel.User)
+            Dim carl As Integer = AddUser(users, "Carl", UserLevel.User)
             Using frm As New UsersForm(users, True, False)
                 frm.Show()
                 Dim grid As DataGridView = Find(Of DataGridView)(frm, "dgView")
@@ -81,6 +82,14 @@ Public Class UsersTests
                     TestDatabase.AnswerMessageBox(If(userID = bob, DialogResult.Yes, DialogResult.OK))
                     Find(Of Button)(frm, "btnDelete").PerformClick()
                 Next
+
+                ' Under Bulgaria's regulation N-18 a user is only hidden, and leaves the list at once.
+                config.Country = TCountry.Bulgaria
+                SelectRow(grid, "ID", carl)
+                TestDatabase.AnswerMessageBox(DialogResult.Yes)
+                Find(Of Button)(frm, "btnDelete").PerformClick()
+                Assert.Equal(-1, CInt(db.ExecuteScalar("SELECT Deleted FROM users WHERE ID = ?", carl)))
+                Assert.DoesNotContain(carl, grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(CType(r.DataBoundItem, DataRowView)("ID"))))
             End Using
             Assert.Equal(3L, db.ExecuteScalar("SELECT COUNT(*) FROM users WHERE ID IN (1, ?, ?)", olga, anna))
             Assert.Equal(0L, db.ExecuteScalar("SELECT COUNT(*) FROM users WHERE ID = ?", bob))

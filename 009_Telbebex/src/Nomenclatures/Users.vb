@@ -192,8 +192,16 @@ Namespace Nomenclatures
             dsNomenclature.Tables(TableName).Rows.Add(row)
         End Sub
 
+        ''' <summary>
+        ''' A user disabled leaves the loaded list unless the disabled ones are listed, as Load leaves it out.
+        ''' </summary>
         Protected Overrides Sub UpdateInternal()
-            FillRow(dsNomenclature.Tables(TableName).Rows.Find(userStruct.ID))
+            Dim row As DataRow = dsNomenclature.Tables(TableName).Rows.Find(userStruct.ID)
+            If m_showAll OrElse Not userStruct.Disabled Then
+                FillRow(row)
+            Else
+                row.Table.Rows.Remove(row)
+            End If
         End Sub
 
         Private Sub FillRow(ByVal row As DataRow)
