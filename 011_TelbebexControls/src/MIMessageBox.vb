@@ -69,7 +69,7 @@ Public Class MIMessageBox
         Const buttonWidth As Integer = 80
         Const buttonHeight As Integer = 25
 
-        Using box As New Form()
+        Using box As New MIForm()
             box.Text = caption
             box.FormBorderStyle = FormBorderStyle.FixedDialog
             box.MinimizeBox = False
