@@ -519,6 +519,7 @@ Public Class NomenclaturesForm
    End Sub
    Protected Overridable Sub btnNew_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnNew.Click
       InvokeEditForm(False)
+      dgView_RefreshGrid()
    End Sub
 
    Protected Overridable Sub btnEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnEdit.Click
