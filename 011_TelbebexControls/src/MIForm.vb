@@ -19,8 +19,12 @@ Public Class MIForm
     ''' </summary>
     Protected Overrides Sub OnHandleDestroyed(ByVal e As EventArgs)
         MyBase.OnHandleDestroyed(e)
-        Dim below As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f IsNot Me)
-        If m_Modal AndAlso Owner Is Nothing AndAlso below IsNot Nothing AndAlso below.ActiveControl IsNot Nothing Then below.ActiveControl.Focus()
+        If m_Modal Then FocusFormBelow(Me)
+    End Sub
+
+    Friend Shared Sub FocusFormBelow(ByVal dialog As Form)
+        Dim below As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f IsNot dialog AndAlso f.Visible)
+        If dialog.Owner Is Nothing AndAlso below IsNot Nothing AndAlso below.ActiveControl IsNot Nothing Then below.ActiveControl.Focus()
     End Sub
 
 End Class

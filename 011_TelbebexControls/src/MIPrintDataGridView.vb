@@ -36,7 +36,14 @@ Public Class MIPrintDataGridView
         Next
         columns.Sort(Function(a, b) a.DisplayIndex.CompareTo(b.DisplayIndex))
 
-        Dim area As Rectangle = e.MarginBounds
+        ' A printed page is laid out in points: Mono's printer places text in points whatever the
+        ' page unit (its preview, in the page's unit).
+        Dim toUnit As Single = 1.0F
+        If Not PrintController.IsPreview Then
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            toUnit = 0.72F
+        End If
+        Dim area As New RectangleF(e.MarginBounds.X * toUnit, e.MarginBounds.Y * toUnit, e.MarginBounds.Width * toUnit, e.MarginBounds.Height * toUnit)
         Dim scale As Single = If(totalWidth > 0, CSng(area.Width / totalWidth), 1.0F)
         Dim rowCount As Integer = Math.Min(m_Manager.Count, m_Grid.Rows.Count)
 
@@ -93,6 +100,36 @@ Public Class MIPrintDataGridView
 
 End Class
 
+''' <summary>
+''' Mono's preview leaves its print button without an action and its Close button too low for its
+''' label. The print button prints the document on its printer, as on Windows, and the form below
+''' gets the focus back when the preview closes, as after an MIForm dialog.
+''' </summary>
 Public Class MIPrintPreviewDialog
     Inherits PrintPreviewDialog
+
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        MyBase.OnLoad(e)
+        For Each bar As ToolBar In Controls.OfType(Of ToolBar)()
+            AddHandler bar.ButtonClick, AddressOf ToolBar_ButtonClick
+            For Each closeButton As Button In bar.Controls.OfType(Of Button)()
+                closeButton.Height = 22
+            Next
+        Next
+    End Sub
+
+    Protected Overrides Sub OnHandleDestroyed(ByVal e As EventArgs)
+        MyBase.OnHandleDestroyed(e)
+        MIForm.FocusFormBelow(Me)
+    End Sub
+
+    ''' <summary>
+    ''' The first button prints, through a printer's controller: the preview leaves its own on the document.
+    ''' </summary>
+    Private Sub ToolBar_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
+        If e.Button IsNot CType(sender, ToolBar).Buttons(0) Then Exit Sub
+        Document.PrintController = New StandardPrintController()
+        Document.Print()
+    End Sub
+
 End Class
