@@ -110,7 +110,7 @@ Public Class UserReport : Implements IDisposable
     ''' Despite its name, this only strips carets when there are exactly two. For example,
     ''' "^Sales^" gives "Sales", while "^A^B^" and "Sales" are returned unchanged.
     ''' </summary>
-    Private Function GetResource(ByVal value As String) As String
+    Friend Shared Function GetResource(ByVal value As String) As String
         Dim result As String = value
 
         Dim countCaret As Integer = 0

@@ -25,7 +25,7 @@ Namespace Global.Telbebex.Reports.UsersReports
 
         Public ReadOnly Property Caption() As String
             Get
-                Return m_definition.Tables("Report").Rows(0)("Caption").ToString
+                Return Documents.UserReport.GetResource(m_definition.Tables("Report").Rows(0)("Caption").ToString)
             End Get
         End Property
 

@@ -10,8 +10,12 @@ using Telbebex.DeliveryPro.WebService.Certificate;
 
 namespace Telbebex.Delivery.Tests
 {
-    public class CertificateTests
+    public class CertificateTests : IDisposable
     {
+        private readonly KeptFiles kept = new KeptFiles(CertificateConfiguration.Instance.Settings.OutputCertFileName);
+
+        public void Dispose() => kept.Dispose();
+
         /// <summary>
         /// The certificate is made and kept as a PFX and in the user's store; importing it with
         /// certutil and binding it with netsh are Windows programs, missing here.

@@ -1,5 +1,6 @@
 using System;
 using System.Data;
+using System.IO;
 using System.Linq;
 using Telbebex.DeliveryPro.Common.DataManagement;
 using Telbebex.DeliveryPro.Common.DataManagement.Repository;
@@ -9,8 +10,12 @@ using Telbebex.DeliveryPro.Common.Print;
 
 namespace Telbebex.Delivery.Tests
 {
-    public class RepositoriesTests
+    public class RepositoriesTests : IDisposable
     {
+        private readonly KeptFiles kept = new KeptFiles(Path.Combine(Telbebex.Common.CommonModule.GetApplicationDataPath(), "App.config"));
+
+        public void Dispose() => kept.Dispose();
+
         /// <summary>
         /// A client (price group 1, the second price) and a pizza of VAT group 1 in a kitchen group.
         /// </summary>

@@ -9,8 +9,13 @@ using Telbebex.Framework.Translation.Resources;
 
 namespace Telbebex.Delivery.Tests
 {
-    public class SettingsTests
+    public class SettingsTests : IDisposable
     {
+        private static readonly string Folder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Telbebex", "DeliveryPro");
+        private readonly KeptFiles kept = new KeptFiles(Path.Combine(Folder, "DeliveryPro.config"), Path.Combine(Folder, "DeliveryProKitchenAssistant.config"));
+
+        public void Dispose() => kept.Dispose();
+
         public enum Kind
         {
             [Description("warningDialogTitle")]
@@ -27,7 +32,7 @@ namespace Telbebex.Delivery.Tests
             manager.SaveConfiguration(manager.CryptConfiguration(saved));
 
             Assert.True(manager.HasConfigurationFile());
-            string file = File.ReadAllText(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Telbebex", "DeliveryPro", "DeliveryPro.config"));
+            string file = File.ReadAllText(Path.Combine(Folder, "DeliveryPro.config"));
             Assert.DoesNotContain("pa'ss", file);
             Assert.Contains("BaseDark", file);
             Configuration loaded = manager.Configuration;

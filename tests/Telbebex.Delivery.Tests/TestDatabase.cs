@@ -1,5 +1,8 @@
+using System;
+using System.Collections.Generic;
 using System.Globalization;
 using System.IO;
+using System.Linq;
 using System.Threading;
 using Telbebex.Common;
 using Telbebex.DeliveryPro.Common.DataManagement;
@@ -70,6 +73,29 @@ namespace Telbebex.Delivery.Tests
             culture.DateTimeFormat.ShortDatePattern = "dd.MM.yyyy";
             culture.DateTimeFormat.LongTimePattern = "HH:mm:ss";
             Thread.CurrentThread.CurrentCulture = culture;
+        }
+    }
+
+    /// <summary>
+    /// Keeps the given files of the application data folder as a test finds them; disposing it puts
+    /// them back, or deletes the ones the test made, so the program keeps the user's settings.
+    /// </summary>
+    internal sealed class KeptFiles : IDisposable
+    {
+        private readonly Dictionary<string, byte[]> found;
+
+        public KeptFiles(params string[] files)
+        {
+            found = files.ToDictionary(f => f, f => File.Exists(f) ? File.ReadAllBytes(f) : null);
+        }
+
+        public void Dispose()
+        {
+            foreach (KeyValuePair<string, byte[]> file in found)
+            {
+                if (file.Value != null) File.WriteAllBytes(file.Key, file.Value);
+                else if (File.Exists(file.Key)) File.Delete(file.Key);
+            }
         }
     }
 }

@@ -7,6 +7,24 @@ Imports Telbebex.Documents.PrintCenter
 Imports Telbebex.Setup
 
 Public Class DocumentsTests
+    Implements IDisposable
+
+    ''' <summary>
+    ''' The program's settings and the Print Center configuration that these tests write, as each
+    ''' test found them; Dispose puts them back (or deletes the ones it made).
+    ''' </summary>
+    Private ReadOnly m_settings As String() = {Path.Combine(CommonModule.GetApplicationDataPath, "App.config"), Path.Combine(CommonModule.GetApplicationDataPath, "PrintCenterConfigBG.xml")}
+    Private ReadOnly m_found As Byte()() = m_settings.Select(Function(f) If(IO.File.Exists(f), IO.File.ReadAllBytes(f), Nothing)).ToArray
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For i As Integer = 0 To m_settings.Length - 1
+            If m_found(i) IsNot Nothing Then
+                IO.File.WriteAllBytes(m_settings(i), m_found(i))
+            ElseIf IO.File.Exists(m_settings(i)) Then
+                IO.File.Delete(m_settings(i))
+            End If
+        Next
+    End Sub
 
     ''' <summary>
     ''' A database with sale 1: two pieces of good 1 at 5 + 1 VAT and one tea at 10 + 2 VAT, paid 24 in cash.

@@ -1,3 +1,4 @@
+Imports CrystalDecisions.CrystalReports.Engine
 Imports System.Reflection
 Imports Telbebex.Common
 Imports Telbebex.Controls
@@ -275,6 +276,40 @@ Public Class GoodsTests
             Find(Of TextBox)(catalogs, "tbMetro").Text = "C-2"
             catalogs.Close()
             Assert.True(catalogs.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SavedGoodWithPrintBarcodesPrintsItsPriceLabel()
+        Dim db As Database = Nothing
+        Dim goods As Goods = NewGoods("telbebex_test_goods_label", db)
+        Using db
+            Dim drinksID As Integer = goods.Nomenclature_Groups.AddGroupPath("Drinks")
+            goods.Nomenclature_Groups.Load()
+            Dim id As Integer = AddGood(goods, "101", "Label test", drinksID, "3800000001017")
+            db.ExecuteNonQuery("UPDATE goods SET PriceOut1 = 2.75 WHERE ID = ?", id)
+            goods.Load()
+            goods.Find(id)
+            Program.Config.PrintPreview = False
+            PrintCrystal = AddressOf New MainForm().PrintCrystalReport
+            ReportDocument.Printed.Clear()
+            ' The test host has no entry assembly, so the program's folder is the install path that
+            ' the registry gives.
+            Dim install As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Telbebex\Warehouse Pro")
+            install.SetValue("Install Bin Path", AppDomain.CurrentDomain.BaseDirectory)
+            Using frm As New GoodsEditForm(goods, goods.Nomenclature_Groups, True)
+                frm.Show()
+                ' The Print barcodes box that the form adds when the program is started with mirkas,
+                ' ticked, as it is when the good is saved.
+                Find(Of TabPage)(frm, "tbpBasic").Controls.Add(New CheckBox With {.Name = "chbQuickPrint", .Checked = True})
+                GetType(GoodsEditForm).GetMethod("PrintBarcode", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)
+            End Using
+            Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("Software\Telbebex")
+            Dim label As String = ReportDocument.Printed.Single().Text
+            Assert.StartsWith("GoodsPriceLabel.rpt.dat", label)
+            For Each value As String In {"Label test", "3800000001017", "2.75", "Drinks"}
+                Assert.Contains(value, label)
+            Next
         End Using
     End Sub
 
