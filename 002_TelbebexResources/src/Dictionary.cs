@@ -82,6 +82,7 @@ namespace Telbebex.Resources
 			set
 			{
 				Dictionary._productName = value;
+				Dictionary._useSpareENResourceStore = Dictionary.GetUseEnglishDictionary();
 			}
 		}
 
@@ -105,8 +106,7 @@ namespace Telbebex.Resources
 
 		/// <summary>
 		/// Order matters: ProductName must be set before GetUseEnglishDictionary runs, because it
-		/// picks the config path and format from it. A ProductName set later does not re-read the
-		/// setting.
+		/// picks the config path and format from it. Setting ProductName re-reads the setting.
 		/// </summary>
 		static Dictionary()
 		{
@@ -448,6 +448,10 @@ namespace Telbebex.Resources
 				// Loads straight into the shared store and clears it afterwards. The next plain
 				// call then reloads the current culture, so this is not safe alongside other
 				// callers.
+				if ((!Dictionary._useSpareENResourceStore ? false : Dictionary._spareENResourceStore == null))
+				{
+					Dictionary.Load(Dictionary._ENTwoLetterISOLanguageName, ref Dictionary._spareENResourceStore);
+				}
 				Dictionary.Load(culture.TwoLetterISOLanguageName, ref Dictionary._resourceStore);
 				if (Dictionary._resourceStore.ContainsKey(resourceName))
 				{
