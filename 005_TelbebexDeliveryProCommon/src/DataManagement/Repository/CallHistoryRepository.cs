@@ -87,13 +87,14 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
         /// <returns>List with last N records</returns>
         public IList<CallHistory> LoadRecentCalls(int numberOfRecords = 20)
         {
-            // TOP has no ORDER BY, so the rows returned are not guaranteed to be the most recent
-            // ones.
+            // TOP is combined with ORDER BY DateTime descending, so the most recent rows are
+            // returned.
             var sql = string.Format(@"SELECT TOP {0} Partners.Company AS ClientName,Partners.Phone AS ClientPhoneNumber,CallHistory.DateTime AS CallDate,CallHistory.CallDuration,
                               CallHistory.IsAnsweredState AS CallState,CallHistory.Location,CallHistory.Description AS CallDescription,
                               CallHistory.IsBlocked AS IsBlocked,Users.Name AS OperatorName FROM CallHistory
                               Inner Join Partners ON Partners.ID=PartnerID
-                              Inner Join Users ON Users.ID=CallHistory.UserId", numberOfRecords);
+                              Inner Join Users ON Users.ID=CallHistory.UserId
+                              ORDER BY CallHistory.DateTime DESC", numberOfRecords);
             try
             {
                 var dt = Database.ExecuteDataset(sql).Tables[0];
@@ -116,7 +117,7 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
 
             if (!filterByState)
             {
-                // The dates are formatted with the current culture, and the server is told to read
+                // The dates are written day-month-year, and the server is told to read
                 // them as day-month-year. Both ends of BETWEEN are inclusive.
                 sql = string.Format(@"SET dateformat dmy 
                            SELECT Partners.Company AS ClientName,Partners.Phone AS ClientPhoneNumber,CallHistory.DateTime AS CallDate,CallHistory.CallDuration,CallHistory.IsAnsweredState AS CallState,
@@ -124,7 +125,7 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
                                   INNER JOIN Partners ON Partners.ID=PartnerID
                                   INNER JOIN Users ON Users.ID=CallHistory.UserId
                             WHERE DateTime between '{0}' and '{1}' 
-                            ORDER BY DateTime Desc", fromDate, toDate);
+                            ORDER BY DateTime Desc", ToSqlDateTime(fromDate), ToSqlDateTime(toDate));
             }
             else
             {
@@ -135,7 +136,7 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
                                   INNER JOIN Users ON Users.ID=CallHistory.UserId
                             WHERE DateTime between '{0}' AND '{1}' 
                             AND IsAnsweredState = {2}
-                            ORDER BY DateTime Desc", fromDate, toDate, state);
+                            ORDER BY DateTime Desc", ToSqlDateTime(fromDate), ToSqlDateTime(toDate), state);
 
             }
 

@@ -1,6 +1,7 @@
 using Telbebex.DeliveryPro.Common.Models;
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Runtime.CompilerServices;
 using Telbebex.DeliveryPro.Common.Helpers;
 
@@ -38,6 +39,15 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
         protected static string EscapeSqlValue(string value)
         {
             return value == null ? null : value.Replace("'", "''");
+        }
+
+        /// <summary>
+        /// Writes a date as day.month.year hours:minutes:seconds, the order that SET dateformat dmy
+        /// reads, whatever the thread's culture.
+        /// </summary>
+        protected static string ToSqlDateTime(DateTime value)
+        {
+            return value.ToString("dd.MM.yyyy HH:mm:ss", CultureInfo.InvariantCulture);
         }
 
         public abstract IList<T> GetAllEntities();
