@@ -42,7 +42,7 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
         /// </summary>
         public void SaveEcrReceipt(Order order, ECRData ecrData)
         {
-            var sql = string.Format(@"INSERT INTO ecrreceipts (OperType, Acct, ReceiptID, ReceiptDate, ReceiptType, ECRID, [Description], [Total], UserID, UserRealTime) 
+            var sql = string.Format(CultureInfo.InvariantCulture, @"INSERT INTO ecrreceipts (OperType, Acct, ReceiptID, ReceiptDate, ReceiptType, ECRID, [Description], [Total], UserID, UserRealTime) 
                           VALUES (2, {0}, {1}, '{2}', {3}, '{4}', '{5}', {6}, {7}, GETDATE())",
                                   order.Acct,
                                   ecrData.ReceiptID,
