@@ -16,14 +16,15 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
         }
 
         /// <summary>
-        /// Each GetGoods call queries the database, so a lookup runs the query twice. If the query
-        /// succeeds but returns no rows, indexing the empty list throws.
+        /// The lookup queries the database once. If the query fails or returns no rows, null is
+        /// returned.
         /// </summary>
         public override Good GetById(int id)
         {
-            if (GetGoods(id) == null)
+            var goods = GetGoods(id);
+            if (goods == null || goods.Count == 0)
                 return null;
-            return GetGoods(id)[0];
+            return goods[0];
         }
 
         private IList<Good> GetGoods(int id = 0)
