@@ -105,9 +105,10 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
                                   City='{2}',
                                   Address='{3}',
                                   Phone='{4}',
-                                  Phone2='{5}'
+                                  Phone2='{5}',
+                                  Address2='{7}'
                               WHERE ID='{6}'"
-                , EscapeSqlValue(partner.Name), EscapeSqlValue(partner.Name), EscapeSqlValue(partner.City), EscapeSqlValue(partner.Address), EscapeSqlValue(partner.PhoneNumber), EscapeSqlValue(partner.PhoneNumber2), partner.Id);
+                , EscapeSqlValue(partner.Name), EscapeSqlValue(partner.Name), EscapeSqlValue(partner.City), EscapeSqlValue(partner.Address), EscapeSqlValue(partner.PhoneNumber), EscapeSqlValue(partner.PhoneNumber2), partner.Id, EscapeSqlValue(partner.Address2));
             Database.ExecuteScalar(queryToExecute);
         }
         /// <summary>
