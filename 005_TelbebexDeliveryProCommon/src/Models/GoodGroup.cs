@@ -8,7 +8,7 @@ namespace Telbebex.DeliveryPro.Common.Models
     /// A node in a tree of goods groups. Children starts empty, so it is not null after
     /// construction.
     /// </summary>
-    public class GoodGroup : IEntity
+    public class GoodGroup : IEntity, INotifyPropertyChanged
     {
         public event PropertyChangedEventHandler PropertyChanged;
         protected void OnPropertyChanged([CallerMemberName] string propName = "")
