@@ -35,11 +35,10 @@ namespace Telbebex.DeliveryPro.Common.Print
         /// </summary>
         public string DeviceSerialNumber
         {
-            // This getter does not check FP_Driver for null. It is read only after the constructor
-            // has created the driver.
+            // This getter returns the fallback serial when FP_Driver is null or not connected.
             get
             {
-                if (FP_Driver.IsConnected)
+                if (FP_Driver != null && FP_Driver.IsConnected)
                 {
                     return FP_Driver.Serial;
                 }
