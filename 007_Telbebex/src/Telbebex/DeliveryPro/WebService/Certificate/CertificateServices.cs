@@ -392,7 +392,7 @@ namespace Telbebex.DeliveryPro.WebService.Certificate
             var authorityKeyIdentifierExtension =
                 new AuthorityKeyIdentifier(
                 SubjectPublicKeyInfoFactory.CreateSubjectPublicKeyInfo(issuerKeyPair.Public),
-                new GeneralNames(new GeneralName(Org.BouncyCastle.Asn1.X509.GeneralName.IPAddress, issuerDN)),
+                new GeneralNames(new GeneralName(Org.BouncyCastle.Asn1.X509.GeneralName.DirectoryName, issuerDN)),
                 issuerSerialNumber);
             certificateGenerator.AddExtension(X509Extensions.AuthorityKeyIdentifier.Id, false, authorityKeyIdentifierExtension);
             Thread.Sleep(400);
