@@ -72,6 +72,7 @@ namespace Telbebex.Framework.Translation.Resources
             foreach (XmlNode node in root.ChildNodes)
             {
                 isSet = false;
+                if (node.Attributes == null) continue;
                 // An entry with no matching Product attribute is skipped entirely.
                 foreach (XmlAttribute attr in node.Attributes)
                 {
@@ -95,6 +96,7 @@ namespace Telbebex.Framework.Translation.Resources
             {
                 // The "Languages" child is not a text entry and is left out.
                 if (node.Name == "Languages") continue;
+                if (node.Attributes == null) continue;
                 foreach (XmlAttribute attr in node.Attributes)
                 {
                     if (attr.Name == "Key")
