@@ -744,7 +744,7 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
 			                     INNER Join Users ON Operations.OperatorID=Users.ID
                               WHERE Operations.OperType = 2 AND 
                                     Operations.UserRealTime BETWEEN '{0}' AND '{1}'                
-                              ORDER BY Operations.UserRealTime DESC", fromDate, toDate);
+                              ORDER BY Operations.UserRealTime DESC", ToSqlDateTime(fromDate), ToSqlDateTime(toDate));
                     }
                     else
                     {
@@ -761,7 +761,7 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
                               WHERE Operations.OperType = 2 AND 
                                     Operations.ObjectID = {0} AND
                                     Operations.UserRealTime BETWEEN '{1}' AND '{2}'                
-                              ORDER BY Operations.UserRealTime DESC", activeObjectId, fromDate, toDate);
+                              ORDER BY Operations.UserRealTime DESC", activeObjectId, ToSqlDateTime(fromDate), ToSqlDateTime(toDate));
                     }
                 }
                 else
@@ -781,7 +781,7 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
                               WHERE Operations.OperType = 2 AND 
                                     Operations.UserRealTime BETWEEN '{0}' AND '{1}' AND
                                     Operations.OperatorID={2}
-                              ORDER BY Operations.UserRealTime DESC", fromDate, toDate, supplierId);
+                              ORDER BY Operations.UserRealTime DESC", ToSqlDateTime(fromDate), ToSqlDateTime(toDate), supplierId);
                     }
                     else
                     {
@@ -799,7 +799,7 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
                                     Operations.ObjectID = {0} AND
                                     Operations.UserRealTime BETWEEN '{1}' AND '{2}' AND
                                     Operations.OperatorID={3}
-                              ORDER BY Operations.UserRealTime DESC", activeObjectId, fromDate, toDate, supplierId);
+                              ORDER BY Operations.UserRealTime DESC", activeObjectId, ToSqlDateTime(fromDate), ToSqlDateTime(toDate), supplierId);
                     }
 
                 }
@@ -832,7 +832,7 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
             var query = string.Format(@"  SET dateformat dmy
                                 SELECT oi.Acct,oi.note,oi.OrderStatus,oi.UserRealTime,oi.PartnerID,oi.OperatorID,oi.UserID,oi.RefuseNote FROM OrdersInfo as oi                          
                                 WHERE oi.OrderStatus = {0} AND oi.UserRealTime BETWEEN '{1}' AND '{2}'                                
-                                ORDER BY oi.OrderStatus ASC", (int)status, fromDate, toDate);
+                                ORDER BY oi.OrderStatus ASC", (int)status, ToSqlDateTime(fromDate), ToSqlDateTime(toDate));
 
             try
             {
@@ -893,7 +893,7 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
             var query = string.Format(@"SET dateformat dmy
                                 SELECT oi.Acct,oi.note,oi.OrderStatus,oi.UserRealTime,oi.PartnerID,oi.OperatorID,oi.UserID,oi.RefuseNote FROM OrdersInfo as oi                           
                                 WHERE  oi.UserRealTime BETWEEN '{0}' AND '{1}'                                 
-                                ORDER BY oi.OrderStatus ASC", fromDate, toDate);
+                                ORDER BY oi.OrderStatus ASC", ToSqlDateTime(fromDate), ToSqlDateTime(toDate));
 
             try
             {
