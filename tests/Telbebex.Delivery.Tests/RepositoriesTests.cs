@@ -1,7 +1,9 @@
 using System;
 using System.Data;
+using System.Globalization;
 using System.IO;
 using System.Linq;
+using System.Threading;
 using Telbebex.DeliveryPro.Common.DataManagement;
 using Telbebex.DeliveryPro.Common.DataManagement.Repository;
 using Telbebex.DeliveryPro.Common.Enums;
@@ -152,22 +154,28 @@ namespace Telbebex.Delivery.Tests
                 Partner client = Prepare(db, work, out int pizzaID);
                 Assert.Equal("Maria's", Assert.Single(work.Partners.GetFilteredPartners(ClientFilterEnum.Phone, "0888")).Name);
                 client.PhoneNumber2 = "029876543";
+                client.Address2 = "2nd floor";
                 work.Partners.Update(client);
                 Assert.Equal(client.Id, Assert.Single(work.Partners.GetFilteredPartners(ClientFilterEnum.Company, "Maria")).Id);
-                Assert.Equal(client.Id, work.Partners.GetByPhone("9876543").Id);
+                Assert.Equal("2nd floor", work.Partners.GetByPhone("9876543").Address2);
 
                 Assert.True(work.CallHistories.Add(new CallHistory { Partner = client, User = new User { Id = 1 }, IsAnswered = true, CallDuration = 30, Location = "Sofia", Description = "It's about the pizza" }));
                 CallHistory call = Assert.Single(work.CallHistories.FilterFromDateToDate(DateTime.Today, DateTime.Today.AddDays(1), true, 1));
                 Assert.Equal("It's about the pizza", call.Description);
                 Assert.Empty(work.CallHistories.FilterFromDateToDate(DateTime.Today, DateTime.Today.AddDays(1), true, 0));
+                // Neither the dates of a filter nor a receipt's total depend on the thread's culture.
+                Thread.CurrentThread.CurrentCulture = new CultureInfo("en-US");
+                Assert.Single(work.CallHistories.FilterFromDateToDate(DateTime.Today, DateTime.Today.AddDays(1), false, 0));
+                Thread.CurrentThread.CurrentCulture = new CultureInfo("bg-BG");
 
                 var receipts = new ECRReceiptsRepository(db);
                 Assert.Equal(1, receipts.GetSaleNumber("DT000001"));
-                receipts.SaveEcrReceipt(new Order { Acct = 5, TotalPrice = 24, User = new User { Id = 1 } },
+                receipts.SaveEcrReceipt(new Order { Acct = 5, TotalPrice = 24.5, User = new User { Id = 1 } },
                     new ECRData { ReceiptID = 41, ReceiptDate = DateTime.Now, ReceiptType = ReceiptTypes.FiscalReceipt, ECRID = "DT000001", Description = "it's 41" });
                 Assert.Equal(42, receipts.GetSaleNumber("DT000001"));
 
                 Assert.Equal("Pizza", Assert.Single(work.Goods.GetAllEntities()).Name);
+                Assert.Null(work.Goods.GetById(pizzaID + 1));
                 Assert.Contains("Kitchen", new GoodsGroupsRepository(db).GetAllEntities().Select(g => g.Name));
                 Assert.Single(work.Objects.GetAllEntities());
                 Assert.False(string.IsNullOrEmpty(new CurrenciesRepository(db).GetCurrencyName()));
