@@ -5,7 +5,9 @@ using System.Net;
 using System.Net.Http;
 using System.Security.Cryptography.X509Certificates;
 using System.Web.Http.Controllers;
+using Org.BouncyCastle.Asn1.X509;
 using Org.BouncyCastle.X509;
+using Org.BouncyCastle.X509.Extension;
 using Telbebex.DeliveryPro.WebService.Certificate;
 
 namespace Telbebex.Delivery.Tests
@@ -39,6 +41,10 @@ namespace Telbebex.Delivery.Tests
             // This machine's address, as an IP address (its bytes in hex) and as a DNS name.
             Assert.Contains(Dns.GetHostEntry(Dns.GetHostName()).AddressList, a =>
                 names.Contains("7 #" + string.Concat(a.GetAddressBytes().Select(b => b.ToString("x2")))) && names.Contains("2 " + a));
+            // The authority key identifier names the issuer by its distinguished name.
+            var authority = AuthorityKeyIdentifier.GetInstance(X509ExtensionUtilities.FromExtensionValue(
+                new X509CertificateParser().ReadCertificate(certificate.RawData).GetExtensionValue(X509Extensions.AuthorityKeyIdentifier)));
+            Assert.Equal(GeneralName.DirectoryName, authority.AuthorityCertIssuer.GetNames().Single().TagNo);
             var store = new X509Store(StoreName.My, StoreLocation.CurrentUser);
             store.Open(OpenFlags.ReadOnly);
             Assert.Single(store.Certificates.Find(X509FindType.FindByThumbprint, certificate.Thumbprint, false));
