@@ -124,40 +124,40 @@ namespace Telbebex.Resources
 		/// </summary>
 		private static bool Load(string cultureName, ref Hashtable resourceStore)
 		{
-			string str = Path.Combine(Dictionary.StartupPath(), "Resources");
-			string str1 = Path.Combine(str, string.Format(fileName, cultureName));
+			string resourcesFolder = Path.Combine(Dictionary.StartupPath(), "Resources");
+			string resxFile = Path.Combine(resourcesFolder, string.Format(fileName, cultureName));
 			resourceStore = new Hashtable();
-			Hashtable hashtable = new Hashtable();
+			Hashtable resxOnly = new Hashtable();
 			checked
 			{
 				// Entries from Dictionary.xml go in first. A duplicate key there keeps the last
 				// value read.
-				foreach (KeyValuePair<string, string> current in Dictionary.LoadExternalDict(Dictionary._productName, cultureName))
+				foreach (KeyValuePair<string, string> entry in Dictionary.LoadExternalDict(Dictionary._productName, cultureName))
 				{
-					if (resourceStore.ContainsKey(current.Key))
+					if (resourceStore.ContainsKey(entry.Key))
 					{
-						resourceStore[current.Key] = current.Value;
+						resourceStore[entry.Key] = entry.Value;
 					}
 					else
 					{
-						resourceStore.Add(current.Key, current.Value);
+						resourceStore.Add(entry.Key, entry.Value);
 					}
 				}
-				if ((string.IsNullOrEmpty(str1) ? false : File.Exists(str1)))
+				if ((string.IsNullOrEmpty(resxFile) ? false : File.Exists(resxFile)))
 				{
-					ResXResourceReader resXResourceReader = new ResXResourceReader(str1);
+					ResXResourceReader resXResourceReader = new ResXResourceReader(resxFile);
 					IEnumerator enumerator = resXResourceReader.GetEnumerator();
 					while (enumerator.MoveNext())
 					{
-						DictionaryEntry current1 = (DictionaryEntry)enumerator.Current;
+						DictionaryEntry resxEntry = (DictionaryEntry)enumerator.Current;
 						// A resx entry never overrides an XML entry with the same key; the XML
 						// dictionary wins.
-						if (!resourceStore.ContainsKey(RuntimeHelpers.GetObjectValue(current1.Key)))
+						if (!resourceStore.ContainsKey(resxEntry.Key))
 						{
-							resourceStore.Add(RuntimeHelpers.GetObjectValue(current1.Key), RuntimeHelpers.GetObjectValue(current1.Value));
+							resourceStore.Add(resxEntry.Key, resxEntry.Value);
 							// This table collects the keys that exist only in the resx file. It
 							// can be passed to SaveDifference, which is not called here.
-							hashtable.Add(RuntimeHelpers.GetObjectValue(current1.Key), RuntimeHelpers.GetObjectValue(current1.Value));
+							resxOnly.Add(resxEntry.Key, resxEntry.Value);
 						}
 					}
 					resXResourceReader.Close();
@@ -172,22 +172,22 @@ namespace Telbebex.Resources
 		/// </summary>
 		private static void SaveDifference(Hashtable resourceStore)
 		{
-			string str = Path.Combine(Dictionary.StartupPath(), "Resources");
-			string str1 = Path.Combine(str, "Difference.txt");
-			if (File.Exists(str1))
+			string resourcesFolder = Path.Combine(Dictionary.StartupPath(), "Resources");
+			string differenceFile = Path.Combine(resourcesFolder, "Difference.txt");
+			if (File.Exists(differenceFile))
 			{
-				File.Delete(str1);
+				File.Delete(differenceFile);
 			}
 			if (resourceStore.Count > 0)
 			{
-				StreamWriter streamWriter = new StreamWriter(str1, true);
+				StreamWriter streamWriter = new StreamWriter(differenceFile, true);
 				try
 				{
 					IEnumerator enumerator = resourceStore.Keys.GetEnumerator();
 					while (enumerator.MoveNext())
 					{
-						string str2 = Conversions.ToString(enumerator.Current);
-						streamWriter.WriteLine(string.Concat(str2, "  ", resourceStore[str2].ToString()));
+						string key = Conversions.ToString(enumerator.Current);
+						streamWriter.WriteLine(string.Concat(key, "  ", resourceStore[key].ToString()));
 					}
 					streamWriter.Flush();
 					streamWriter.Close();
@@ -196,7 +196,7 @@ namespace Telbebex.Resources
 				{
 					if (streamWriter != null)
 					{
-						((IDisposable)streamWriter).Dispose();
+						streamWriter.Dispose();
 					}
 				}
 			}
@@ -214,59 +214,59 @@ namespace Telbebex.Resources
 		/// </summary>
 		private static Dictionary<string, string> LoadExternalDict(string productName, string culture)
 		{
-			Dictionary<string, string> strs = new Dictionary<string, string>();
+			Dictionary<string, string> texts = new Dictionary<string, string>();
 			checked
 			{
 				XmlDocument xmlDocument = Dictionary.LoadResourcesXmlFile();
 				if (xmlDocument == null)
 				{
-					return strs;
+					return texts;
 				}
 				IEnumerator enumerator = xmlDocument.SelectNodes("/TranslationDictionaries/Dictionary").GetEnumerator();
 				while (enumerator.MoveNext())
 				{
-					XmlNode current = (XmlNode)enumerator.Current;
-					if (current.Attributes.GetNamedItem("Product") != null && (Operators.CompareString(current.Attributes.GetNamedItem("Product").Value, "All", false) == 0 || Operators.CompareString(current.Attributes.GetNamedItem("Product").Value, productName, false) == 0))
+					XmlNode dictionaryNode = (XmlNode)enumerator.Current;
+					if (dictionaryNode.Attributes.GetNamedItem("Product") != null && (Operators.CompareString(dictionaryNode.Attributes.GetNamedItem("Product").Value, "All", false) == 0 || Operators.CompareString(dictionaryNode.Attributes.GetNamedItem("Product").Value, productName, false) == 0))
 					{
-						XmlNodeList xmlNodeLists = current.SelectNodes("Data");
-						IEnumerator enumerator1 = xmlNodeLists.GetEnumerator();
-						while (enumerator1.MoveNext())
+						XmlNodeList dataNodes = dictionaryNode.SelectNodes("Data");
+						IEnumerator dataEnumerator = dataNodes.GetEnumerator();
+						while (dataEnumerator.MoveNext())
 						{
-							XmlNode xmlNodes = (XmlNode)enumerator1.Current;
-							string value = (xmlNodes.Attributes["Key"] == null ? null : xmlNodes.Attributes["Key"].Value);
-							XmlNode value1 = null;
-							if (!(xmlNodes.SelectSingleNode("Values") == null))
+							XmlNode dataNode = (XmlNode)dataEnumerator.Current;
+							string key = (dataNode.Attributes["Key"] == null ? null : dataNode.Attributes["Key"].Value);
+							XmlNode languageValue = null;
+							if (!(dataNode.SelectSingleNode("Values") == null))
 							{
-								IEnumerator enumerator2 = xmlNodes.SelectSingleNode("Values").GetEnumerator();
-								while (enumerator2.MoveNext())
+								IEnumerator valueNodes = dataNode.SelectSingleNode("Values").GetEnumerator();
+								while (valueNodes.MoveNext())
 								{
-									XmlNode xmlNodes1 = (XmlNode)enumerator2.Current;
+									XmlNode valueNode = (XmlNode)valueNodes.Current;
 									// The language match ignores case, so "EN" in the file matches
 									// "en". Only the first matching value per Data node is used.
-									if ((!(xmlNodes1.Attributes["Lang"] == null) && Operators.CompareString(xmlNodes1.Attributes["Lang"].Value.ToLowerInvariant(), culture.ToLowerInvariant(), false) == 0 ? true : false))
+									if ((!(valueNode.Attributes["Lang"] == null) && Operators.CompareString(valueNode.Attributes["Lang"].Value.ToLowerInvariant(), culture.ToLowerInvariant(), false) == 0 ? true : false))
 									{
-										value1 = xmlNodes1;
+										languageValue = valueNode;
 										break;
 									}
 								}
 							}
 							// Data nodes without a Key attribute or without a value for this
 							// language add nothing.
-							if ((value1 == null || value == null ? false : true))
+							if ((languageValue == null || key == null ? false : true))
 							{
-								if (strs.ContainsKey(value))
+								if (texts.ContainsKey(key))
 								{
-									strs[value] = value1.InnerText;
+									texts[key] = languageValue.InnerText;
 								}
 								else
 								{
-									strs.Add(value, value1.InnerText);
+									texts.Add(key, languageValue.InnerText);
 								}
 							}
 						}
 					}
 				}
-				return strs;
+				return texts;
 			}
 		}
 
@@ -276,12 +276,12 @@ namespace Telbebex.Resources
 			// With no resolver, external entities and DTDs referenced from the file are not
 			// fetched.
 			xmlDocument.XmlResolver = null;
-			string str = Path.Combine(Path.Combine(Dictionary.StartupPath(), "Resources"), "Dictionary.xml");
-			if (!File.Exists(str))
+			string dictionaryFile = Path.Combine(Path.Combine(Dictionary.StartupPath(), "Resources"), "Dictionary.xml");
+			if (!File.Exists(dictionaryFile))
 			{
 				return null;
 			}
-			xmlDocument.Load(str);
+			xmlDocument.Load(dictionaryFile);
 			return xmlDocument;
 		}
 
@@ -292,65 +292,64 @@ namespace Telbebex.Resources
 		/// </summary>
 		private static bool GetUseEnglishDictionary()
 		{
-			bool flag;
-			string item = "UseSpareEnglishDictionary";
-			string str = "True";
-			string str1 = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), string.Concat("Telbebex\\", (Operators.CompareString(Dictionary.ProductName, "ArchiPro", false) == 0 ? "Archi Pro" : "Warehouse Pro")));
-			string str2 = Path.Combine(str1, (Operators.CompareString(Dictionary.ProductName, "ArchiPro", false) == 0 ? "Telbebex Archi Pro.config" : "App.config"));
+			bool useEnglish;
+			string settingName = "UseSpareEnglishDictionary";
+			string defaultValue = "True";
+			string configFolder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), string.Concat("Telbebex\\", (Operators.CompareString(Dictionary.ProductName, "ArchiPro", false) == 0 ? "Archi Pro" : "Warehouse Pro")));
+			string configFile = Path.Combine(configFolder, (Operators.CompareString(Dictionary.ProductName, "ArchiPro", false) == 0 ? "Telbebex Archi Pro.config" : "App.config"));
 			try
 			{
-				bool fileName = File.Exists(str2);
-				if (fileName)
+				if (File.Exists(configFile))
 				{
 					XmlDocument xmlDocument = new XmlDocument();
 					xmlDocument.XmlResolver = null;
-					xmlDocument.Load(str2);
-					XmlElement item1 = (Operators.CompareString(Dictionary.ProductName, "ArchiPro", false) == 0 ? (XmlElement)xmlDocument.DocumentElement.SelectSingleNode(string.Concat("/Settings/", item)) : (XmlElement)xmlDocument.DocumentElement.SelectSingleNode(string.Concat("/configuration/appSettings/add[@key='", item, "']")));
+					xmlDocument.Load(configFile);
+					XmlElement setting = (Operators.CompareString(Dictionary.ProductName, "ArchiPro", false) == 0 ? (XmlElement)xmlDocument.DocumentElement.SelectSingleNode(string.Concat("/Settings/", settingName)) : (XmlElement)xmlDocument.DocumentElement.SelectSingleNode(string.Concat("/configuration/appSettings/add[@key='", settingName, "']")));
 					// For ArchiPro this always yields "", which sends it to the InnerText branch
 					// below.
-					string value = (item1 == null || !item1.HasAttribute("value") || Operators.CompareString(Dictionary.ProductName, "ArchiPro", false) == 0 ? "" : item1.Attributes.GetNamedItem("value").Value);
+					string value = (setting == null || !setting.HasAttribute("value") || Operators.CompareString(Dictionary.ProductName, "ArchiPro", false) == 0 ? "" : setting.Attributes.GetNamedItem("value").Value);
 					if (Operators.CompareString(value, "", false) == 0)
 					{
-						value = (!(item1 == null || Operators.CompareString(Dictionary.ProductName, "ArchiPro", false) != 0) ? item1.InnerText : "");
+						value = (!(setting == null || Operators.CompareString(Dictionary.ProductName, "ArchiPro", false) != 0) ? setting.InnerText : "");
 						if (Operators.CompareString(value, "", false) == 0)
 						{
 							// A missing or empty setting is written back as "True" so the config
 							// file shows the option.
-							Dictionary.SetUseEnglishDictionaryKey(ref xmlDocument, ref item1, item, str, str2);
-							value = str;
+							Dictionary.SetUseEnglishDictionaryKey(ref xmlDocument, ref setting, settingName, defaultValue, configFile);
+							value = defaultValue;
 						}
 					}
 					if (Operators.CompareString(value.ToLowerInvariant(), "true", false) == 0)
 					{
-						flag = true;
-						return flag;
+						useEnglish = true;
+						return useEnglish;
 					}
 					else if (Operators.CompareString(value.ToLowerInvariant(), "false", false) == 0)
 					{
-						flag = false;
-						return flag;
+						useEnglish = false;
+						return useEnglish;
 					}
 					else
 					{
 						// Values other than true/false, ignoring case, are overwritten with
 						// "True".
-						Dictionary.SetUseEnglishDictionaryKey(ref xmlDocument, ref item1, item, str, str2);
-						flag = true;
-						return flag;
+						Dictionary.SetUseEnglishDictionaryKey(ref xmlDocument, ref setting, settingName, defaultValue, configFile);
+						useEnglish = true;
+						return useEnglish;
 					}
 				}
 				else
 				{
-					flag = true;
+					useEnglish = true;
 				}
 			}
 			catch (Exception exception)
 			{
 				ProjectData.SetProjectError(exception);
-				flag = true;
+				useEnglish = true;
 				ProjectData.ClearProjectError();
 			}
-			return flag;
+			return useEnglish;
 		}
 
 		/// <summary>
@@ -361,8 +360,8 @@ namespace Telbebex.Resources
 		{
 			checked
 			{
-				bool flag = !(Node == null);
-				if (!flag)
+				bool nodeExists = !(Node == null);
+				if (!nodeExists)
 				{
 					Node = xd.CreateElement(Operators.CompareString(Dictionary.ProductName, "ArchiPro", false) == 0 ? key : "add");
 				}
@@ -375,7 +374,7 @@ namespace Telbebex.Resources
 					Node.SetAttribute("key", key);
 					Node.SetAttribute("value", defaultValue);
 				}
-				if (!flag)
+				if (!nodeExists)
 				{
 					XmlNode xmlNode = xd.DocumentElement.SelectSingleNode(Operators.CompareString(Dictionary.ProductName, "ArchiPro", false) == 0 ? "/Settings" : "/configuration/appSettings");
 					if (xmlNode == null)
@@ -416,8 +415,8 @@ namespace Telbebex.Resources
 		/// </summary>
 		public static string GetResource(string resourceName)
 		{
-			string str;
-			str = string.Empty;
+			string text;
+			text = string.Empty;
 			try
 			{
 				if ((!Dictionary._useSpareENResourceStore ? false : Dictionary._spareENResourceStore == null))
@@ -430,19 +429,19 @@ namespace Telbebex.Resources
 				}
 				if (Dictionary._resourceStore.ContainsKey(resourceName))
 				{
-					str = Dictionary.GetLocalizedText(resourceName);
+					text = Dictionary.GetLocalizedText(resourceName);
 				}
 			}
 			finally
 			{
 			}
-			return str;
+			return text;
 		}
 
 		public static string GetResource(string resourceName, CultureInfo culture)
 		{
-			string str;
-			str = string.Empty;
+			string text;
+			text = string.Empty;
 			try
 			{
 				// Loads straight into the shared store and clears it afterwards. The next plain
@@ -455,14 +454,14 @@ namespace Telbebex.Resources
 				Dictionary.Load(culture.TwoLetterISOLanguageName, ref Dictionary._resourceStore);
 				if (Dictionary._resourceStore.ContainsKey(resourceName))
 				{
-					str = Dictionary.GetLocalizedText(resourceName);
+					text = Dictionary.GetLocalizedText(resourceName);
 				}
 				Dictionary._resourceStore = null;
 			}
 			finally
 			{
 			}
-			return str;
+			return text;
 		}
 
 		public static string GetResource(string resourceName, params object[] args)
@@ -530,7 +529,7 @@ namespace Telbebex.Resources
 
 		private static void LocalizeControlCollection(ToolTip formToolTip, Control parent)
 		{
-			string str;
+			string toolTipKey;
 			if (Dictionary._resourceStore.Contains(string.Concat(parent.Name, ".Text")))
 			{
 				parent.Text = Dictionary.GetLocalizedText(string.Concat(parent.Name, ".Text"));
@@ -588,10 +587,10 @@ namespace Telbebex.Resources
 					if (formToolTip != null)
 					{
 						// Tooltip keys are qualified by the owning form's name, unlike Text keys.
-						str = string.Concat(current.FindForm().Name, ".", current.Name, ".ToolTip");
-						if (Dictionary._resourceStore.Contains(str))
+						toolTipKey = string.Concat(current.FindForm().Name, ".", current.Name, ".ToolTip");
+						if (Dictionary._resourceStore.Contains(toolTipKey))
 						{
-							formToolTip.SetToolTip(current, Dictionary.GetLocalizedText(str));
+							formToolTip.SetToolTip(current, Dictionary.GetLocalizedText(toolTipKey));
 						}
 						else
 						{
@@ -611,14 +610,14 @@ namespace Telbebex.Resources
 			{
 				return resourceKey;
 			}
-			string str = Dictionary._resourceStore[resourceKey].ToString();
+			string text = Dictionary._resourceStore[resourceKey].ToString();
 			// Falls back to English only when the text is the "NOT TRANSLATED" marker, ignoring
 			// case, and English has the key. Otherwise the marker is shown as is.
-			if ((!Dictionary._useSpareENResourceStore ? false : (Operators.CompareString(str.ToUpperInvariant(), Dictionary._strNotTranslated, false) != 0 ? false : Dictionary._spareENResourceStore.ContainsKey(resourceKey))))
+			if ((!Dictionary._useSpareENResourceStore ? false : (Operators.CompareString(text.ToUpperInvariant(), Dictionary._strNotTranslated, false) != 0 ? false : Dictionary._spareENResourceStore.ContainsKey(resourceKey))))
 			{
-				str = Dictionary._spareENResourceStore[resourceKey].ToString();
+				text = Dictionary._spareENResourceStore[resourceKey].ToString();
 			}
-			return str;
+			return text;
 		}
 
 		private static void LocalizeMenuCollection(Menu.MenuItemCollection menus)
