@@ -157,6 +157,7 @@ namespace Telbebex.Delivery.Tests
                 client.Address2 = "2nd floor";
                 work.Partners.Update(client);
                 Assert.Equal(client.Id, Assert.Single(work.Partners.GetFilteredPartners(ClientFilterEnum.Company, "Maria")).Id);
+                Assert.Equal(client.Id, work.Partners.GetByPhone("9876543").Id);
                 Assert.Equal("2nd floor", work.Partners.GetByPhone("9876543").Address2);
 
                 Assert.True(work.CallHistories.Add(new CallHistory { Partner = client, User = new User { Id = 1 }, IsAnswered = true, CallDuration = 30, Location = "Sofia", Description = "It's about the pizza" }));
