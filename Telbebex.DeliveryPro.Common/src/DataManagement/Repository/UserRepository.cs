@@ -163,8 +163,8 @@ namespace Telbebex.DeliveryPro.Common.DataManagement.Repository
             try
             {
                 var user = new User();
-                string getActiveDeliveryObjectNumberQuery = string.Format("SELECT * FROM Users where id ={0} AND DELETED !=-1", id);
-                var dataSet = Database.ExecuteDataset(getActiveDeliveryObjectNumberQuery);
+                string getUserQuery = string.Format("SELECT * FROM Users where id ={0} AND DELETED !=-1", id);
+                var dataSet = Database.ExecuteDataset(getUserQuery);
 
                 foreach (DataRow row in dataSet.Tables[0].Rows)
                 {
