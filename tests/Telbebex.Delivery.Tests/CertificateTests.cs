@@ -34,7 +34,8 @@ namespace Telbebex.Delivery.Tests
             var certificate = new X509Certificate2(settings.OutputCertFileName, settings.CertPFXPassword);
             Assert.Equal("CN=" + Environment.MachineName, certificate.Subject);
             Assert.True(certificate.HasPrivateKey);
-            var names = new X509CertificateParser().ReadCertificate(certificate.RawData).GetSubjectAlternativeNames()
+            Org.BouncyCastle.X509.X509Certificate parsed = new X509CertificateParser().ReadCertificate(certificate.RawData);
+            var names = parsed.GetSubjectAlternativeNames()
                 .Cast<System.Collections.IList>().Select(n => n[0] + " " + n[1]).ToArray();
             Assert.Contains("2 " + Environment.MachineName, names);
             Assert.Contains("2 localhost", names);
@@ -42,8 +43,7 @@ namespace Telbebex.Delivery.Tests
             Assert.Contains(Dns.GetHostEntry(Dns.GetHostName()).AddressList, a =>
                 names.Contains("7 #" + string.Concat(a.GetAddressBytes().Select(b => b.ToString("x2")))) && names.Contains("2 " + a));
             // The authority key identifier names the issuer by its distinguished name.
-            var authority = AuthorityKeyIdentifier.GetInstance(X509ExtensionUtilities.FromExtensionValue(
-                new X509CertificateParser().ReadCertificate(certificate.RawData).GetExtensionValue(X509Extensions.AuthorityKeyIdentifier)));
+            var authority = AuthorityKeyIdentifier.GetInstance(X509ExtensionUtilities.FromExtensionValue(parsed.GetExtensionValue(X509Extensions.AuthorityKeyIdentifier)));
             Assert.Equal(GeneralName.DirectoryName, authority.AuthorityCertIssuer.GetNames().Single().TagNo);
             var store = new X509Store(StoreName.My, StoreLocation.CurrentUser);
             store.Open(OpenFlags.ReadOnly);

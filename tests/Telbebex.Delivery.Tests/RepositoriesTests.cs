@@ -157,8 +157,9 @@ namespace Telbebex.Delivery.Tests
                 client.Address2 = "2nd floor";
                 work.Partners.Update(client);
                 Assert.Equal(client.Id, Assert.Single(work.Partners.GetFilteredPartners(ClientFilterEnum.Company, "Maria")).Id);
-                Assert.Equal(client.Id, work.Partners.GetByPhone("9876543").Id);
-                Assert.Equal("2nd floor", work.Partners.GetByPhone("9876543").Address2);
+                Partner bySecondPhone = work.Partners.GetByPhone("9876543");
+                Assert.Equal(client.Id, bySecondPhone.Id);
+                Assert.Equal("2nd floor", bySecondPhone.Address2);
 
                 Assert.True(work.CallHistories.Add(new CallHistory { Partner = client, User = new User { Id = 1 }, IsAnswered = true, CallDuration = 30, Location = "Sofia", Description = "It's about the pizza" }));
                 CallHistory call = Assert.Single(work.CallHistories.FilterFromDateToDate(DateTime.Today, DateTime.Today.AddDays(1), true, 1));
@@ -174,6 +175,7 @@ namespace Telbebex.Delivery.Tests
                 receipts.SaveEcrReceipt(new Order { Acct = 5, TotalPrice = 24.5, User = new User { Id = 1 } },
                     new ECRData { ReceiptID = 41, ReceiptDate = DateTime.Now, ReceiptType = ReceiptTypes.FiscalReceipt, ECRID = "DT000001", Description = "it's 41" });
                 Assert.Equal(42, receipts.GetSaleNumber("DT000001"));
+                TestDatabase.UseDeliveryCulture();
 
                 Assert.Equal("Pizza", Assert.Single(work.Goods.GetAllEntities()).Name);
                 Assert.Null(work.Goods.GetById(pizzaID + 1));
