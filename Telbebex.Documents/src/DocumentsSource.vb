@@ -121,7 +121,7 @@ Public Class DocumentsSource
         Dim operatorId As Integer?
 
         ' The type is inlined through CByte, so it must fit in 0 to 255.
-        query = "SELECT o.Acct FROM (SELECT OperType, Acct, InvoiceNumber FROM documents " & _
+        query = "SELECT DISTINCT o.Acct FROM (SELECT OperType, Acct, InvoiceNumber FROM documents " & _
                 "WHERE OperType = " & CByte(operType) & " AND InvoiceNumber = ?) d, " & _
                 "operations o WHERE d.OperType = " & CByte(operType) & " AND d.Acct = o.Acct AND o.PartnerID = " & _
                 partnerID
@@ -513,9 +513,9 @@ Public Class DocumentsSource
             Case CommonModule.TRevaluation.MultByValue
                 result = String.Format("ROUND(g.{0} * {1}, {2})", targetPrice, revaluationValue, config.DecimalPlacesPrice)
             Case CommonModule.TRevaluation.IncreaseByPercent
-                result = String.Format("ROUND(g.{0} / {1}, {2})", targetPrice, 1 + (revaluationValue / 100), config.DecimalPlacesPrice)
+                result = String.Format("ROUND(g.{0} * {1}, {2})", targetPrice, 1 + (revaluationValue / 100), config.DecimalPlacesPrice)
             Case CommonModule.TRevaluation.DecreaseByPercent
-                result = String.Format("ROUND(g.{0} / {1}, {2})", targetPrice, 1 - (revaluationValue / 100), config.DecimalPlacesPrice)
+                result = String.Format("ROUND(g.{0} * {1}, {2})", targetPrice, 1 - (revaluationValue / 100), config.DecimalPlacesPrice)
             Case CommonModule.TRevaluation.MultByPercent
                 result = String.Format("ROUND(g.{0} * {1}, {2})", targetPrice, 1 + (revaluationValue / 100), config.DecimalPlacesPrice)
             Case Else
@@ -1944,7 +1944,7 @@ Public Class DocumentsSource
 
         For Each culture In Globalization.CultureInfo.GetCultures(Globalization.CultureTypes.InstalledWin32Cultures)
             'skip invariant culture
-            If culture.LCID <> &H7F Then
+            If culture.LCID <> &H7F AndAlso Not culture.IsNeutralCulture Then
 
                 region = New Globalization.RegionInfo(culture.LCID)
                 symbol = region.ISOCurrencySymbol
