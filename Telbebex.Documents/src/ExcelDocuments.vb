@@ -17,6 +17,7 @@ Private disposedValue As Boolean
 Private currentCulture As CultureInfo
 Private m_xlsApp As Microsoft.Office.Interop.Excel.Application
 Private m_xlsWbk As Workbook
+Private m_startedApp As Boolean
 
 Public Sub New(ByVal filePath As String, Optional ByVal printAndSendEmail As PrintAndSendEmail = PrintAndSendEmail.None)
     Try
@@ -28,11 +29,12 @@ Public Sub New(ByVal filePath As String, Optional ByVal printAndSendEmail As Pri
                 ' GetActiveObject throws COMException when no Excel is running (Mono, which
                 ' keeps no running objects, throws NotImplementedException), and a new
                 ' instance is started instead. The instance found here may be one the user
-                ' opened, and Dispose quits it either way.
+                ' opened, so Dispose quits only an instance started here.
                 m_xlsApp = CType(System.Runtime.InteropServices.Marshal.GetActiveObject("Excel.Application"), _
                     Microsoft.Office.Interop.Excel.Application)
             Catch ex As Exception When TypeOf ex Is System.Runtime.InteropServices.COMException OrElse TypeOf ex Is NotImplementedException
                 m_xlsApp = New Microsoft.Office.Interop.Excel.Application
+                m_startedApp = True
             End Try
             ' Preview keeps Excel hidden, Print leaves visibility as it is, and every other
             ' mode shows the Excel window.
@@ -67,8 +69,10 @@ Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If currentCulture IsNot Nothing AndAlso Thread.CurrentThread.CurrentCulture IsNot currentCulture Then
             Thread.CurrentThread.CurrentCulture = currentCulture
         End If
-        If Not Me.m_xlsApp Is Nothing Then
+        If Not Me.m_xlsApp Is Nothing AndAlso Me.m_startedApp Then
             Me.m_xlsApp.Quit()
+        ElseIf Not Me.m_xlsWbk Is Nothing Then
+            Me.m_xlsWbk.Close(False)
         End If
     End If
     ' Set after the checks, so a second Dispose call does not Quit Excel again.
@@ -115,8 +119,8 @@ Public Sub PrintDocument(ByVal param As String, ByVal printerName As String, ByV
 
             If printAndSendEmail = PrintAndSendEmail.Preview Then
                 ' Preview closes Excel once the PDF exists, because the PDF is all that is
-                ' needed afterwards.
-                m_xlsApp.Quit()
+                ' needed afterwards. An instance the user opened keeps running.
+                If m_startedApp Then m_xlsApp.Quit() Else m_xlsWbk.Close(False) : m_xlsWbk = Nothing
             End If
 
             ' An empty exportPDFFilePath makes OpenRead throw, and the catch below reports it
@@ -168,7 +172,7 @@ Public Sub PrintPreviewExcelDocument(ByVal param As String, Optional ByVal print
 
     End Try
     Try
-        If printTable IsNot Nothing AndAlso Not ContainsSheet("PrinterSettings") Then
+        If printTable IsNot Nothing AndAlso Not ContainsSheet("PrintSettings") Then
             Dim xlsCell As Range
             Dim newSheet As Worksheet = CType(m_xlsApp.Sheets.Add, Worksheet)
             newSheet.Name = "PrintSettings"
@@ -190,7 +194,7 @@ Public Sub PrintPreviewExcelDocument(ByVal param As String, Optional ByVal print
             End If
 
             If printAndSendEmail = PrintAndSendEmail.Preview Then
-                m_xlsApp.Quit()
+                If m_startedApp Then m_xlsApp.Quit() Else m_xlsWbk.Close(False) : m_xlsWbk = Nothing
             End If
 
             Dim br As BinaryReader = New BinaryReader(File.OpenRead(exportPDFFilePath))

@@ -62,6 +62,8 @@ namespace Microsoft.Office.Interop.Excel
 
         internal void Clear() { m_books.Clear(); }
 
+        internal void Remove(Workbook book) { m_books.Remove(book); }
+
         public IEnumerator GetEnumerator() { return m_books.GetEnumerator(); }
     }
 
@@ -95,6 +97,8 @@ namespace Microsoft.Office.Interop.Excel
         public Sheets Sheets { get; private set; }
         public List<string> MacroRuns { get; } = new List<string>();
         public List<PrintOut> PrintOuts { get; } = new List<PrintOut>();
+
+        public void Close(object SaveChanges = null) { if (Application != null) Application.Workbooks.Remove(this); }
 
         public void PrintOut(object From = null, object To = null, object Copies = null, object Preview = null, object ActivePrinter = null)
         {
