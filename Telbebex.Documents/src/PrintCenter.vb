@@ -1165,8 +1165,11 @@ Public Class PrintCenter : Implements IDisposable
         If (m_printAndSendEmail = PrintAndSendEmail.Preview OrElse m_printAndSendEmail = PrintAndSendEmail.Print) Then
             FullPath = IO.Path.Combine(CommonModule.GetApplicationDataPath, EmailProperties.AttachmentFileName)
         End If
-        eDoc.PrintDocument(AccName, printerPath, copiesNumber, FullPath, m_printAndSendEmail)
-        If Not eDoc Is Nothing Then eDoc.Dispose()
+        Try
+            eDoc.PrintDocument(AccName, printerPath, copiesNumber, FullPath, m_printAndSendEmail)
+        Finally
+            If Not eDoc Is Nothing Then eDoc.Dispose()
+        End Try
     End Sub
 
     Private Sub PrintPreviewExcelDocument(ByVal filePath As String, Optional ByVal printTable As DataTable = Nothing)
@@ -1213,7 +1216,10 @@ Public Class PrintCenter : Implements IDisposable
 
         ' Without an OperationHeader table the file name carries no number, e.g. "Invoice.pdf".
         If dsSource.Tables.Contains("OperationHeader") Then
-            hidden_AccountingNo = " " & Format(CLng(GetOperationAcct), "0000000000")
+            Dim acct As String = GetOperationAcct()
+            If acct <> String.Empty Then
+                hidden_AccountingNo = " " & Format(CLng(acct), "0000000000")
+            End If
         End If
 
         EmailProperties.IsMessageBox = False
@@ -1371,6 +1377,8 @@ Public Class PrintCenter : Implements IDisposable
 
             If m_printAndSendEmail = PrintAndSendEmail.Preview OrElse m_printAndSendEmail = PrintAndSendEmail.Print Then
                 SetMDITempStatusWithColor(String.Format(Dictionary.GetResource("strErrorEmailSend"), EmailProperties.AttachmentFileName), Color.Red)
+            Else
+                Throw
             End If
         Finally
             If Not doc Is Nothing Then doc.Dispose()
