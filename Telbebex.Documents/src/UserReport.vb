@@ -139,11 +139,11 @@ Public Class UserReport : Implements IDisposable
     End Structure
 
     ''' <summary>
-    ''' FileMode.Open without a FileAccess argument asks for read/write access, so the file must
-    ''' be writable. The returned stream holds the decrypted bytes.
+    ''' The file is opened with read access only, so it need not be
+    ''' writable. The returned stream holds the decrypted bytes.
     ''' </summary>
     Private Function DecryptMURFile(ByVal sFileName As String) As System.IO.MemoryStream
-        Dim fs As New FileStream(sFileName, FileMode.Open)
+        Dim fs As New FileStream(sFileName, FileMode.Open, FileAccess.Read)
         Dim arr(fs.Length - 1) As Byte
         fs.Read(arr, 0, arr.Length)
         fs.Close()
