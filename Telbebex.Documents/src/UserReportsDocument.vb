@@ -86,6 +86,7 @@ Public Class UserReportsDocument : Implements IDisposable
                         Optional ByRef printAndSendEmail As PrintAndSendEmail = Common.CommonModule.PrintAndSendEmail.Print)
 
         Dim _reportDocument As CrystalReportsDocument = Nothing
+        Dim filterForm As UsersReportsFilterForm = Nothing
         Try
             ' Exits before Busy is set, so nothing needs to be reset.
             If printAndSendEmail = PrintAndSendEmail.DontPrintAndDontSendEmail Then
@@ -100,7 +101,7 @@ Public Class UserReportsDocument : Implements IDisposable
                   reportFilePath & ".")
             End If
 
-            Dim filterForm As New UsersReportsFilterForm(m_database, m_database, m_config)
+            filterForm = New UsersReportsFilterForm(m_database, m_database, m_config)
             With filterForm
                 .ReportID = reportFilePath
                 .MetaDocument = metaDocument
@@ -156,6 +157,7 @@ Public Class UserReportsDocument : Implements IDisposable
             ' The report document is disposed whether printing, export or queuing succeeds or
             ' throws.
             If _reportDocument IsNot Nothing Then _reportDocument.Dispose()
+            If filterForm IsNot Nothing Then filterForm.Dispose()
         End Try
     End Sub
 
@@ -284,28 +286,31 @@ Public Class UserReportsDocument : Implements IDisposable
         Dim userReportDetails As UserReport.UserReportDetails = userReport.GetUserReportDetails()
 
         Dim crystalReportsDocument As New CrystalReportsDocument(documentFilePath)
-        Dim crystalDocumentDetails As CrystalReportsDocument.CrystalDocumentsDetails = crystalReportsDocument.GetCrystalDocumentDetails()
+        Try
+            Dim crystalDocumentDetails As CrystalReportsDocument.CrystalDocumentsDetails = crystalReportsDocument.GetCrystalDocumentDetails()
 
-        ' The layout's country wins. The definition's country is used only when the layout
-        ' gives an empty one.
-        Dim tempCountry As String = crystalDocumentDetails.Country
-        If tempCountry = String.Empty Then
-            tempCountry = userReportDetails.Country
-        End If
+            ' The layout's country wins. The definition's country is used only when the layout
+            ' gives an empty one.
+            Dim tempCountry As String = crystalDocumentDetails.Country
+            If tempCountry = String.Empty Then
+                tempCountry = userReportDetails.Country
+            End If
 
-        ' Only the file name is kept, without its directory.
-        userDocumentDetails.FilePath = Path.GetFileName(reportFilePath)
-        ' Always DataAndChart, whatever the definition says.
-        userDocumentDetails.ViewType = Common.CommonModule.ReportResultViewType.DataAndChart
-        userDocumentDetails.Caption = userReportDetails.Caption
-        userDocumentDetails.Type = userReportDetails.Type
-        userDocumentDetails.Description = userReportDetails.Description
-        userDocumentDetails.UserLevel = userReportDetails.UserLevel
-        userDocumentDetails.DatabaseType = userReportDetails.DatabaseType
-        userDocumentDetails.Country = tempCountry
-        userDocumentDetails.VisualStyle = crystalDocumentDetails.VisualStyle
-        userDocumentDetails.NoFilters = userReportDetails.NoFilters
-        crystalReportsDocument.Dispose()
+            ' Only the file name is kept, without its directory.
+            userDocumentDetails.FilePath = Path.GetFileName(reportFilePath)
+            ' Always DataAndChart, whatever the definition says.
+            userDocumentDetails.ViewType = Common.CommonModule.ReportResultViewType.DataAndChart
+            userDocumentDetails.Caption = userReportDetails.Caption
+            userDocumentDetails.Type = userReportDetails.Type
+            userDocumentDetails.Description = userReportDetails.Description
+            userDocumentDetails.UserLevel = userReportDetails.UserLevel
+            userDocumentDetails.DatabaseType = userReportDetails.DatabaseType
+            userDocumentDetails.Country = tempCountry
+            userDocumentDetails.VisualStyle = crystalDocumentDetails.VisualStyle
+            userDocumentDetails.NoFilters = userReportDetails.NoFilters
+        Finally
+            crystalReportsDocument.Dispose()
+        End Try
         Return userDocumentDetails
     End Function
 #End Region
