@@ -369,7 +369,7 @@ Partial Public Class Configuration
             End Try
         End Get
         Set(ByVal value As Integer)
-            SaveIntoDataset(cfgItem.MaxBackupCount, (value + 10).ToString)
+            SaveIntoDataset(cfgItem.MaxBackupCount, value.ToString)
         End Set
     End Property
 

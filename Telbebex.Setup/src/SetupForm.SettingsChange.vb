@@ -48,7 +48,7 @@ Partial Public Class SetupForm : Inherits MIForm
                 cbMaxBackupCount.Enabled = Not (cbAutoBackup.SelectedIndex = 0)
 
             Case cbMaxBackupCount.Name
-                config.MaxBackupCount = cbMaxBackupCount.SelectedIndex
+                config.MaxBackupCount = cbMaxBackupCount.SelectedIndex + 10
 
             Case tbUserDiscountPercent.Name
                 ' A blank field restores the stored discount instead of saving an empty value.
