@@ -260,7 +260,7 @@ Partial Public Class Configuration
                 ' The setting is stored inverted, as IsNotAssistantForm.
                 Return Not CBool(GetFromDataset(cfgItem.IsNotAssistantForm))
             Catch ex As Exception
-                Return CBool(cfgItem.IsNotAssistantForm.Default)
+                Return Not CBool(cfgItem.IsNotAssistantForm.Default)
             End Try
         End Get
         Set(ByVal Value As Boolean)
