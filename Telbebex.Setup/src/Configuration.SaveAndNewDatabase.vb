@@ -295,7 +295,7 @@ Partial Public Class Configuration
             Return New Rectangle(Left, Top, Width, Height)
         Else
             Try
-                Dim img As System.Drawing.Bitmap = System.Drawing.Bitmap.FromFile(strLogoName)
+                Using img As System.Drawing.Bitmap = System.Drawing.Bitmap.FromFile(strLogoName)
                 ' Pixels divided by DPI give inches, and times 1440 give twips, so Left, Top,
                 ' Width and Height must be in twips. Example: 300 px at 96 DPI is 4500 twips.
                 Dim logoHeight As Integer = img.Height / img.VerticalResolution * 1440
@@ -312,6 +312,7 @@ Partial Public Class Configuration
                 logoSize.Y = Top + (Height - logoHeight) / 2
                 img.Dispose()
                 Return logoSize
+                End Using
             Catch ex As Exception
                 Return New Rectangle(Left, Top, Width, Height)
             End Try
