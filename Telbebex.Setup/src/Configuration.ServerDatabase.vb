@@ -176,6 +176,7 @@ Partial Public Class Configuration
 
         ' Run scripts sequentially
         SetMDIPercent(0)
+        Try
         ' The loop stops at UBound - 1, so the text after the last ';' is never executed, and
         ' every statement in a template must end with ';'. For example "A;B;" splits into "A", "B"
         ' and "", UBound is 2, and only A and B run. A template with no ';' at all runs nothing.
@@ -289,12 +290,12 @@ Partial Public Class Configuration
                 obj_ConnectionDatabase.ExecuteNonQuerySpecial("UPDATE currencies SET [Currency] = ?, [Description] = ? WHERE ID = 1", "MXN", "Peso")
                 obj_ConnectionDatabase.ExecuteNonQuerySpecial("UPDATE vatgroups SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 16)
                 obj_ConnectionDatabase.ExecuteNonQuerySpecial("INSERT INTO vatgroups (Code, Name, VATValue) VALUES (?, ?, ?)", "2", "B", 11)
-                obj_ConnectionDatabase.ExecuteNonQuerySpecial("INSERT INTO vatgroups (Code, Name, VATValue) VALUES (?, ?, ?)", "2", "C", 0)
+                obj_ConnectionDatabase.ExecuteNonQuerySpecial("INSERT INTO vatgroups (Code, Name, VATValue) VALUES (?, ?, ?)", "3", "C", 0)
             Case TCountry.Germany
                 obj_ConnectionDatabase.ExecuteNonQuerySpecial("UPDATE currencies SET [Currency] = ?, [Description] = ? WHERE ID = 1", "EUR", "Euro")
                 obj_ConnectionDatabase.ExecuteNonQuerySpecial("UPDATE vatgroups SET Code = ?, Name = ?, VATValue = ? WHERE ID = 1", "1", "A", 18)
                 obj_ConnectionDatabase.ExecuteNonQuerySpecial("INSERT INTO vatgroups (Code, Name, VATValue) VALUES (?, ?, ?)", "2", "B", 8)
-                obj_ConnectionDatabase.ExecuteNonQuerySpecial("INSERT INTO vatgroups (Code, Name, VATValue) VALUES (?, ?, ?)", "2", "C", 4)
+                obj_ConnectionDatabase.ExecuteNonQuerySpecial("INSERT INTO vatgroups (Code, Name, VATValue) VALUES (?, ?, ?)", "3", "C", 4)
             Case TCountry.Ukraina
                 obj_ConnectionDatabase.ExecuteNonQuerySpecial("UPDATE currencies SET [Currency] = ?, [Description] = ? WHERE ID = 1", "UAH", "Гри́вна")
             Case TCountry.Russia
@@ -359,8 +360,10 @@ Partial Public Class Configuration
         ' Lot settings are applied last, on the same connection, once the country data is in
         ' place.
         NewbaseLotsMethod(obj_ConnectionDatabase)
-        ' Restored only on this path, after all resource lookups are done.
+        Finally
+        ' Restored whether or not a statement fails, after all resource lookups are done.
         Dictionary.Culture = ci
+        End Try
         ' -1 lies outside the 0 to 100 range reported by the loop, and it is sent only after all
         ' work has finished.
         SetMDIPercent(-1)
