@@ -393,6 +393,7 @@ Partial Public Class Configuration
 
     Private Function SaveNode(ByVal Item As ConfigurationItem, ByVal Value As String) As Boolean
         Dim n As String = Item.Index
+        If Item.Level <> TConfigurationLevel.Program Then Item.Index = CFGKeyName & n
         Try
 
             ' The cache gets the plain value before the file is written, so after a failed save
