@@ -123,10 +123,10 @@ Public Class EmailForm
                                                     " ", _
                                                     Dictionary.GetResource("strInvalidEmail")))
         End If
-        tbEmail.SelectionStart = idx
         ' This refreshes every bound control, including the Enabled bindings on IsEmailValid and
         ' any server values just filled in.
         m_BindingSource.ResetBindings(False)
+        tbEmail.SelectionStart = idx
     End Sub
 
     Private Sub emailBindingSource_ListChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs)
