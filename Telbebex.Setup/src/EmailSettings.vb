@@ -213,6 +213,8 @@ Public Class EmailSettings
 
                 Using tlsStream As New SslStream(client.GetStream(), True, AddressOf ValidateServerCertificate, Nothing)
                     tlsStream.AuthenticateAsClient(m_SMTPServerHost, Nothing, SslProtocols.Tls Or SslProtocols.Tls11 Or SslProtocols.Tls12, True)
+                    SendData(client, tlsStream, "EHLO " + System.Net.Dns.GetHostName() + vbCrLf)
+                    If Not CheckResponse(tlsStream, 250) Then Return False
                     SendData(client, tlsStream, "AUTH LOGIN" + vbCrLf)
                     If Not CheckResponse(tlsStream, 334) Then Return False
                     SendData(client, tlsStream, Convert.ToBase64String(Encoding.UTF8.GetBytes(m_Email)) + vbCrLf)
@@ -274,8 +276,13 @@ Public Class EmailSettings
             Dim chars As Char() = New [Char](textDecoder.GetCharCount(buffer, 0, bytes) - 1) {}
             textDecoder.GetChars(buffer, 0, bytes, chars, 0)
             sb.Append(chars)
-            If sb.ToString().IndexOf(vbCrLf) <> (-1) Then
-                Exit Do
+            Dim text As String = sb.ToString()
+            If text.EndsWith(vbCrLf) Then
+                Dim trimmed As String = text.Substring(0, text.Length - 2)
+                Dim lastLine As String = trimmed.Substring(trimmed.LastIndexOf(vbLf) + 1)
+                If lastLine.Length < 4 OrElse lastLine(3) <> "-"c Then
+                    Exit Do
+                End If
             End If
         Loop While bytes <> 0
         Return sb.ToString()
