@@ -57,7 +57,7 @@ Partial Public Class SetupForm : Inherits MIForm
                 End If
 
                 ' Values outside 0 to 100 are also reverted to the stored discount.
-                If CDbl(tbUserDiscountPercent.Text) < 0 Or CDbl(tbUserDiscountPercent.Text) > 100 Then
+                If Not IsNumeric(tbUserDiscountPercent.Text) OrElse CDbl(tbUserDiscountPercent.Text) < 0 OrElse CDbl(tbUserDiscountPercent.Text) > 100 Then
                     tbUserDiscountPercent.Text = config.UserDiscount
                 End If
                 config.UserDiscount = CDbl(tbUserDiscountPercent.Text)
