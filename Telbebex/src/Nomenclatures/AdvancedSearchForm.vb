@@ -3,6 +3,7 @@ Imports Telbebex.Controls
 Imports Telbebex.Resources
 Imports System.ComponentModel
 Imports System.Text
+Imports System.Globalization
 Imports System.Windows.Forms
 
 Namespace Nomenclatures
@@ -197,6 +198,8 @@ Public Class AdvancedSearchForm
                 ' highlighted at 6. lastIndex then becomes 10, which is the text length.
                 For Each wordData As DictionaryEntry In cellValueIndexList
 
+                    If CType(wordData.Key, Integer) < lastIndex Then Continue For
+
                     If CType(wordData.Key, Integer) = lastIndex Then
 
                         cellValueWordHighlightPosition = New WordsHighlightPosition()
@@ -318,6 +321,10 @@ Public Class AdvancedSearchForm
                                                                  cellRectangle, cellTextStringFormat)
 
                     cellTextStringFormat.Dispose()
+                    cellGraphics.Dispose()
+                    cellValueGraphics.Dispose()
+                    cellBitmap.Dispose()
+                    cellAllValueBitmap.Dispose()
 
                     ' Alignment is read from the enum name, so TopRight, MiddleRight and
                     ' BottomRight all count as right, and the Center names count as center.
@@ -330,8 +337,8 @@ Public Class AdvancedSearchForm
                         spaceKeeper = e.CellBounds.Right - 4 _
                                                            - GraphicsHelper.MeasureString(cellValueText, e.CellStyle.Font).Width
                     ElseIf alignmentText.Contains("center") Then
-                        spaceKeeper = e.CellBounds.Right - 8 _
-                                                           - GraphicsHelper.MeasureString(cellValueText, e.CellStyle.Font).Width
+                        spaceKeeper = e.CellBounds.X + (e.CellBounds.Width _
+                                                           - GraphicsHelper.MeasureString(cellValueText, e.CellStyle.Font).Width) / 2
                     Else
                         ' Left-aligned text starts 2 px inside the cell.
                         spaceKeeper = e.CellBounds.X + 2
@@ -378,6 +385,8 @@ Public Class AdvancedSearchForm
                 If Not (cellGridLinesColorPen Is Nothing) Then cellGridLinesColorPen.Dispose()
                 If Not (cellGridLinesColorBrush Is Nothing) Then cellGridLinesColorBrush.Dispose()
                 If Not (cellBackColorBrush Is Nothing) Then cellBackColorBrush.Dispose()
+                If Not (cellValueBackColorBrush Is Nothing) Then cellValueBackColorBrush.Dispose()
+                If Not (cellValueHighlightColorBrush Is Nothing) Then cellValueHighlightColorBrush.Dispose()
 
             End Try
         End If
@@ -440,7 +449,8 @@ Public Class AdvancedSearchForm
                 filter.Append("(")
                 ' searchValue goes unquoted into the equality test below, so it is used only when
                 ' it reads as a number, and any value holding + or - is refused.
-                Dim isNumber As Boolean = (MI_IsNumber(searchValue) OrElse IsNumeric(searchValue)) AndAlso
+                Dim parsedNumber As Double
+                Dim isNumber As Boolean = (MI_IsNumber(searchValue) OrElse Double.TryParse(searchValue, NumberStyles.AllowDecimalPoint, CultureInfo.InvariantCulture, parsedNumber)) AndAlso
                                            Not searchValue.Contains("+") AndAlso
                                            Not searchValue.Contains("-")
 
