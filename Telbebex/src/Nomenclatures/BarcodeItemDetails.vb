@@ -18,6 +18,7 @@ Namespace Nomenclatures
         MultipleExpiryDates
         InvalidFormat
         ProductionDateIncomplete
+        ExpiryDateIncomplete
     End Enum
 
     ''' <summary>

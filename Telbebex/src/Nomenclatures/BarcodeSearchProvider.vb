@@ -401,7 +401,7 @@ Namespace Nomenclatures
                template.IndexOf(BARCODEEXPIRYYEAR2) > 0 OrElse template.IndexOf(BARCODEEXPIRYYEAR4) > 0 Then
                 If template.IndexOf(BARCODEEXPIRYMONTH) < 0 OrElse
                    (template.IndexOf(BARCODEEXPIRYYEAR2) < 0 AndAlso template.IndexOf(BARCODEEXPIRYYEAR4) < 0) Then
-                    Return TemplateValidationError.ProductionDateIncomplete
+                    Return TemplateValidationError.ExpiryDateIncomplete
                 End If
             End If
 
