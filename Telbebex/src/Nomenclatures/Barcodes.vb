@@ -198,8 +198,8 @@ Public Class Barcodes
             Dim btnSender As Controls.MIButton
             ' Blank lines are removed so that the last element of the split is the line being
             ' typed, which is taken as the prefix.
-            activeTextBox.Text = activeTextBox.Text.Replace(vbCrLf & vbCrLf & vbCrLf, "")
-            activeTextBox.Text = activeTextBox.Text.Replace(vbCrLf & vbCrLf, "")
+            activeTextBox.Text = activeTextBox.Text.Replace(vbCrLf & vbCrLf & vbCrLf, vbCrLf)
+            activeTextBox.Text = activeTextBox.Text.Replace(vbCrLf & vbCrLf, vbCrLf)
             Dim strToCheckFromNumber() As String = Split(activeTextBox.Text, vbCrLf)
 
             If Not (strToCheckFromNumber(strToCheckFromNumber.Length - 1) = "") Then
@@ -230,22 +230,23 @@ Public Class Barcodes
             End If
 
             activeTextBox.Focus()
-            activeTextBox.SelectionStart = activeTextBox.Text.Length - 1
+            activeTextBox.SelectionStart = activeTextBox.Text.Length
             activeTextBox.SelectionLength = 0
         End If
     End Sub
 
     Private Sub btnBarcodeTemplates_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnBarcodeTemplates.Click
 
-        Dim templatesForm As New BarcodeTemplateForm()
-        templatesForm.CodeIdentifier = itemCode
-        If templatesForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            If activeComboBox IsNot Nothing Then
-                activeComboBox.Text = templatesForm.Template
-                ' Templates apply only to the combo boxes. The text box ignores the result.
-                activeComboBox.Items.Add(templatesForm.Template)
+        Using templatesForm As New BarcodeTemplateForm()
+            templatesForm.CodeIdentifier = itemCode
+            If templatesForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                If activeComboBox IsNot Nothing Then
+                    activeComboBox.Text = templatesForm.Template
+                    ' Templates apply only to the combo boxes. The text box ignores the result.
+                    activeComboBox.Items.Add(templatesForm.Template)
+                End If
             End If
-        End If
+        End Using
     End Sub
 
 #Region " Control_Events "
@@ -516,10 +517,9 @@ Public Class Barcodes
 
         If isEAN8 Then
             ' These limits fit a two-digit prefix, which leaves 5 serial digits for EAN-8 and 10
-            ' for EAN-13. One past the largest serial is held at the largest, and the largest
-            ' itself becomes 0.
+            ' for EAN-13. One past the largest serial and the largest itself both become 0.
             If base = 100000 Then
-                base = 99999
+                base = 0
             ElseIf base = 99999 Then
                 base = 0
             End If
@@ -527,7 +527,7 @@ Public Class Barcodes
             Return base
         Else
             If base = 10000000000 Then
-                base = 9999999999
+                base = 0
             ElseIf base = 9999999999 Then
                 base = 0
             End If
