@@ -108,6 +108,7 @@ Namespace Nomenclatures
 
                         ' Returns focus to the grid and leaves without deleting.
                         dgView.Focus()
+                        CommonModule.Busy(False)
                         Exit Sub
                     End If
 
@@ -135,6 +136,7 @@ Namespace Nomenclatures
                 End If
             End If
 
+            CommonModule.Busy(False)
         End Sub
 
         ''' <summary>
@@ -601,7 +603,9 @@ Namespace Nomenclatures
                 End If
 
                 If Not imageStream Is Nothing Then
-                    Dim imgResource As System.Drawing.Bitmap = CType(System.Drawing.Image.FromStream(imageStream), System.Drawing.Bitmap)
+                    Dim imgSource As System.Drawing.Image = System.Drawing.Image.FromStream(imageStream)
+                    Dim imgResource As System.Drawing.Bitmap = New System.Drawing.Bitmap(imgSource)
+                    imgSource.Dispose()
                     Me.CurrencyIcon.Image = imgResource
                     imageStream.Close()
                 Else
