@@ -23,6 +23,7 @@ Public Class DatamatrixForm
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
+        ApplyResources(Me)
     End Sub
 
     ''' <summary>
