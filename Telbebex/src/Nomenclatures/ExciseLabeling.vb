@@ -102,7 +102,7 @@ Public Class ExciseLabeling
             Dim strLatinChars As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz0123456789!""%&'()*+-./_,:;=<>?"
             ' An empty value gives an empty array, so the loop does not run.
             arr = Encoding.ASCII.GetBytes(Value)            'Массив кодов
-            For I = 0 To UBound(arr) Step 2                 'Проверка диапазона текста
+            For I = 0 To UBound(arr)                        'Проверка диапазона текста
                 If InStr(1, strLatinChars, ChrW(arr(I))) - 1 = -1 Then
                     MIMessageBox.Show(Dictionary.GetResource("strWrongKeyboardLayout"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                     Value = ""
@@ -133,7 +133,7 @@ Public Class ExciseLabeling
             End If
             Dim strLatinChars As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz0123456789!""%&'*()+-./_,:;=<>?"
             arr = Encoding.ASCII.GetBytes(Value)            'Массив кодов
-            For I = 0 To UBound(arr) Step 2                 'Проверка диапазона текста
+            For I = 0 To UBound(arr)                        'Проверка диапазона текста
                 ' Byte 29 (GS) is allowed because patched footwear marks carry GS separators
                 ' between fields.
                 If InStr(1, strLatinChars, ChrW(arr(I))) - 1 = -1 AndAlso arr(I) <> 29 Then
@@ -380,6 +380,7 @@ exitFunction:
                 BarcodePatch &= Mid(value, 36, 6) & Chr(29)
                 BarcodePatch &= Mid(value, 42, 120)
             Case eGS1ValidationResult.CertificatePatern : BarcodePatch = value
+            Case eGS1ValidationResult.PostOffice_Patern : BarcodePatch = value
         End Select
     End Function
 
@@ -877,7 +878,7 @@ exitFunction:
     ''' rejected marks also return an empty TLabeledItemType.
     ''' </summary>
     Public Function ShowDatamatrixForm(ByVal GoodType As GoodType) As TLabeledItemType
-        Dim form As New DatamatrixForm()
+        Using form As New DatamatrixForm()
         If form.ShowDialog() = DialogResult.OK Then
             If form.Datamatrix.Length > 0 Then
                 Dim labeledItem As TLabeledItemType = New TLabeledItemType()
@@ -1028,6 +1029,7 @@ exitFunction:
         Else
             Return New TLabeledItemType()
         End If
+        End Using
     End Function
 End Class
 End Namespace
