@@ -240,7 +240,11 @@ Public Class Goods
             Dim ss As Integer
             ' A code that is not an integer gives 0: "00125" gives 125, "A12" gives 0.
             Integer.TryParse(Me.Good.Code, ss)
-            nlRow("CodeSort") = ss
+            If Config.CodeSort Then
+                nlRow("CodeSort") = ss
+            Else
+                nlRow("CodeSort") = Me.Good.Code
+            End If
             If Not Config.CodeSort AndAlso nlRow.Table.Columns.Contains("CodeSortNumeric") Then
                 nlRow("CodeSortNumeric") = ss
             End If
@@ -1190,6 +1194,7 @@ Public Class Goods
             dsNomenclature = dbReplication.ExecuteDataset(sql, Me.TableName)
         Catch ex As ConstraintException
             m_hasCstrOrArgExOnLoad = True
+            Busy(False)
             Exit Sub
         End Try
 
@@ -1213,6 +1218,7 @@ Public Class Goods
 
         Catch ex As ArgumentException
             m_hasCstrOrArgExOnLoad = True
+            Busy(False)
             Exit Sub
         End Try
 
@@ -1245,6 +1251,7 @@ Public Class Goods
         Catch ex As Exception
             ErrorReport.ShowError(ex, Me.ExceptionName & ".LoadRecipe")
         End Try
+        Busy(False)
 
     End Sub
     ''' <summary>
@@ -1374,6 +1381,7 @@ Public Class Goods
 
         sql = "SELECT * FROM goods WHERE ID = ?"
         sqlReader = dbReplication.ExecuteReader(sql, New Object() {itemID})
+        Try
         If sqlReader.Read Then
             goodSingleRow.ID = sqlReader("ID")
             goodSingleRow.Code = sqlReader("Code").ToString
@@ -1416,7 +1424,9 @@ Public Class Goods
 
             Good = goodSingleRow
         End If
-        sqlReader.Close()
+        Finally
+            sqlReader.Close()
+        End Try
     End Sub
 
 #Region "Sort and Filters"
@@ -1560,8 +1570,11 @@ Public Class Goods
         Dim rowid As Object
         rowid = Me.Good.ID
         Dim dr As DataRow = dsNomenclature.Tables(Me.TableName).Rows.Find(rowid)
+        If dr Is Nothing Then Exit Sub
         If Not m_showAll AndAlso Good.Discontinued Then
+            RemoveFromAutoCompleteSource(dr("Name").ToString)
             dsNomenclature.Tables(Me.TableName).Rows.Remove(dr)
+            Exit Sub
         End If
         ' LoadRecipe leaves PriceOut read-only, so it is unlocked here before writing.
         dr.Table.Columns("PriceOut").ReadOnly = False
@@ -2349,7 +2362,7 @@ Public Class Goods
             End If
         End If
 
-        If Not IsBarcodeDuplicated OrElse isSearchAll Then
+        If fields = TBarcodes.None OrElse isSearchAll Then
             If (selectFeilds And TBarcodes.Barcode2) <> 0 Then
                 execute = String.Format("SELECT COUNT({0}) FROM {1} WHERE {0} = ? AND deleted = 0", "Barcode2", TableName)
                 If CInt(DatabaseReplication.ExecuteScalar(execute, New Object() {barcode})) > 0 Then
@@ -2358,7 +2371,7 @@ Public Class Goods
             End If
         End If
 
-        If Not IsBarcodeDuplicated OrElse isSearchAll Then
+        If fields = TBarcodes.None OrElse isSearchAll Then
             If (selectFeilds And TBarcodes.Barcode3) <> 0 Then
                 execute = String.Format("SELECT COUNT({0}) FROM {1} WHERE deleted = 0 AND (({0} LIKE ?) OR ({0} LIKE ?) OR ({0} LIKE ?) OR ({0} LIKE ?))", "Barcode3", TableName)
                 If CInt(DatabaseReplication.ExecuteScalar(execute, New Object() {barcode, barcode & ",%", "%," & barcode & ",%", "%," & barcode})) > 0 Then
