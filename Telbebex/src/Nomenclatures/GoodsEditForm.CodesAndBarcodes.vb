@@ -93,6 +93,7 @@ Partial Public Class GoodsEditForm
                         Config.ActiveUserID) > 1)
 
             tbPriceOut1.Enabled = enablePrices
+            tbPriceOut2.Enabled = enablePrices
             tbPriceOut3.Enabled = enablePrices
             tbPriceOut4.Enabled = enablePrices
             tbPriceOut5.Enabled = enablePrices
