@@ -132,7 +132,7 @@ Partial Public Class GoodsEditForm
             End If
         End If
         If Not CommonModule.IsNullOrWhiteSpace(strMatching) Then
-            strMsg = String.Format(Dictionary.GetResource("strErrCatalog"), "1")
+            strMsg = String.Format(Dictionary.GetResource("strErrCatalog"), "2")
             If m_Good.Config.GoodDuplicateCatalog = Configuration.CheckMatching.Show Then
                 Dim result As MIMessageBox.DialogResult = MIMessageBox.Show(strMsg, Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.YesNoCancel, MIMessageBox.MIMessageBoxIcon.Warning,
                                                                             Dictionary.GetResource("strDontAskMeAgain"), False)
@@ -281,19 +281,27 @@ Partial Public Class GoodsEditForm
         Handles btnCopyPrice.Click
 
         ' Only price groups at zero or below are filled from price 2, and positive prices are
-        ' kept. CDbl throws on empty or non-numeric text.
-        tbPriceOut1.Text = IIf(CDbl(tbPriceOut1.Text) > 0, tbPriceOut1.Text, tbPriceOut2.Text)
-        tbPriceOut3.Text = IIf(CDbl(tbPriceOut3.Text) > 0, tbPriceOut3.Text, tbPriceOut2.Text)
-        tbPriceOut4.Text = IIf(CDbl(tbPriceOut4.Text) > 0, tbPriceOut4.Text, tbPriceOut2.Text)
-        tbPriceOut5.Text = IIf(CDbl(tbPriceOut5.Text) > 0, tbPriceOut5.Text, tbPriceOut2.Text)
-        tbPriceOut6.Text = IIf(CDbl(tbPriceOut6.Text) > 0, tbPriceOut6.Text, tbPriceOut2.Text)
-        tbPriceOut7.Text = IIf(CDbl(tbPriceOut7.Text) > 0, tbPriceOut7.Text, tbPriceOut2.Text)
-        tbPriceOut8.Text = IIf(CDbl(tbPriceOut8.Text) > 0, tbPriceOut8.Text, tbPriceOut2.Text)
-        tbPriceOut9.Text = IIf(CDbl(tbPriceOut9.Text) > 0, tbPriceOut9.Text, tbPriceOut2.Text)
-        tbPriceOut10.Text = IIf(CDbl(tbPriceOut10.Text) > 0, tbPriceOut10.Text, tbPriceOut2.Text)
+        ' kept. Empty or non-numeric text counts as zero.
+        tbPriceOut1.Text = IIf(PriceValue(tbPriceOut1.Text) > 0, tbPriceOut1.Text, tbPriceOut2.Text)
+        tbPriceOut3.Text = IIf(PriceValue(tbPriceOut3.Text) > 0, tbPriceOut3.Text, tbPriceOut2.Text)
+        tbPriceOut4.Text = IIf(PriceValue(tbPriceOut4.Text) > 0, tbPriceOut4.Text, tbPriceOut2.Text)
+        tbPriceOut5.Text = IIf(PriceValue(tbPriceOut5.Text) > 0, tbPriceOut5.Text, tbPriceOut2.Text)
+        tbPriceOut6.Text = IIf(PriceValue(tbPriceOut6.Text) > 0, tbPriceOut6.Text, tbPriceOut2.Text)
+        tbPriceOut7.Text = IIf(PriceValue(tbPriceOut7.Text) > 0, tbPriceOut7.Text, tbPriceOut2.Text)
+        tbPriceOut8.Text = IIf(PriceValue(tbPriceOut8.Text) > 0, tbPriceOut8.Text, tbPriceOut2.Text)
+        tbPriceOut9.Text = IIf(PriceValue(tbPriceOut9.Text) > 0, tbPriceOut9.Text, tbPriceOut2.Text)
+        tbPriceOut10.Text = IIf(PriceValue(tbPriceOut10.Text) > 0, tbPriceOut10.Text, tbPriceOut2.Text)
         tbPriceOut2.Focus()
         tbPriceOut2.Select()
     End Sub
+
+    Private Function PriceValue(text As String) As Double
+        Dim value As Double
+        If Double.TryParse(text, value) Then
+            Return value
+        End If
+        Return 0
+    End Function
 
     Private Sub chbAutoGenerate_CheckedChanged(sender As Object, e As EventArgs) _
         Handles chbAutoGenerate.CheckedChanged
@@ -334,8 +342,8 @@ Partial Public Class GoodsEditForm
                 ' argument.
                 Shell("""" & strExePath & """" & " " & m_Good.Good.ID.ToString, AppWinStyle.NormalFocus)
             End If
-        Catch
-
+        Catch ex As Exception
+            SetMDITempStatusWithColor(ex.Message, Color.Red)
         End Try
     End Sub
 
