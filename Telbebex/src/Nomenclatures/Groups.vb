@@ -328,7 +328,7 @@ Namespace Nomenclatures
                 frmGroup.NomenclatureTreeNode = trvLocal.SelectedNode
             End If
             
-            Dim mParentName As String = String.Concat(frmGroup.chbSubGroup.Text, " '", trvLocal.SelectedNode.Text, "'")
+            Dim mParentName As String = String.Concat(frmGroup.chbSubGroup.Text, " '", frmGroup.NomenclatureTreeNode.Text, "'")
             
             ' A caption over 80 characters is cut to 60 and a closing "...'" is appended. A
             ' 100-character caption therefore becomes 64 characters.
@@ -343,7 +343,7 @@ Namespace Nomenclatures
             frmGroup.chbSubGroup.Visible = True
             ' Is compares references. It matches the default root because LoadTreeView assigns
             ' this same constant to that node's Tag.
-            If trvLocal.SelectedNode.Tag Is DefaultGroupCode Then
+            If frmGroup.NomenclatureTreeNode.Tag Is DefaultGroupCode Then
                 frmGroup.chbSubGroup.Visible = False
             End If
             
@@ -461,26 +461,32 @@ Namespace Nomenclatures
             Catch ex As DatabaseConnectionException
                 WriteError(ex, "Groups.Add")
                 MIMessageBox.Show(Resources.Dictionary.GetResource("strNoConnection"), Resources.Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
-                Exit Try
+                Busy(False)
+                Return False
             Catch ex As DatabaseNoSpaceException
                 WriteError(ex, "Groups.Add")
                 MIMessageBox.Show(Resources.Dictionary.GetResource("strDatabaseSpaceIsFull"), Resources.Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
-                Exit Try
+                Busy(False)
+                Return False
             Catch ex As DatabaseCorruptedException
                 WriteError(ex, "Groups.Add")
                 MIMessageBox.Show(Resources.Dictionary.GetResource("strDatabaseIsCorrupted"), Resources.Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
-                Exit Try
+                Busy(False)
+                Return False
             Catch ex As ReplicationIdentityRangeException
                 WriteError(ex, "Groups.Add")
                 MIMessageBox.Show(Resources.Dictionary.GetResource("strReplicationIdentityRangeException"), Resources.Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
-                Exit Try
+                Busy(False)
+                Return False
             Catch ex As DatabaseTriggerMessageException
                 WriteError(ex, "Groups.Add")
                 MIMessageBox.Show(ex.Message, Resources.Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
-                Exit Try
+                Busy(False)
+                Return False
             Catch ex As Exception
                 ErrorReport.ShowError(ex, "Groups.Add", Resources.Dictionary.GetResource("strAddGroupError"))
-                Exit Try
+                Busy(False)
+                Return False
             End Try
             
             ' When no code exists at that level, this is the first one: "AAA" under the root, or
@@ -534,6 +540,7 @@ Namespace Nomenclatures
                 Return False
             Catch ex As Exception
                 ErrorReport.ShowError(ex, "Groups.Add", Resources.Dictionary.GetResource("strAddGroupError"))
+                Busy(False)
                 Return False
             End Try
             
@@ -719,6 +726,7 @@ Namespace Nomenclatures
                 
             Catch ex As Exception
                 ErrorReport.ShowError(ex, "Groups.Edit", Resources.Dictionary.GetResource("strAddGroupError"))
+                Busy(False)
                 Return False
             End Try
             Busy(False)
@@ -750,17 +758,21 @@ Namespace Nomenclatures
             Catch ex As DatabaseConnectionException
                 MIMessageBox.Show(Resources.Dictionary.GetResource("strNoConnection"), Resources.Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 WriteError(ex, "Groups.Delete(GroupID)")
+                Busy(False)
                 Return False
             Catch ex As DatabaseNoSpaceException
                 MIMessageBox.Show(Resources.Dictionary.GetResource("strDatabaseSpaceIsFull"), Resources.Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 WriteError(ex, "Groups.Delete(GroupID)")
+                Busy(False)
                 Return False
             Catch ex As DatabaseCorruptedException
                 MIMessageBox.Show(Resources.Dictionary.GetResource("strDatabaseIsCorrupted"), Resources.Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 WriteError(ex, "Groups.Delete(GroupID)")
+                Busy(False)
                 Return False
             Catch ex As Exception
                 WriteError(ex, "Groups.Delete(GroupID)")
+                Busy(False)
                 Return False
             End Try
             Busy(False)
@@ -790,7 +802,8 @@ Namespace Nomenclatures
             strSQL = strSQL & " AND " & Me.m_GroupTable & ".ID  = " & GroupID
             Try
                 ' Any related record linked to the group gives a non-empty value, and the method
-                ' returns False. A failed query leaves tempStr empty, which returns True.
+                ' returns False. A database error leaves tempStr empty, which returns True; any
+                ' other failure returns False.
                 tempStr = CType(Me.dbReplication.ExecuteScalar(strSQL), String)
             Catch ex As DatabaseConnectionException
                 MIMessageBox.Show(Resources.Dictionary.GetResource("strNoConnection"), Resources.Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
@@ -806,7 +819,8 @@ Namespace Nomenclatures
                 tempStr = String.Empty
             Catch ex As Exception
                 WriteError(ex, "Groups.DeleteCheck(GroupID)")
-                tempStr = String.Empty
+                Busy(False)
+                Return False
             End Try
             Busy(False)
             If tempStr <> String.Empty Then
@@ -902,7 +916,8 @@ Namespace Nomenclatures
                 tempCode = String.Empty
             Catch ex As Exception
                 WriteError(ex, "Groups.DeleteCheck(GroupCode)")
-                tempCode = String.Empty
+                Busy(False)
+                Return False
             End Try
             
             Busy(False)
