@@ -350,10 +350,9 @@ Namespace Nomenclatures
             dvID.RowFilter = "ID = " & ID
             If dvID.Count > 0 Then
                 If Not String.IsNullOrEmpty(m_GroupFilter) Then
-                    ' Contains is a substring test on the filter text. When the record's group is
-                    ' not found in it, the group filter is replaced so the record becomes visible
-                    ' in the view.
-                    If Not m_GroupFilter.Contains(dvID(0)("GroupID").ToString) Then
+                    ' When the record does not pass the group filter, the group filter is replaced
+                    ' so the record becomes visible in the view.
+                    If dvID.Table.Select("ID = " & ID & " AND (" & m_GroupFilter & ")").Length = 0 Then
                         m_GroupFilter = "GroupID=" & dvID(0)("GroupID").ToString
                         dvNomenclature.RowFilter = GetFilter()
                     End If
@@ -382,6 +381,7 @@ Namespace Nomenclatures
                         m_CMPosition = loc
                         'Moved LoadNomenclature after record position is set
                         LoadNomenclature(loc)
+                        If HasGroups Then m_GroupCode = NomenclatureGroups.GetGroupCode(GroupID)
                         Return INomenclature.SearchResultsType.ExactMatch
                     End If
                 End If
@@ -442,7 +442,7 @@ Namespace Nomenclatures
             returnedValue = FindInternal(NomenclatureCodeColumn, searchString, isExactMatch)
 
             If returnedValue = INomenclature.SearchResultsType.PartialMatch AndAlso Not searchForCode Then
-                returnedValue = FindInternal(NomenclatureNameColumn, searchString)
+                returnedValue = FindInternal(NomenclatureNameColumn, searchString, isExactMatch)
             End If
 
             ' GroupCode follows the GroupID left by the search, even after a partial match.
@@ -565,11 +565,11 @@ Namespace Nomenclatures
             ' record is loaded. Otherwise the text filter is removed and the first match is loaded
             ' through FindInternal.
             If m_ApplyFilter Then
-                searchString = QualifyRowFilter(searchString)
-                If searchString.StartsWith("[*]") Then
-                    searchString = "%" & searchString.Substring(3)
+                Dim qualifiedString As String = QualifyRowFilter(searchString)
+                If qualifiedString.StartsWith("[*]") Then
+                    qualifiedString = "%" & qualifiedString.Substring(3)
                 End If
-                m_SearchFilter = searchColumn & " LIKE '" & searchString & "%'"
+                m_SearchFilter = searchColumn & " LIKE '" & qualifiedString & "%'"
                 dvNomenclature.RowFilter = GetFilter()
 
                 ' Ako ima pulno syvpadenie be s %
@@ -602,6 +602,7 @@ Namespace Nomenclatures
                 FillSearchArray(dvName, 0)
                 loc = dvNomenclature.Find(GetSearchArray)
                 If Not (loc > dvNomenclature.Table.Rows.Count Or loc < 0) Then
+                    m_CMPosition = loc
                     LoadNomenclature(loc)
 
                     If String.Compare(dvNomenclature(loc)(NomenclatureNameColumn).ToString().Trim(), searchString, True, CultureInfo.CurrentUICulture()) = 0 Then
@@ -610,7 +611,7 @@ Namespace Nomenclatures
                         Return INomenclature.SearchResultsType.PartialMatch
                     End If
                 Else
-                    Return INomenclature.SearchResultsType.ExactMatch
+                    Return INomenclature.SearchResultsType.PartialMatch
                 End If
             Else
                 Return INomenclature.SearchResultsType.PartialMatch
