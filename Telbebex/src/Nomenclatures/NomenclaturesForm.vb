@@ -304,7 +304,6 @@ Public Class NomenclaturesForm
                m_Groups = m_Nomenclature.NomenclatureGroups
                LastExpNodesCode = CType(trvGroups.Tag, ArrayList)
                m_Groups.LoadTreeView(trvGroups, False)
-               m_Groups.Expand(LastExpNodesCode, trvGroups)
                If Not IsNothing(LastExpNodesCode) Then
                   ' Closing stores the expanded group codes in trvGroups.Tag, with the selected
                   ' node's code appended last. That last entry is taken off here as the code to
@@ -314,6 +313,7 @@ Public Class NomenclaturesForm
                Else
                   LastSelectedCode = "-1"
                End If
+               m_Groups.Expand(LastExpNodesCode, trvGroups)
                ' A non-empty GroupCode asks for one record: its group node is selected and
                ' filtered, and GroupCode is cleared before Find so the ID lookup does not search
                ' by group again.
@@ -563,11 +563,10 @@ Public Class NomenclaturesForm
    End Sub
 
    Private Sub btnPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPrint.Click
+      Dim searchFilter As String = m_Nomenclature.SearchFilter
       Try
          Dim prPreview As Telbebex.Controls.MIPrintDataGridView = Nothing
          Busy(True)
-
-         Dim searchFilter As String = m_Nomenclature.SearchFilter
          ' With several rows selected, only those rows are printed, by narrowing SearchFilter for
          ' the print run; the old filter is put back below. For example, filter "Name LIKE 'a%'"
          ' with IDs 3 and 7 selected gives "Name LIKE 'a%' AND ID IN (3, 7)".
@@ -612,7 +611,9 @@ Public Class NomenclaturesForm
 
          End Select
          m_Nomenclature.SearchFilter = searchFilter
-      Catch
+      Catch ex As Exception
+         m_Nomenclature.SearchFilter = searchFilter
+         Telbebex.Controls.ErrorReport.ShowError(ex, m_Nomenclature.ExceptionName & "Form.btnPrint_Click", "")
       End Try
       ' Outside the Try, so Busy is cleared even when printing fails.
       Busy(False)
@@ -675,7 +676,7 @@ Public Class NomenclaturesForm
                   For i As Integer = 0 To count - 1
                      selectedItem(i) = CInt(CType(dgView.SelectedRows(i).DataBoundItem, System.Data.DataRowView)("ID"))
                   Next
-                  Me.DoDragDrop(selectedItem, System.Windows.Forms.DragDropEffects.Move)
+                  dgView.DoDragDrop(selectedItem, System.Windows.Forms.DragDropEffects.Move)
                End If
             End If
          End If
@@ -1118,7 +1119,7 @@ Public Class NomenclaturesForm
 
          Else
             trvGroups.SelectedNode = m_Groups.Find(LastSelectedCode, trvGroups)
-            If IsNothing(trvGroups.SelectedNode) Then m_Groups.Find("-1", trvGroups)
+            If IsNothing(trvGroups.SelectedNode) Then trvGroups.SelectedNode = m_Groups.Find("-1", trvGroups)
          End If
 
          ExpNodesCode.Clear()
