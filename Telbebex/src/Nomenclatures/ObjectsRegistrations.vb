@@ -119,8 +119,8 @@ Public Class ObjectsRegistrations
         newRow = dsNomenclature.Tables(TableName).NewRow
         newRow.Item("ID") = ObjectRegistration.ID
         newRow.Item("Code") = ObjectRegistration.Code
-        ' "0042" gives 42 and "A12" gives 0.
-        newRow.Item("CodeSort") = IIf(IsNumeric(ObjectRegistration.Code), Val(ObjectRegistration.Code), 0)
+        ' With Config.CodeSort on, "0042" gives 42 and "A12" gives 0. Otherwise the code text is kept.
+        newRow.Item("CodeSort") = IIf(Config.CodeSort, IIf(IsNumeric(ObjectRegistration.Code), Val(ObjectRegistration.Code), 0), ObjectRegistration.Code)
         newRow.Item("Company") = ObjectRegistration.Company
         newRow.Item("MOL") = ObjectRegistration.MOL
         newRow.Item("City") = ObjectRegistration.City
@@ -515,6 +515,7 @@ Public Class ObjectsRegistrations
 
         Catch ex As Exception
             Controls.ErrorReport.ShowError(ex, ExceptionName & ".Edit", "")
+            Busy(False)
             Return False
         End Try
 
@@ -536,7 +537,7 @@ Public Class ObjectsRegistrations
             ' default.
             ClearDefaults()
         End If
-        Return MyBase.Add(False)
+        Return MyBase.Add(skipUserInterface)
     End Function ' Add
 
     ''' <summary>
@@ -571,7 +572,7 @@ Public Class ObjectsRegistrations
             Return FindInternal("Bulstat", Search, False)
         Else
 
-            Return MyBase.Find(Search, False)
+            Return MyBase.Find(Search, isExactMatch)
         End If
 
     End Function
