@@ -461,7 +461,10 @@ Public Class PriceListForm
             End Try
 
             If Not stream Is Nothing Then
-                Dim bmp As Bitmap = System.Drawing.Image.FromStream(stream)
+                Dim bmp As Bitmap
+                Using img As System.Drawing.Image = System.Drawing.Image.FromStream(stream)
+                    bmp = New Bitmap(img)
+                End Using
 
 
                 If strFileIcon = "LeftArrow.ico" Then
