@@ -81,7 +81,7 @@ Public Class PrintListManager
                         ' Only labels of at least seven characters whose trimmed text starts with
                         ' "strRPT", in any case, are treated as resource keys. Any exception stops
                         ' the whole pass.
-                        If (txtObject.Text.Length >= 7) Then
+                        If (txtObject.Text.Length >= 7 AndAlso txtObject.Text.Trim.Length >= 6) Then
                             If (txtObject.Text.Trim.Substring(0, 6).ToLower = "strRPT".ToLowerInvariant) Then
                                 txtObject.Text = ParseText(txtObject.Text)
                             End If
