@@ -146,10 +146,10 @@ Public Class Revaluation
                     For Each currentObjectRecord As DataRow In objectsData.Tables(0).Rows
 
                         'Set data for current record
-                        SetCurrentObjectData(currentObjectRecord)
+                        Dim objectDataIsSet As Boolean = SetCurrentObjectData(currentObjectRecord)
 
                         'Check if current object price is changed
-                        If PriceIsChanged(m_currentObjectData, newGoodsData, changedPrice) Then
+                        If objectDataIsSet AndAlso PriceIsChanged(m_currentObjectData, newGoodsData, changedPrice) Then
                             AddNewRevaluationRecord(acct, m_currentObjectData.ID, newGoodsData, _
                                                     changedPrice, operDate.Value)
                             'Get new acct value
