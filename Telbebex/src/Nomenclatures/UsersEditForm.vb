@@ -363,9 +363,9 @@ Public Class UsersEditForm
                 tmpUser.Disabled = True
         End Select
 
-        ' With the groups tab present, a tree node must be selected, because its Tag is read
-        ' without a check.
-        If Me.tabNomenclatures.Contains(GetGroupsTabPage) Then
+        ' With the groups tab present and a tree node selected, the node's group is used.
+        ' Otherwise a new user gets -1 and an edited user keeps the stored group.
+        If Me.tabNomenclatures.Contains(GetGroupsTabPage) AndAlso Not IsNothing(Me.trvGroups.SelectedNode) Then
             tmpUser.GroupID = m_Groups.GetGroupID(Me.trvGroups.SelectedNode.Tag.ToString)
         ElseIf Action = NomenclaturesEditForm.ActionType.Add Then
             tmpUser.GroupID = -1
