@@ -4,6 +4,8 @@ Imports Telbebex.Resources
 Imports Telbebex.Setup
 Imports Telbebex.Setup.Configuration
 Imports Telbebex.Common.CommonModule
+Imports System.Threading
+Imports System.Threading.Tasks
 
 Namespace Nomenclatures
 Public Class UsersForm : Inherits NomenclaturesForm
@@ -411,9 +413,10 @@ Public Class UsersForm : Inherits NomenclaturesForm
             Me.m_CM = DirectCast(Me.dgView.BindingContext(Me.dgView.DataSource), CurrencyManager) ' new currency manager
 
 
-            'Hide busy cursor
-            CommonModule.Busy(False)
         End If
+
+        'Hide busy cursor
+        CommonModule.Busy(False)
 
     End Sub
 
@@ -457,15 +460,16 @@ Public Class UsersForm : Inherits NomenclaturesForm
 
             ' The confirmation is asked on the calling thread, and only a Yes answer starts the
             ' task that applies the change.
+            'load selected rows into list
+            Dim selectedRowList As New List(Of Integer)
+            ' IDs are collected before the loop because Find moves the current position. Using
+            ' row positions would then address the wrong users.
+            For Each Row As DataGridViewRow In dgView.SelectedRows
+                selectedRowList.Add(CInt(DirectCast(Row.DataBoundItem, DataRowView)("ID")))
+            Next
+
             Task.Factory.StartNew(
             Sub()
-                'load selected rows into list
-                Dim selectedRowList As New List(Of Integer)
-                ' IDs are collected before the loop because Find moves the current position. Using
-                ' row positions would then address the wrong users.
-                For Each Row As DataGridViewRow In dgView.SelectedRows
-                    selectedRowList.Add(CInt(DirectCast(Row.DataBoundItem, DataRowView)("ID")))
-                Next
 
 
                 ' The operator's level is read once, before the loop.
@@ -491,8 +495,9 @@ Public Class UsersForm : Inherits NomenclaturesForm
                 Next
 
                 'Clear selection in order to avoid next multiple change
-                dgView.ClearSelection()
-            End Sub)
+                Me.BeginInvoke(New MethodInvoker(AddressOf dgView.ClearSelection))
+            End Sub).ContinueWith(Sub(t As Task) MIMessageBox.Show(t.Exception.GetBaseException().Message, Dictionary.GetResource("strErrorCaption"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Exclamation),
+                                  CancellationToken.None, TaskContinuationOptions.OnlyOnFaulted, TaskScheduler.FromCurrentSynchronizationContext())
         End If
     End Sub
 
