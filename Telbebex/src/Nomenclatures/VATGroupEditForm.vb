@@ -33,8 +33,8 @@ Namespace Nomenclatures
         Private Sub tbValue_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tbValue.TextChanged
             ' Values of 100 or more are clamped to 99.99. Reassigning Text raises this event
             ' again, but 99.99 passes the check, so it does not loop. The blank check keeps CDbl
-            ' off empty input.
-            If Me.tbValue.Text.Trim() <> "" AndAlso CDbl(Me.tbValue.Text) >= 100 Then
+            ' off empty input, and the IsNumeric check keeps it off text that is not a number.
+            If Me.tbValue.Text.Trim() <> "" AndAlso IsNumeric(Me.tbValue.Text) AndAlso CDbl(Me.tbValue.Text) >= 100 Then
                 Me.tbValue.Text = "99.99"
                 ' Selecting the clamped text lets the next keystroke replace it.
                 Me.tbValue.SelectionStart = 0
@@ -55,8 +55,14 @@ Namespace Nomenclatures
                 Me.tbName.Focus()
                 Return False
 
+            ElseIf Not IsNumeric(RTrim(Me.tbValue.Text)) Then
+                Me.tabNomenclatures.SelectedIndex = 0
+                Me.tbValue.SelectAll()
+                Me.tbValue.Focus()
+                Return False
+
             Else
-                ' Copies the trimmed input into ar. Only the name is required here.
+                ' Copies the trimmed input into ar. The name and a numeric value are required here.
                 Me.m_VATGroup.ar.Code = RTrim(Me.tbCode.Text)
                 Me.m_VATGroup.ar.Name = RTrim(Me.tbName.Text)
                 Me.m_VATGroup.ar.VATValue = CDbl(RTrim(Me.tbValue.Text))
