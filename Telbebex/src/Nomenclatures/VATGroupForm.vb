@@ -75,6 +75,7 @@ Public Class VATGroupForm
             MIMessageBox.Show(DeleteServiceAllert, _
                             Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, _
                             MIMessageBox.MIMessageBoxIcon.Exclamation)
+            Busy(False)
             Return
         End If
 
@@ -86,6 +87,7 @@ Public Class VATGroupForm
                         m_VatGroup.NameIndex).Value.ToString()}) _
                     , Dictionary.GetResource("strWarning"), _
                     MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Exclamation)
+            Busy(False)
             Exit Sub
         Else
 
@@ -98,6 +100,7 @@ Public Class VATGroupForm
                         = MIMessageBox.DialogResult.No Then
 
                 Me.dgView.Focus()
+                Busy(False)
                 Exit Sub
             End If
         End If
