@@ -31,7 +31,7 @@ Public Class CurrenciesDBL
         Try
             SQL = "SELECT ID, [Currency], [ExchangeRate] FROM currencies WHERE [Deleted] = 0 ORDER BY ID"
 
-            Dim dr As IDataReader = _dbrepl.ExecuteReader(SQL)
+            Using dr As IDataReader = _dbrepl.ExecuteReader(SQL)
             Do While dr.Read
                 ' Reader ordinals follow the SELECT column order, so change the two together.
                 currencyColl.Add(New Currency With {
@@ -41,7 +41,7 @@ Public Class CurrenciesDBL
                                  , .ExchangeRate = dr.GetDouble(2)
                                  })
             Loop
-            dr.Close()
+            End Using
         Catch ex As Exception
 
         End Try
@@ -58,7 +58,7 @@ Public Class CurrenciesDBL
         Try
             SQL = "SELECT ID, [Currency], [Description], [ExchangeRate] FROM currencies WHERE ID = 1"
 
-            Dim dr As IDataReader = _dbrepl.ExecuteReader(SQL)
+            Using dr As IDataReader = _dbrepl.ExecuteReader(SQL)
             If dr.Read Then
                 currencyObj = New Currency With {
                     .IsNew = False,
@@ -68,7 +68,7 @@ Public Class CurrenciesDBL
                     .ExchangeRate = dr.GetDouble(3)
                     }
             End If
-            dr.Close()
+            End Using
         Catch ex As Exception
 
         End Try
