@@ -39,10 +39,18 @@ Namespace WarehousePro.Entities
                 Dim resourceStream As Stream = resourceAssembly.GetManifestResourceStream("ItemsSchema.xml")
                 Dim reader As StreamReader = New StreamReader(resourceStream)
                 ' The schema is read before the data so rows land in the typed columns.
-                catalogDataset.ReadXmlSchema(resourceStream)
+                Try
+                    catalogDataset.ReadXmlSchema(resourceStream)
+                Finally
+                    reader.Dispose()
+                End Try
                 resourceStream = resourceAssembly.GetManifestResourceStream(categoryFile)
                 reader = New StreamReader(resourceStream)
-                catalogDataset.ReadXml(reader)
+                Try
+                    catalogDataset.ReadXml(reader)
+                Finally
+                    reader.Dispose()
+                End Try
             Catch ex As Exception
             End Try
             Return catalogDataset.Group
@@ -56,10 +64,18 @@ Namespace WarehousePro.Entities
             Dim resourceAssembly As Assembly = Assembly.GetAssembly(Me.GetType)
             Dim resourceStream As Stream = resourceAssembly.GetManifestResourceStream("ItemsSchema.xml")
             Dim reader As StreamReader = New StreamReader(resourceStream)
-            catalogDataset.ReadXmlSchema(resourceStream)
+            Try
+                catalogDataset.ReadXmlSchema(resourceStream)
+            Finally
+                reader.Dispose()
+            End Try
             resourceStream = resourceAssembly.GetManifestResourceStream(categoryFile)
             reader = New StreamReader(resourceStream)
-            catalogDataset.ReadXml(reader)
+            Try
+                catalogDataset.ReadXml(reader)
+            Finally
+                reader.Dispose()
+            End Try
             Return catalogDataset.Item
 
         End Function
