@@ -83,12 +83,12 @@ Public Class ObjectInfo
             ' -50.
             Dim SQL As String = "SELECT SUM(Qtty * Mode) FROM Payments " & _
                                 " WHERE ObjectID = ? AND Sign = 1 AND (OperType = ? OR OperType = ?) AND Date >= ? " & _
-                                " AND Date <= ?"
+                                " AND Date < ?"
 
             ' Only the day part of each bound is sent, as yyyy-MM-dd text. The arguments fill the
             ' markers in order.
             Dim debtValue As Double = ConvertTableItemsToDbl( _
-                db.ExecuteScalar(SQL, New Object() {m_object.ID, 2, 16, m_dateFrom.ToString("yyyy-MM-dd"), m_dateTo.ToString("yyyy-MM-dd")}))
+                db.ExecuteScalar(SQL, New Object() {m_object.ID, 2, 16, m_dateFrom.ToString("yyyy-MM-dd"), m_dateTo.AddDays(1).ToString("yyyy-MM-dd")}))
             If debtValue < 0 Then
                 report.debtToObject = debtValue
             Else
