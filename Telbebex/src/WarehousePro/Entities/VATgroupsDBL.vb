@@ -24,13 +24,14 @@ Public Class VATGroupsDBL
     Dim result As VATGroup = VATGroup.Empty
     Try
       SQL = "SELECT ID, [Code], Name, [VATValue] FROM vatgroups WHERE ID = 1"
-      Dim reader As System.Data.IDataReader = _dbrepl.ExecuteReader(SQL)
-      If reader.Read Then
-        result = New VATGroup With {.IsNew = False, .VATGroupID = reader.GetInt32(0), .Code = reader.GetString(1),
-                                    .Name = reader.GetString(2), .VATValue = reader.GetDouble(3)}
-      End If
-      reader.Close()
+      Using reader As System.Data.IDataReader = _dbrepl.ExecuteReader(SQL)
+        If reader.Read Then
+          result = New VATGroup With {.IsNew = False, .VATGroupID = reader.GetInt32(0), .Code = reader.GetString(1),
+                                      .Name = reader.GetString(2), .VATValue = reader.GetDouble(3)}
+        End If
+      End Using
     Catch ex As Exception
+      Throw
     End Try
     Return result
   End Function
@@ -39,13 +40,14 @@ Public Class VATGroupsDBL
     Dim result As New List(Of VATGroup)
     Try
       SQL = "SELECT ID, [Code], Name, [VATValue] FROM vatgroups"
-      Dim reader As System.Data.IDataReader = _dbrepl.ExecuteReader(SQL)
-      While reader.Read
-        result.Add(New VATGroup With {.IsNew = False, .VATGroupID = reader.GetInt32(0), .Code = reader.GetString(1),
-                                    .Name = reader.GetString(2), .VATValue = reader.GetDouble(3)})
-      End While
-      reader.Close()
+      Using reader As System.Data.IDataReader = _dbrepl.ExecuteReader(SQL)
+        While reader.Read
+          result.Add(New VATGroup With {.IsNew = False, .VATGroupID = reader.GetInt32(0), .Code = reader.GetString(1),
+                                      .Name = reader.GetString(2), .VATValue = reader.GetDouble(3)})
+        End While
+      End Using
     Catch ex As Exception
+      Throw
     End Try
     Return result
   End Function
