@@ -64,9 +64,9 @@ Public Class OperatorInfo
                             "WHERE UserID = ? " & _
                             "AND Sign = 1 " & _
                             "AND (OperType = ? OR OperType = ?) " & _
-                            "AND Date>= ? AND Date <= ?"
+                            "AND Date>= ? AND Date < ?"
       value = ConvertTableItemsToDbl(dataBase.ExecuteScalar(sql, user.ID, CInt(Common.CommonModule.TPaymentType.ptClaim), CInt(Common.CommonModule.TPaymentType.ptPOSCredit), _
-                               m_dateFrom.ToString("yyyy-MM-dd"), m_dateTo.ToString("yyyy-MM-dd")))
+                               m_dateFrom.ToString("yyyy-MM-dd"), m_dateTo.AddDays(1).ToString("yyyy-MM-dd")))
       If value < 0 Then
         report.debt = value
       Else
