@@ -196,6 +196,8 @@ Public Class DocumentsTests
             Dim data As DataSet = New DocumentsSource(db, config).GetRevaluationPrintDataSet("PriceOut1", "PriceOut1", TRevaluation.MultByPercent, 20, New TGroupResult, False, 0)
             Dim row As DataRow = data.Tables("ItemPrices").Rows(0)
             Assert.Equal(New Object() {10.0, 12.0, 12.0}, New Object() {row("SelectedPrice"), row("OldSelectedPrice"), row("OldPriceOut1")})
+            data = New DocumentsSource(db, config).GetRevaluationPrintDataSet("PriceOut1", "PriceOut1", TRevaluation.IncreaseByPercent, 20, New TGroupResult, False, 0)
+            Assert.Equal(12.0, data.Tables("ItemPrices").Rows(0)("OldPriceOut1"))
         End Using
     End Sub
 

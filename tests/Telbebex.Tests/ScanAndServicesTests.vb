@@ -273,6 +273,9 @@ Public Class ScanAndServicesTests
             Assert.Equal(-7.0, partnerInfo.Debt)
             Assert.Equal(20.0, partnerInfo.Prepayment)
             Assert.Equal(12.0, CDbl(partnerInfo.FivePurchase.Rows(0)("Sum")))
+
+            db.ExecuteNonQuery("INSERT INTO payments (OperType, Acct, PartnerID, ObjectID, UserID, Qtty, Mode, Sign, Date) VALUES (2, 3, 1, 1, 1, 3, -1, 1, NOW())")
+            Assert.Equal(New Object() {-10.0, -10.0}, New Object() {objectInfo.Debt, operatorInfo.Debt})
         End Using
     End Sub
 

@@ -12,6 +12,7 @@ Public Class SettingsTests
             config.SetupMode = True
             config.SelectedUserID = 1
             config.PriceFormat = 3
+            config.MaxBackupCount = 50
             config.SaveChanges(db)
 
             config.PriceFormat = 5
@@ -25,6 +26,7 @@ Public Class SettingsTests
             Dim owner As Configuration = TestDatabase.NewConfiguration("telbebex_test_settings")
             owner.Load(db)
             Assert.Equal(3, owner.PriceFormat)
+            Assert.Equal(50, owner.MaxBackupCount)
             Assert.Equal(TLanguage.German, owner.Language)
             owner.ActiveUserID = 2
             owner.Load(db)
@@ -41,6 +43,10 @@ Public Class SettingsTests
             Assert.Equal(16.0, CDbl(vat.Rows(0)("VATValue")))
             Assert.Equal("Ksh", db.ExecuteScalar("SELECT [Currency] FROM currencies WHERE ID = 1"))
             Assert.Equal(1, db.ExecuteDataset("SELECT * FROM users WHERE Deleted=0 ORDER BY IsVeryUsed DESC, Name", "users").Tables("users").Rows.Count)
+        End Using
+        Dim mexico As Configuration = TestDatabase.Create("telbebex_test_newbase_mx", TCountry.Mexico)
+        Using db As Data.Database = TestDatabase.Open(mexico)
+            Assert.Equal("1 2 3", String.Join(" ", db.ExecuteDataset("SELECT Code FROM vatgroups ORDER BY ID").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Code"))))
         End Using
     End Sub
 
