@@ -2350,12 +2350,12 @@ Public Class Goods
             Return False
         End If
 
-        Dim selectFeilds As TBarcodes = fields
+        Dim selectedFields As TBarcodes = fields
         Dim execute As String
         ' Cleared here so the flags added below record only the columns that actually matched.
         fields = TBarcodes.None
 
-        If (selectFeilds And TBarcodes.Barcode1) <> 0 Then
+        If (selectedFields And TBarcodes.Barcode1) <> 0 Then
             execute = String.Format("SELECT COUNT({0}) FROM {1} WHERE {0} = ? AND deleted = 0", "Barcode1", TableName)
             If CInt(DatabaseReplication.ExecuteScalar(execute, New Object() {barcode})) > 0 Then
                 fields = fields Or TBarcodes.Barcode1
@@ -2363,7 +2363,7 @@ Public Class Goods
         End If
 
         If fields = TBarcodes.None OrElse isSearchAll Then
-            If (selectFeilds And TBarcodes.Barcode2) <> 0 Then
+            If (selectedFields And TBarcodes.Barcode2) <> 0 Then
                 execute = String.Format("SELECT COUNT({0}) FROM {1} WHERE {0} = ? AND deleted = 0", "Barcode2", TableName)
                 If CInt(DatabaseReplication.ExecuteScalar(execute, New Object() {barcode})) > 0 Then
                     fields = fields Or TBarcodes.Barcode2
@@ -2372,7 +2372,7 @@ Public Class Goods
         End If
 
         If fields = TBarcodes.None OrElse isSearchAll Then
-            If (selectFeilds And TBarcodes.Barcode3) <> 0 Then
+            If (selectedFields And TBarcodes.Barcode3) <> 0 Then
                 execute = String.Format("SELECT COUNT({0}) FROM {1} WHERE deleted = 0 AND (({0} LIKE ?) OR ({0} LIKE ?) OR ({0} LIKE ?) OR ({0} LIKE ?))", "Barcode3", TableName)
                 If CInt(DatabaseReplication.ExecuteScalar(execute, New Object() {barcode, barcode & ",%", "%," & barcode & ",%", "%," & barcode})) > 0 Then
                     fields = fields Or TBarcodes.Barcode3
@@ -2380,7 +2380,7 @@ Public Class Goods
             End If
         End If
 
-        Return CType(fields, UInteger) <> 0
+        Return fields <> TBarcodes.None
     End Function
 
     ''' <summary>
