@@ -239,8 +239,8 @@ Public Class EmailSettings
         End Try
     End Function
 
-    Private Shared Function ValidateServerCertificate(ByVal sender As Object, ByVal certificate As X509Certificate, ByVal chain As X509Chain, ByVal sslPolicyErrors__1 As SslPolicyErrors) As Boolean
-        Return sslPolicyErrors__1 = SslPolicyErrors.None
+    Private Shared Function ValidateServerCertificate(ByVal sender As Object, ByVal certificate As X509Certificate, ByVal chain As X509Chain, ByVal policyErrors As SslPolicyErrors) As Boolean
+        Return policyErrors = SslPolicyErrors.None
     End Function
 
     Private Function CheckResponse(ByRef dataStream As Stream, ByVal expectedCode As Integer) As Boolean
