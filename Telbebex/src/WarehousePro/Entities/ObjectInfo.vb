@@ -88,7 +88,7 @@ Public Class ObjectInfo
             ' Only the day part of each bound is sent, as yyyy-MM-dd text. The arguments fill the
             ' markers in order.
             Dim debtValue As Double = ConvertTableItemsToDbl( _
-                db.ExecuteScalar(SQL, New Object() {m_object.ID, 2, 16, m_dateFrom.ToString("yyyy-MM-dd"), m_dateTo.AddDays(1).ToString("yyyy-MM-dd")}))
+                db.ExecuteScalar(SQL, New Object() {m_object.ID, CInt(TPaymentType.ptClaim), CInt(TPaymentType.ptPOSCredit), m_dateFrom.ToString("yyyy-MM-dd"), m_dateTo.AddDays(1).ToString("yyyy-MM-dd")}))
             If debtValue < 0 Then
                 report.debtToObject = debtValue
             Else
@@ -145,7 +145,7 @@ Public Class ObjectInfo
         ' Selling last 30 days
         SQL = String.Format("SELECT SUM(Qtty) FROM Payments WHERE ObjectID = ?" & _
                             " AND {0} <= {1} AND Sign = 1 AND (OperType = ? OR OperType = ?) AND Mode = 1", DatePartSQLQuery, 30)
-        report.incomeForLast30Days = ConvertTableItemsToDbl(db.ExecuteScalar(SQL, New Object() {m_object.ID, 2, 16}))
+        report.incomeForLast30Days = ConvertTableItemsToDbl(db.ExecuteScalar(SQL, New Object() {m_object.ID, CInt(TPaymentType.ptClaim), CInt(TPaymentType.ptPOSCredit)}))
 
         ' Average bill
         SQL = String.Format("SELECT SUM(Qtty)/COUNT(Qtty) FROM Payments WHERE ObjectID = {0}" & _
@@ -153,12 +153,12 @@ Public Class ObjectInfo
         ' ObjectID is built into the text, so only the two OperType markers remain, and the array
         ' holds just those two, in order. The average takes Mode = -1 rows, unlike the income
         ' sums.
-        report.averageBill = ConvertTableItemsToDbl(db.ExecuteScalar(SQL, New Object() {2, 16}))
+        report.averageBill = ConvertTableItemsToDbl(db.ExecuteScalar(SQL, New Object() {CInt(TPaymentType.ptClaim), CInt(TPaymentType.ptPOSCredit)}))
 
         ' Selling current day
         SQL = String.Format("SELECT SUM(Qtty) FROM Payments WHERE ObjectID = ?" & _
                             " AND {0} = {1} AND Sign = 1 AND (OperType = ? OR OperType = ?) AND Mode = 1", DatePartSQLQuery, 0)
-        report.incomeForCurrentDay = ConvertTableItemsToDbl(db.ExecuteScalar(SQL, New Object() {m_object.ID, 2, 16}))
+        report.incomeForCurrentDay = ConvertTableItemsToDbl(db.ExecuteScalar(SQL, New Object() {m_object.ID, CInt(TPaymentType.ptClaim), CInt(TPaymentType.ptPOSCredit)}))
     End Sub
 
 

@@ -115,7 +115,7 @@ Public Class PartnerInfo
                                                           ' locks and may see uncommitted rows. Debt nets Qtty
                                                           ' times Mode over all dates and keeps only a
                                                           ' negative total, such as -50; zero or more gives 0.
-                                                          Dim debtValue As Double = ConvertTableItemsToDbl(db.ExecuteScalar(SQL, New Object() {m_partner.ID, 2, 16}))
+                                                          Dim debtValue As Double = ConvertTableItemsToDbl(db.ExecuteScalar(SQL, New Object() {m_partner.ID, CInt(TPaymentType.ptClaim), CInt(TPaymentType.ptPOSCredit)}))
 
                                                           If debtValue < 0 Then
                                                               report.debt = debtValue
@@ -140,7 +140,7 @@ Public Class PartnerInfo
                                                                               " AND (OperType = ? OR OperType = ?) AND Mode = -1", m_partner.ID, DatePartSQLQuery, 30)
                                                           ' Only the OperType markers remain, filled by 2 and
                                                           ' 16 in order. This averages Mode = -1 rows.
-                                                          report.averageBill = ConvertTableItemsToDbl(db.ExecuteScalar(SQL, New Object() {2, 16}))
+                                                          report.averageBill = ConvertTableItemsToDbl(db.ExecuteScalar(SQL, New Object() {CInt(TPaymentType.ptClaim), CInt(TPaymentType.ptPOSCredit)}))
 
                                                           'Last 5 purchase
                                                           SQL = "SELECT TOP 5 Acct, SUM(Qtty * PriceOut) AS [Sum], MAX(Date) AS [Date] FROM Operations " & IIf(db.DatabaseType = Database.DatabaseTypes.MicrosoftSQLServer, "WITH (NOLOCK)", "") & " WHERE PartnerID = ? AND (OperType = ? OR OperType = ?) " & _
