@@ -48,7 +48,7 @@ Partial Public Class SetupForm : Inherits MIForm
                 cbMaxBackupCount.Enabled = Not (cbAutoBackup.SelectedIndex = 0)
 
             Case cbMaxBackupCount.Name
-                config.MaxBackupCount = cbMaxBackupCount.SelectedIndex
+                config.MaxBackupCount = cbMaxBackupCount.SelectedIndex + 10
 
             Case tbUserDiscountPercent.Name
                 ' A blank field restores the stored discount instead of saving an empty value.
@@ -57,7 +57,7 @@ Partial Public Class SetupForm : Inherits MIForm
                 End If
 
                 ' Values outside 0 to 100 are also reverted to the stored discount.
-                If CDbl(tbUserDiscountPercent.Text) < 0 Or CDbl(tbUserDiscountPercent.Text) > 100 Then
+                If Not IsNumeric(tbUserDiscountPercent.Text) OrElse CDbl(tbUserDiscountPercent.Text) < 0 OrElse CDbl(tbUserDiscountPercent.Text) > 100 Then
                     tbUserDiscountPercent.Text = config.UserDiscount
                 End If
                 config.UserDiscount = CDbl(tbUserDiscountPercent.Text)
