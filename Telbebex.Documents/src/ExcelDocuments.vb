@@ -69,14 +69,23 @@ Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If currentCulture IsNot Nothing AndAlso Thread.CurrentThread.CurrentCulture IsNot currentCulture Then
             Thread.CurrentThread.CurrentCulture = currentCulture
         End If
-        If Not Me.m_xlsApp Is Nothing AndAlso Me.m_startedApp Then
-            Me.m_xlsApp.Quit()
-        ElseIf Not Me.m_xlsWbk Is Nothing Then
-            Me.m_xlsWbk.Close(False)
-        End If
+        ReleaseExcel()
     End If
     ' Set after the checks, so a second Dispose call does not Quit Excel again.
     Me.disposedValue = True
+End Sub
+
+''' <summary>
+''' Quits an Excel started here. In an instance the user opened, only this workbook is closed,
+''' once.
+''' </summary>
+Private Sub ReleaseExcel()
+    If m_startedApp Then
+        m_xlsApp.Quit()
+    ElseIf m_xlsWbk IsNot Nothing Then
+        m_xlsWbk.Close(False)
+        m_xlsWbk = Nothing
+    End If
 End Sub
 #Region " IDisposable Support "
 ' Do not change or add Overridable to these methods.
@@ -120,7 +129,7 @@ Public Sub PrintDocument(ByVal param As String, ByVal printerName As String, ByV
             If printAndSendEmail = PrintAndSendEmail.Preview Then
                 ' Preview closes Excel once the PDF exists, because the PDF is all that is
                 ' needed afterwards. An instance the user opened keeps running.
-                If m_startedApp Then m_xlsApp.Quit() Else m_xlsWbk.Close(False) : m_xlsWbk = Nothing
+                ReleaseExcel()
             End If
 
             ' An empty exportPDFFilePath makes OpenRead throw, and the catch below reports it
@@ -194,7 +203,7 @@ Public Sub PrintPreviewExcelDocument(ByVal param As String, Optional ByVal print
             End If
 
             If printAndSendEmail = PrintAndSendEmail.Preview Then
-                If m_startedApp Then m_xlsApp.Quit() Else m_xlsWbk.Close(False) : m_xlsWbk = Nothing
+                ReleaseExcel()
             End If
 
             Dim br As BinaryReader = New BinaryReader(File.OpenRead(exportPDFFilePath))
