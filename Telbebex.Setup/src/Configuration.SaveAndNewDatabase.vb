@@ -310,7 +310,6 @@ Partial Public Class Configuration
                 ' + 750.
                 logoSize.X = Left + (Width - logoWidth) / 2
                 logoSize.Y = Top + (Height - logoHeight) / 2
-                img.Dispose()
                 Return logoSize
                 End Using
             Catch ex As Exception
