@@ -392,8 +392,8 @@ Partial Public Class Configuration
     End Function
 
     Private Function SaveNode(ByVal Item As ConfigurationItem, ByVal Value As String) As Boolean
+        If Item.Level <> TConfigurationLevel.Program Then Item.Index = CFGKeyName & Item.Index
         Dim n As String = Item.Index
-        If Item.Level <> TConfigurationLevel.Program Then Item.Index = CFGKeyName & n
         Try
 
             ' The cache gets the plain value before the file is written, so after a failed save
@@ -406,8 +406,6 @@ Partial Public Class Configuration
 
             If Item.Level = TConfigurationLevel.Program Then
                 Value = Crypto.EncryptText(Value)
-            Else
-                n = CFGKeyName & n
             End If
             Dim xd As XmlDocument = New XmlDocument
             xd.XmlResolver = Nothing
