@@ -610,10 +610,10 @@ Public Class NomenclaturesForm
 
 
          End Select
-         m_Nomenclature.SearchFilter = searchFilter
       Catch ex As Exception
-         m_Nomenclature.SearchFilter = searchFilter
          Telbebex.Controls.ErrorReport.ShowError(ex, m_Nomenclature.ExceptionName & "Form.btnPrint_Click", "")
+      Finally
+         m_Nomenclature.SearchFilter = searchFilter
       End Try
       ' Outside the Try, so Busy is cleared even when printing fails.
       Busy(False)
