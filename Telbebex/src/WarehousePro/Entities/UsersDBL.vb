@@ -23,20 +23,16 @@ Public Class UsersDBL
 
   Public Function GetAllUsers() As List(Of User)
     Dim result As New List(Of User)
-    Try
-      SQL = "SELECT ID, Code, Name, UserLevel " & _
-            "FROM users WHERE [Deleted] = 0 " & _
-            "ORDER BY IsVeryUsed, Name"
-      Using reader As System.Data.IDataReader = _dbrepl.ExecuteReader(SQL)
-        While reader.Read()
-          result.Add(New User With {.UserID = reader.GetInt32(0), .Code = reader.GetString(1),
-                                    .Name = reader.GetString(2),
-                                    .UserLevel = CType(reader.GetInt32(3), Common.CommonModule.UserLevel)})
-        End While
-      End Using
-    Catch ex As Exception
-      Throw
-    End Try
+    SQL = "SELECT ID, Code, Name, UserLevel " & _
+          "FROM users WHERE [Deleted] = 0 " & _
+          "ORDER BY IsVeryUsed, Name"
+    Using reader As System.Data.IDataReader = _dbrepl.ExecuteReader(SQL)
+      While reader.Read()
+        result.Add(New User With {.UserID = reader.GetInt32(0), .Code = reader.GetString(1),
+                                  .Name = reader.GetString(2),
+                                  .UserLevel = CType(reader.GetInt32(3), Common.CommonModule.UserLevel)})
+      End While
+    End Using
     Return result
   End Function
 

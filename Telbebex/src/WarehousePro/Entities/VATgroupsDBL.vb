@@ -22,33 +22,25 @@ Public Class VATGroupsDBL
 
   Public Function GetDefaultVATGroup() As VATGroup
     Dim result As VATGroup = VATGroup.Empty
-    Try
-      SQL = "SELECT ID, [Code], Name, [VATValue] FROM vatgroups WHERE ID = 1"
-      Using reader As System.Data.IDataReader = _dbrepl.ExecuteReader(SQL)
-        If reader.Read Then
-          result = New VATGroup With {.IsNew = False, .VATGroupID = reader.GetInt32(0), .Code = reader.GetString(1),
-                                      .Name = reader.GetString(2), .VATValue = reader.GetDouble(3)}
-        End If
-      End Using
-    Catch ex As Exception
-      Throw
-    End Try
+    SQL = "SELECT ID, [Code], Name, [VATValue] FROM vatgroups WHERE ID = 1"
+    Using reader As System.Data.IDataReader = _dbrepl.ExecuteReader(SQL)
+      If reader.Read Then
+        result = New VATGroup With {.IsNew = False, .VATGroupID = reader.GetInt32(0), .Code = reader.GetString(1),
+                                    .Name = reader.GetString(2), .VATValue = reader.GetDouble(3)}
+      End If
+    End Using
     Return result
   End Function
 
   Public Function GetAllVATGroups() As List(Of VATGroup)
     Dim result As New List(Of VATGroup)
-    Try
-      SQL = "SELECT ID, [Code], Name, [VATValue] FROM vatgroups"
-      Using reader As System.Data.IDataReader = _dbrepl.ExecuteReader(SQL)
-        While reader.Read
-          result.Add(New VATGroup With {.IsNew = False, .VATGroupID = reader.GetInt32(0), .Code = reader.GetString(1),
-                                      .Name = reader.GetString(2), .VATValue = reader.GetDouble(3)})
-        End While
-      End Using
-    Catch ex As Exception
-      Throw
-    End Try
+    SQL = "SELECT ID, [Code], Name, [VATValue] FROM vatgroups"
+    Using reader As System.Data.IDataReader = _dbrepl.ExecuteReader(SQL)
+      While reader.Read
+        result.Add(New VATGroup With {.IsNew = False, .VATGroupID = reader.GetInt32(0), .Code = reader.GetString(1),
+                                    .Name = reader.GetString(2), .VATValue = reader.GetDouble(3)})
+      End While
+    End Using
     Return result
   End Function
 
