@@ -53,7 +53,7 @@ Public Sub New(ByVal filePath As String, Optional ByVal printAndSendEmail As Pri
         End If
     Catch ex As ComponentModel.Win32Exception
         ' The constructor never throws, and the caller gets an object even when opening
-        ' failed.
+        ' failed; the print methods then only dispose it.
         ErrorReport.ShowError(ex, "Telbebex.Documents.Outputs.ExcelDocuments.New(" & filePath & ")", "")
     Catch ex As Exception
         ErrorReport.ShowError(ex, "Telbebex.Documents.Outputs.ExcelDocuments.New(" & filePath & ")", "")
@@ -103,6 +103,8 @@ End Sub
 ''' </summary>
 Public Sub PrintDocument(ByVal param As String, ByVal printerName As String, ByVal copies As Integer, _
                     Optional ByVal exportPDFFilePath As String = "", Optional ByRef printAndSendEmail As PrintAndSendEmail = PrintAndSendEmail.None)
+    ' The constructor has already reported a workbook it could not open.
+    If m_xlsWbk Is Nothing Then Dispose() : Return
     If param <> String.Empty Then
         Try
             If Not String.IsNullOrEmpty(param.Trim) Then
@@ -173,6 +175,7 @@ End Sub
 ''' restores the culture in Finally. A Nothing param throws inside the first Try and is ignored.
 ''' </summary>
 Public Sub PrintPreviewExcelDocument(ByVal param As String, Optional ByVal printTable As System.Data.DataTable = Nothing, Optional ByVal exportPDFFilePath As String = "", Optional ByRef printAndSendEmail As PrintAndSendEmail = PrintAndSendEmail.None)
+    If m_xlsWbk Is Nothing Then Dispose() : Return
     Try
         If Not String.IsNullOrEmpty(param.Trim) Then
             m_xlsApp.ActiveWorkbook.Application.Run("PassParameter", param)

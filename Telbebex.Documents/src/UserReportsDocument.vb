@@ -78,8 +78,8 @@ Public Class UserReportsDocument : Implements IDisposable
 #End Region
 
     ''' <summary>
-    ''' The report is printed with the chosen mode. The query runs with whatever SQL the filter
-    ''' form holds after its dialog closes.
+    ''' The report is printed with the chosen mode. The query runs with the SQL the filter form
+    ''' holds after its dialog closes with OK; a cancelled dialog prints nothing.
     ''' </summary>
     Public Sub Print(ByVal printerName As String, ByVal copies As Integer, _
                         Optional ByVal exportPDFFilePath As String = "", _
@@ -107,7 +107,7 @@ Public Class UserReportsDocument : Implements IDisposable
                 .MetaDocument = metaDocument
                 .TaskPaneResultCommands = metaDocument.DinamicCommands
                 .DinamicColumns = metaDocument.Columns
-                .ShowDialog()
+                If .ShowDialog() <> DialogResult.OK Then Exit Sub
             End With
 
             Common.CommonModule.Busy(True)

@@ -222,6 +222,12 @@ Public Class DocumentsTests
                 Threading.Thread.Sleep(100)
             Next
             Assert.Equal("1 2 PDF 1", IO.File.ReadAllText(args).Trim)
+
+            ' A template that can't be opened is reported once, and printing it does nothing.
+            TestDatabase.AnswerMessageBox(DialogResult.OK)
+            Using missing As New ExcelDocument(template & ".missing")
+                missing.PrintDocument("1", "PDF", 1)
+            End Using
         End Using
     End Sub
 
@@ -239,6 +245,11 @@ Public Class DocumentsTests
             Dim job As PrintJob = Assert.Single(ReportDocument.Printed)
             Assert.StartsWith("goods.rpt", job.Text)
             Assert.Contains("2" & vbTab & "Tea", job.Text)
+
+            ' A cancelled filter dialog prints nothing.
+            TestDatabase.AnswerMessageBox(DialogResult.Cancel)
+            PrintSale(db, config)
+            Assert.Single(ReportDocument.Printed)
         End Using
     End Sub
 
