@@ -653,12 +653,10 @@ Public Module CommonModule
         If Flag Then
             If Cursor.Current IsNot Cursors.WaitCursor Then
                 Cursor.Current = Cursors.WaitCursor
-                Cursor.Current.Dispose()
             End If
         Else
             If Cursor.Current IsNot Cursors.Arrow Then
                 Cursor.Current = Cursors.Arrow
-                Cursor.Current.Dispose()
             End If
         End If
 
@@ -1694,6 +1692,8 @@ Public Module CommonModule
                 sign = Mid(expr, i, 1)
                 If sign = "(" Then
                     posclose2 = i
+                ElseIf sign = "" Then
+                    Exit Function
                 ElseIf sign = ")" Then
                     If posclose2 = 0 Then
                         Exit Function
@@ -1947,8 +1947,6 @@ Public Module CommonModule
 
             Debug.WriteLine("")
         Next
-
-        DataDispose(dt)
 
     End Sub
 
@@ -2404,7 +2402,7 @@ Public Module CommonModule
 
         Try
             If ControlOnFocus.Count > 0 Then
-                If ControlOnFocus.Peek.GetType() Is GetType(DataGridViewCell) AndAlso _
+                If TypeOf ControlOnFocus.Peek Is DataGridViewCell AndAlso _
                       Not (currentCell.GetHashCode = DirectCast(ControlOnFocus.Peek(), DataGridViewCell).GetHashCode) Then
                     ControlOnFocus.Push(currentCell)
                 End If

@@ -293,4 +293,25 @@ Public Class ScanAndServicesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CommonHelpersEndOnAnOpenParenthesisAndKeepTheCallersData()
+        Dim calculation As Task(Of Double) = Task.Run(Function() CommonModule.CalcString("(2+3"))
+        Assert.True(calculation.Wait(5000))
+        Assert.Equal(0.0, calculation.Result)
+
+        Dim table As New DataTable
+        table.Columns.Add("Name")
+        table.Rows.Add("Tea")
+        CommonModule.PrintTable(table)
+        Assert.Equal("Tea", table.Rows(0)("Name"))
+
+        Using grid As New DataGridView With {.ColumnCount = 1, .RowCount = 2}
+            CommonModule.ControlOnFocus.Clear()
+            CommonModule.DataGridViewControlOnFocusPush(grid(0, 0))
+            CommonModule.DataGridViewControlOnFocusPush(grid(0, 1))
+            Assert.Same(grid(0, 1), CommonModule.ControlOnFocus.Peek)
+            CommonModule.ControlOnFocus.Clear()
+        End Using
+    End Sub
+
 End Class
