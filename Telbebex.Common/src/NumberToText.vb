@@ -13,8 +13,8 @@ Public Class NumberToText
     ''' </summary>
     Public Shared Function Convert(value As Double, lang As CommonModule.TLanguage, country As CommonModule.TCountry) As String
         Dim sumInWord As String = String.Empty
-        ' Fills the Arabic currency list on first use, since the Syria, Kuwait and Bahrain
-        ' branches index into it.
+        ' Fills the Arabic currency list on first use, since the Syria and Kuwait branches index
+        ' into it.
         Call ArabicLanguage()
         Select Case country
 
@@ -130,7 +130,7 @@ Public Class NumberToText
                     m_Language = Conv_Language.English
                     sumInWord = dig2word(value, Conv_Currency.BHD, TCountry.Bahrain)
                 Else
-                    Dim arabicConverter As New NumberToWordArabic(value, currencies(3))
+                    Dim arabicConverter As New NumberToWordArabic(value, New CurrencyInfoArabic(CurrencyInfoArabic.Currencies.Bahraini))
                     sumInWord = arabicConverter.ConvertToArabic()
 
                 End If
@@ -319,12 +319,13 @@ Public Class NumberToText
     Private Shared ukHundrInWords As String() = New String(8) {"сто", "двісті", "триста", "чотириста", "п'ятсот", "шістсот", "сімсот", "вісімсот", "дев'ятсот"}
 
     ''' <summary>
-    ''' Index layout shared by the three tables: 0 minus, 1 zero, 2 thousand stem, 3 million, 4
+    ''' Index layout shared by the four tables: 0 minus, 1 zero, 2 thousand stem, 3 million, 4
     ''' billion, 5 trillion. Russian_num2str appends the case endings.
     ''' </summary>
     Private Shared ruGreateUnitsInWords As String() = {"минус", "нуль", "тысяч", "миллион", "миллиард", "триллион"}
     Private Shared enGreateUnitsInWords As String() = {"minus", "zero", "thousand", "million", "billion", "trillion"}
     Private Shared ukGreateUnitsInWords As String() = {"мінус", "нуль", "тисяч", "мільйон", "мільярд", "трильйон"}
+    Private Shared lvGreateUnitsInWords As String() = {"mīnus", "nulle", "tūksto", "miljon", "miljard", "triljon"}
 
 
     ''' <summary>
@@ -394,6 +395,8 @@ Public Class NumberToText
                 Return enGreateUnitsInWords(index)
             Case Conv_Language.Ukrainian
                 Return ukGreateUnitsInWords(index)
+            Case Conv_Language.Latvain
+                Return lvGreateUnitsInWords(index)
             Case Else
                 Return ""
         End Select
@@ -939,7 +942,7 @@ Public Class NumberToText
         strNum = ""
 
 
-        longNum = Fix(inNumber)
+        longNum = Fix(Math.Abs(inNumber))
         ' Left-padding to 15 digits gives five three-digit groups, highest first. 1234567 becomes
         ' 000000001234567, with groups 0, 0, 1, 234 and 567.
         longNum = New String("0"c, MAX_DIGITS - Len(longNum)) & longNum
@@ -951,7 +954,7 @@ Public Class NumberToText
 
         ' Составление строки прописью
 
-        StrGreateDividers = IIf(inNumber < 0, GreateUnitsInWords(m_Language, 0), "").ToString
+        StrGreateDividers = IIf(inNumber < 0, GreateUnitsInWords(m_Language, 0) & " ", "").ToString
         strGroup1 = GreateUnitsInWords(m_Language, 1)
 
         ' The zero word stays only when the whole number is 0. A nonzero number with an empty
@@ -1076,8 +1079,8 @@ Public Class NumberToText
         End If
 
 
-        ' The gendered forms of one and two are written into slots 0 and 1 of the shared
-        ' ruUnitsInWords before every lookup, so those slots hold whatever the last call wrote.
+        ' The gendered forms of one and two are written into slots 0 and 1 of the language's
+        ' shared units table before every lookup, so those slots hold whatever the last call wrote.
         Select Case m_Language
             Case Conv_Language.Russian
                 Select Case gender
@@ -1094,27 +1097,27 @@ Public Class NumberToText
             Case Conv_Language.Ukrainian
                 Select Case gender
                     Case TGender.Male
-                        ruUnitsInWords(0) = "одна"
-                        ruUnitsInWords(1) = "дві"
+                        ukUnitsInWords(0) = "одна"
+                        ukUnitsInWords(1) = "дві"
                     Case TGender.Female
-                        ruUnitsInWords(0) = "одна"
-                        ruUnitsInWords(1) = "дві"
+                        ukUnitsInWords(0) = "одна"
+                        ukUnitsInWords(1) = "дві"
                     Case TGender.Nomale
-                        ruUnitsInWords(0) = "одна"
-                        ruUnitsInWords(1) = "дві"
+                        ukUnitsInWords(0) = "одна"
+                        ukUnitsInWords(1) = "дві"
                 End Select
             Case Conv_Language.Latvain
 
                 Select Case gender
                     Case TGender.Male
-                        ruUnitsInWords(0) = "viens"
-                        ruUnitsInWords(1) = "divi"
+                        lvUnitsInWords(0) = "viens"
+                        lvUnitsInWords(1) = "divi"
                     Case TGender.Female
-                        ruUnitsInWords(0) = "viena"
-                        ruUnitsInWords(1) = "divas"
+                        lvUnitsInWords(0) = "viena"
+                        lvUnitsInWords(1) = "divas"
                     Case TGender.Nomale
-                        ruUnitsInWords(0) = "viens"
-                        ruUnitsInWords(1) = "divi"
+                        lvUnitsInWords(0) = "viens"
+                        lvUnitsInWords(1) = "divi"
 
                 End Select
         End Select

@@ -10,6 +10,7 @@ Public Class CurrencyInfoArabic
         SaudiArabia
         Kuwaiti
         Gold
+        Bahraini
     End Enum
 
     Public ReadOnly Name() As String
@@ -36,6 +37,10 @@ Public Class CurrencyInfoArabic
                 PartPrecision = 100
             Case Currencies.Kuwaiti
                 Name = New String() {"دينار كويتي", "ديناران كويتيان", "دنانير كويتية", "ديناراً كويتياً"}
+                PartName = New String() {"فلس", "فلسان", "فلوس", "فلساً"}
+                PartPrecision = 1000
+            Case Currencies.Bahraini
+                Name = New String() {"دينار بحريني", "ديناران بحرينيان", "دنانير بحرينية", "ديناراً بحرينياً"}
                 PartName = New String() {"فلس", "فلسان", "فلوس", "فلساً"}
                 PartPrecision = 1000
             Case Else

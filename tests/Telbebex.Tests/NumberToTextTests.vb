@@ -12,8 +12,8 @@ Public Class NumberToTextTests
     <Theory>
     <InlineData(TCountry.Bulgaria, "Thousand two hundred thirty and four leva and 56 stotinki")>
     <InlineData(TCountry.Russia, "Одна тысяча двести тридцать четыре рубля 56 копеек")>
-    <InlineData(TCountry.Ukraine, "Один тисяча двісті тридцять чотири гривні 56  копійок")>
-    <InlineData(TCountry.Latvia, "Viens ts divsimt trīsdesmit četri eiro 56 centi")>
+    <InlineData(TCountry.Ukraine, "Одна тисяча двісті тридцять чотири гривні 56  копійок")>
+    <InlineData(TCountry.Latvia, "Viena tūkstots divsimt trīsdesmit četri eiro 56 centi")>
     <InlineData(TCountry.Romania, "Una mie două sute treizeci si patru lei 56 bani")>
     <InlineData(TCountry.Georgia, "ერთი ათას ორას ოცდათოთხმეტი ლარი და  ორმოცდათექვსმეტი თეთრი")>
     <InlineData(TCountry.UnitedKingdom, "One thousand two hundred thirty four pounds 56 pennies")>
@@ -31,6 +31,19 @@ Public Class NumberToTextTests
     Public Sub Convert_ArabicTakesTheNounFormTheCountAsksFor()
         Assert.Equal("فقط ثلاث ليرات سورية لا غير", NumberToText.Convert(3, TLanguage.Arabic, TCountry.Syria))
         Assert.Equal("فقط خمس عشرة ليرة سورية لا غير", NumberToText.Convert(15, TLanguage.Arabic, TCountry.Syria))
+        Dim language As DelegateGetLanguage = GetLanguage
+        Try
+            GetLanguage = Function() CInt(TLanguage.Arabic).ToString()
+            Assert.Contains("دنانير بحرينية", NumberToText.Convert(3, TLanguage.Arabic, TCountry.Bahrain))
+        Finally
+            GetLanguage = language
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Convert_NegativeAmountsAndLatvianGreatUnitsAreWritten()
+        Assert.Equal("минус Пять рублей 50 копеек", NumberToText.Convert(-5.5, TLanguage.Russian, TCountry.Russia))
+        Assert.Equal("Divi miljoni  eiro 00 centi", NumberToText.Convert(2000000, TLanguage.English, TCountry.Latvia))
     End Sub
 
     <Fact>
