@@ -49,6 +49,7 @@ namespace Telbebex.Delivery.Tests
             store.Open(OpenFlags.ReadOnly);
             Assert.Single(store.Certificates.Find(X509FindType.FindByThumbprint, certificate.Thumbprint, false));
             store.Close();
+            Assert.True(new CertificateServices().CheckForExistingCertificate(certificate.Thumbprint));
         }
 
         [Fact]

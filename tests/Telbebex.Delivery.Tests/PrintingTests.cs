@@ -39,6 +39,17 @@ namespace Telbebex.Delivery.Tests
             Assert.Equal(27.5, (double)receipt.Element("Payment").Element("Cash"));
             Assert.Equal("Pizzeria Center", (string)receipt.Element("Owner").Element("Name"));
             Assert.Equal("|Ivan|", ((string)receipt.Element("ScriptInfo").Element("Operator")).Substring(0, 6));
+
+            // The printer refuses a receipt without items; its answer goes to the error log.
+            Func<int> refusals = () => Directory.GetFiles(Telbebex.Common.CommonModule.GetApplicationDataPath(), "*.Log")
+                .Sum(f => File.ReadAllText(f).Split(new[] { "The receipt has no items" }, StringSplitOptions.None).Length - 1);
+            int refused = refusals();
+            var empty = new PrintToSmartPrinter(address);
+            empty.InitReceipt(new Order(), new User { Name = "Ivan" }, new Object { Name = "Pizzeria Center" });
+            Assert.True(empty.PrintReceipt());
+            for (int i = 0; i < 100 && refusals() == refused; i++)
+                Thread.Sleep(100);
+            Assert.Equal(refused + 1, refusals());
         }
 
         [Fact]

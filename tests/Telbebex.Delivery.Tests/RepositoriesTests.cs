@@ -180,7 +180,9 @@ namespace Telbebex.Delivery.Tests
                 Assert.Equal("Pizza", Assert.Single(work.Goods.GetAllEntities()).Name);
                 Assert.Null(work.Goods.GetById(pizzaID + 1));
                 Assert.Contains("Kitchen", new GoodsGroupsRepository(db).GetAllEntities().Select(g => g.Name));
-                Assert.Single(work.Objects.GetAllEntities());
+                var center = Assert.Single(work.Objects.GetAllEntities());
+                // Objects are equal by name, so a set keeps one of two with the same name.
+                Assert.Single(new System.Collections.Generic.HashSet<DeliveryPro.Common.Models.Object> { center, new DeliveryPro.Common.Models.Object { Id = center.Id + 1, Name = center.Name } });
                 Assert.False(string.IsNullOrEmpty(new CurrenciesRepository(db).GetCurrencyName()));
             }
         }

@@ -23,13 +23,12 @@ namespace Telbebex.DeliveryPro.Common.Models
         }
 
         /// <summary>
-        /// Combines Id and Name. A null Name hashes as 0, and the multiplications wrap on overflow
-        /// in the default unchecked context.
+        /// Uses Name alone, as Equals does. A null Name hashes as 0, and the multiplication wraps on
+        /// overflow in the default unchecked context.
         /// </summary>
         public override int GetHashCode()
         {
             var hashCode = 1479869798;
-            hashCode = hashCode * -1521134295 + Id.GetHashCode();
             hashCode = hashCode * -1521134295 + EqualityComparer<string>.Default.GetHashCode(Name);
             return hashCode;
         }

@@ -1,9 +1,11 @@
+using Telbebex.DeliveryPro.Common.Helpers;
 using Telbebex.DeliveryPro.Common.Models;
 using Telbebex.DeliveryPro.Common.Print.Models;
 using Telbebex.WarehousePro;
 using System;
 using System.IO;
 using System.Net;
+using System.Reflection;
 using System.Text;
 using System.Xml.Serialization;
 using Object = Telbebex.DeliveryPro.Common.Models.Object;
@@ -240,8 +242,14 @@ namespace Telbebex.DeliveryPro.Common.Print
             request.BeginGetResponse(new AsyncCallback(GetResponseCallback), request);
         }
 
+        /// <summary>
+        /// Runs on a thread-pool thread, where an escaping exception would end the program. An HTTP
+        /// error, a reply that can't be read and the error the printer answers go to the error log.
+        /// </summary>
         private void GetResponseCallback(IAsyncResult asynchronousResult)
         {
+            try
+            {
             using (HttpWebResponse response = (HttpWebResponse)((HttpWebRequest)asynchronousResult.AsyncState).EndGetResponse(asynchronousResult))
             {
                 using (Stream streamResponse = response.GetResponseStream())
@@ -256,7 +264,7 @@ namespace Telbebex.DeliveryPro.Common.Print
                         responseString = responseString.Replace("\\/", "/");
                         responseString = responseString.Replace("\\\"", "\"");
                         // This drops the surrounding quotes. A reply shorter than two characters
-                        // makes Substring throw.
+                        // makes Substring throw, and the error is logged below.
                         responseString = responseString.Substring(1, responseString.Length - 2);
 
                         var serializer = new XmlSerializer(typeof(ReceiptResult));
@@ -264,10 +272,16 @@ namespace Telbebex.DeliveryPro.Common.Print
                         using (TextReader tr = new StringReader(responseString))
                         {
                             var res = (ReceiptResult)serializer.Deserialize(tr);
-                            string.IsNullOrEmpty(res.Error);
+                            if (!string.IsNullOrEmpty(res.Error))
+                                throw new InvalidOperationException(res.Error);
                         }
                     }
                 }
+            }
+            }
+            catch (Exception ex)
+            {
+                ErrorLogger.Instance.Write(ex, Assembly.GetExecutingAssembly());
             }
         }
 

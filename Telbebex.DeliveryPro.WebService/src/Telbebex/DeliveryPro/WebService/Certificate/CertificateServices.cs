@@ -128,12 +128,12 @@ namespace Telbebex.DeliveryPro.WebService.Certificate
         }
 
         /// <summary>
-        /// Looks only in the current user's Root store. It matches the thumbprint exactly and also
-        /// accepts invalid certificates, because validOnly is false.
+        /// Looks only in the current user's personal store, where GnerateCert adds it. It matches the
+        /// thumbprint exactly and also accepts invalid certificates, because validOnly is false.
         /// </summary>
         public bool CheckForExistingCertificate(string thumbprint)
         {
-            X509Store store = new X509Store(StoreName.Root, StoreLocation.CurrentUser);
+            X509Store store = new X509Store(StoreName.My, StoreLocation.CurrentUser);
 
             try
             {
