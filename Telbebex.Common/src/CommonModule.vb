@@ -736,7 +736,7 @@ Public Module CommonModule
             groupTbl.PrimaryKey = Nothing
         Catch ex As Exception
 
-            Debug.Write(String.Empty)
+            Throw
 
         End Try
 

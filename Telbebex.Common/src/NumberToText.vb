@@ -178,8 +178,13 @@ Public Class NumberToText
         ' ateuli(0).
         Result &= If(latis = 0, "ნულ", "")
         If latis >= 1000000 Then
-            Result &= "მილიონი"
-        ElseIf latis >= 1000 Then
+            ' The millions count is spelled by under1000, followed by the million stem. The rest
+            ' below a million follows, and a zero rest gives the stem the ending "ი".
+            Result &= under1000(latis \ 1000000) & " მილიონ"
+            latis = latis Mod 1000000
+            If latis > 0 Then Result &= " "
+        End If
+        If latis >= 1000 Then
             ' The thousands count, 1 to 999, is spelled by under1000, followed by the thousand
             ' stem. With no remainder the stem takes the ending "ი"; otherwise the remainder
             ' follows.

@@ -41,9 +41,11 @@ Public Class NumberToTextTests
     End Sub
 
     <Fact>
-    Public Sub Convert_NegativeAmountsAndLatvianGreatUnitsAreWritten()
+    Public Sub Convert_NegativeAmountsAndLatvianAndGeorgianMillionsAreWritten()
         Assert.Equal("минус Пять рублей 50 копеек", NumberToText.Convert(-5.5, TLanguage.Russian, TCountry.Russia))
         Assert.Equal("Divi miljoni  eiro 00 centi", NumberToText.Convert(2000000, TLanguage.English, TCountry.Latvia))
+        Assert.Equal("ორი მილიონ ხუთასი ათას სამასი ლარი და  00 თეთრი", NumberToText.Convert(2500300, TLanguage.English, TCountry.Georgia))
+        Assert.Equal("სამი მილიონი ლარი და  00 თეთრი", NumberToText.Convert(3000000, TLanguage.English, TCountry.Georgia))
     End Sub
 
     <Fact>

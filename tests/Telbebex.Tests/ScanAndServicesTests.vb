@@ -294,7 +294,7 @@ Public Class ScanAndServicesTests
     End Sub
 
     <Fact>
-    Public Sub CommonHelpersEndOnAnOpenParenthesisAndKeepTheCallersData()
+    Public Sub CommonHelpersEndOnAnOpenParenthesisKeepTheCallersDataAndReportAFailedGrouping()
         Dim calculation As Task(Of Double) = Task.Run(Function() CommonModule.CalcString("(2+3"))
         Assert.True(calculation.Wait(5000))
         Assert.Equal(0.0, calculation.Result)
@@ -312,6 +312,20 @@ Public Class ScanAndServicesTests
             Assert.Same(grid(0, 1), CommonModule.ControlOnFocus.Peek)
             CommonModule.ControlOnFocus.Clear()
         End Using
+
+        Dim sales As New DataTable
+        sales.Columns.Add("Name")
+        sales.Columns.Add("Qty", GetType(Double))
+        sales.Rows.Add("Tea", 1)
+        sales.Rows.Add("Tea", 2)
+        sales.Rows.Add("Milk", DBNull.Value)
+        sales.Rows.Add("Milk", 3)
+        Assert.ThrowsAny(Of Exception)(Function() CommonModule.GetGroupedTable(sales, {"Missing"}, sales.Columns("Qty")))
+        Assert.ThrowsAny(Of Exception)(Function() CommonModule.GetGroupedTable(sales, {"Name"}, sales.Columns("Qty")))
+        sales.Rows.RemoveAt(2)
+        Dim grouped As DataTable = CommonModule.GetGroupedTable(sales, {"Name"}, sales.Columns("Qty"))
+        Assert.Equal(2, grouped.Rows.Count)
+        Assert.Equal(3.0, grouped.Rows(0)("Qty"))
     End Sub
 
 End Class
